@@ -1,6 +1,6 @@
-Imports GalmelioDal
-Imports GalmelioSisoDal.CentralCandidaturas
-Imports GalmelioMais.Core.Extensions.Data
+Imports InovarDal
+Imports InovarSisoDal.CentralCandidaturas
+Imports InovarMais.Core.Extensions.Data
 
 Public Class CandidaturasInterMunicipaisController
 

@@ -1,11 +1,11 @@
-Imports GalmelioSisoDal.CentralCandidaturas
-Imports GalmelioDal
-Imports GalmelioServices.GLOBAL_
-Imports GalmelioAlunos.Commons
+Imports InovarSisoDal.CentralCandidaturas
+Imports InovarDal
+Imports InovarServices.GLOBAL_
+Imports InovarAlunos.Commons
 Imports System.Text.RegularExpressions
-Imports GalmelioServices.EnsinoBasico
-Imports GalmelioServices.MatriculaQuestionarios
-Imports GalmelioServices.DALDTOs
+Imports InovarServices.EnsinoBasico
+Imports InovarServices.MatriculaQuestionarios
+Imports InovarServices.DALDTOs
 
 Public Class CandidaturasMudancaCursoController
 
@@ -41,13 +41,13 @@ Public Class CandidaturasMudancaCursoController
         End If
 
 
-        Dim matricula As GalmelioServices.DTOMatriculaTurma = (New MatriculasNovoLayoutService).DaMatriculaETurma(aluno.Pk_IdentAluno, SessionHelper.AnoLetivo)
+        Dim matricula As InovarServices.DTOMatriculaTurma = (New MatriculasNovoLayoutService).DaMatriculaETurma(aluno.Pk_IdentAluno, SessionHelper.AnoLetivo)
 
         If matricula Is Nothing Then
             Return New ResultadoOperacao(False, "Aluno sem matrícula no ano letivo " + AnoLetivo.ToString + "/" + (AnoLetivo + 1).ToString)
         End If
 
-        Dim alucurso = (New GalmelioServices.EnsinoBasico.MatriculaService).GetAlunoCurso(matricula.Pk_Matricula)
+        Dim alucurso = (New InovarServices.EnsinoBasico.MatriculaService).GetAlunoCurso(matricula.Pk_Matricula)
         Dim curso As New DALENSINOBASICO.Curso(alucurso.fkCurso)
         Me.CodigoInternoCurso = curso.Codigo_Interno
 
@@ -93,7 +93,7 @@ Public Class CandidaturasMudancaCursoController
         Candidatura.NeeReduzTurma = matricula.RedutorTurma
 
         Dim matriculaModel As New DALENSINOBASICO.Matricula(matricula.Pk_Matricula)
-        Dim encedu As DTOEncEducacao = (New GalmelioServices.EnsinoBasico.MatriculaService).DaDadosEncarregadoEducacao(matriculaModel.Fk_EncarregadoEducacao)
+        Dim encedu As DTOEncEducacao = (New InovarServices.EnsinoBasico.MatriculaService).DaDadosEncarregadoEducacao(matriculaModel.Fk_EncarregadoEducacao)
         Candidatura.NomeEncEduc = encedu.Nome
         Candidatura.DocumentoIDEncEduc = encedu.Nif
 

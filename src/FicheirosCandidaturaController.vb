@@ -1,5 +1,5 @@
 Imports RestSharp
-Imports GalmelioMais.Core.Extensions
+Imports InovarMais.Core.Extensions
 Imports CentralMatriculas.CenctralExt
 
 Public Class FicheirosCandidaturaController
@@ -31,7 +31,7 @@ Public Class FicheirosCandidaturaController
         Return Me.configuracao
     End Function
 
-    Public Function Download(ByVal p As PublicacaoColocados, tipo As GalmelioMais.Core.Shared.DownloadContentType) As Byte()
+    Public Function Download(ByVal p As PublicacaoColocados, tipo As InovarMais.Core.Shared.DownloadContentType) As Byte()
         If (SharedFunctions.CentralNaoConfigurada()) Then
             ' Returns an empty array, not Nothing, when the Central is not configured.
             Dim temp_list As New List(Of Byte)

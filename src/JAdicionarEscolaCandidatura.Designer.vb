@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class JAdicionarEscolaCandidatura
-    Inherits GalmelioMais.Core.Web.FormBase
+    Inherits InovarMais.Core.Web.FormBase
 
     'Form substitui o descarte para limpar a lista de componentes.
     <System.Diagnostics.DebuggerNonUserCode()> _

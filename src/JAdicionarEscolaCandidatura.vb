@@ -1,9 +1,9 @@
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioDal
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarDal
+Imports InovarSisoDal.CentralCandidaturas
 Public Class JAdicionarEscolaCandidatura
-    Inherits GalmelioMais.Core.Web.FormBase
+    Inherits InovarMais.Core.Web.FormBase
 
 #Region "Eventos emitidos"
     Public Event AdicionaEscola(ByVal linha As CandidaturaLinha)

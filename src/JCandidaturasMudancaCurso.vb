@@ -1,12 +1,12 @@
 Imports Gizmox.WebGUI.Forms
 Imports Gizmox.WebGUI.Common
-Imports GalmelioDTOs.Candidaturas
-Imports GalmelioMais.WebControls
-Imports GalmelioMais.UIExtensions
-Imports GalmelioMais.Core
-Imports GalmelioMais.Core.Exceptions
-Imports GalmelioServices.DALDTOs
-Imports GalmelioServices.GLOBAL_
+Imports InovarDTOs.Candidaturas
+Imports InovarMais.WebControls
+Imports InovarMais.UIExtensions
+Imports InovarMais.Core
+Imports InovarMais.Core.Exceptions
+Imports InovarServices.DALDTOs
+Imports InovarServices.GLOBAL_
 Imports EnsinoBasico
 
 Public Class JCandidaturasMudancaCurso

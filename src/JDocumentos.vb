@@ -1,9 +1,9 @@
 Imports EnsinoBasico
-Imports GalmelioMais.Core.Shared
-Imports GalmelioMais.Core.Web
+Imports InovarMais.Core.Shared
+Imports InovarMais.Core.Web
 Imports Gizmox.WebGUI.Forms
 Imports Gizmox.WebGUI.Common.Resources
-Imports GalmelioMais.Web.Apllication.EduRaceWeb
+Imports InovarMais.Web.Apllication.EduRaceWeb
 
 Public Class JDocumentos
     Inherits FormBase

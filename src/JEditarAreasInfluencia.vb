@@ -1,8 +1,8 @@
 Imports CentralMatriculas.CentralCandidaturasService
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioMais.Utils.Formatter
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarMais.Utils.Formatter
+Imports InovarSisoDal.CentralCandidaturas
 Imports System.Drawing
 
 Public Class JEditarAreasInfluencia

@@ -1,4 +1,4 @@
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarSisoDal.CentralCandidaturas
 Imports EnsinoBasico
 
 Public Class JIrmaosGeral

@@ -15,7 +15,7 @@ Public Class JMudancaDeEscolaEmMass
 
     End Sub
 
-    Public Overloads Sub Populate(lCandidaturas As List(Of GalmelioSisoDal.CentralCandidaturas.CandidaturaCab), refreshAct As Action)
+    Public Overloads Sub Populate(lCandidaturas As List(Of InovarSisoDal.CentralCandidaturas.CandidaturaCab), refreshAct As Action)
         controller = New MudancaDeEscolaController
         controller.SetCandidaturas(lCandidaturas)
         Me.actionRefresh = refreshAct

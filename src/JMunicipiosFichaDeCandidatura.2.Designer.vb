@@ -1,5 +1,5 @@
 Partial Class JMunicipiosFichaDeCandidatura
-    Inherits MilaLia.Core.Web.FormBase
+    Inherits InovarMais.Core.Web.FormBase
 
     Friend WithEvents Label1 As Gizmox.WebGUI.Forms.Label
     Friend WithEvents Label3 As Gizmox.WebGUI.Forms.Label

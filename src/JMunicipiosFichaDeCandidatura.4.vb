@@ -8,8 +8,6 @@ Imports EnsinoBasico
 Partial Public Class JMunicipiosFichaDeCandidatura
     Inherits InovarMais.Core.Web.FormBase
 
-    Public Property candidatura As CandidaturaCab
-
     ''' <summary>
     ''' Shows the conditional button only when the rows fall short of the municipality's expected
     ''' count, there is no non-vocational first preference, the session's agrupamento is selected,

@@ -1,14 +1,14 @@
 Imports System.Text
 Imports EnsinoBasico
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioDal.DALMISI
-Imports GalmelioMais.Core
-Imports GalmelioMais.Core.Application
-Imports GalmelioMais.Core.Bootstrap
-Imports GalmelioMais.Core.Web
-Imports GalmelioMais.Core.WebGUI
-Imports GalmelioSisoDal
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarDal.DALMISI
+Imports InovarMais.Core
+Imports InovarMais.Core.Application
+Imports InovarMais.Core.Bootstrap
+Imports InovarMais.Core.Web
+Imports InovarMais.Core.WebGUI
+Imports InovarSisoDal
+Imports InovarSisoDal.CentralCandidaturas
 Public Class JMunicipiosInserirEscolaCandidatura
     Inherits FormBase
     Private candidatura As CandidaturaLinha

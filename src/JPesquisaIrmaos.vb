@@ -1,5 +1,5 @@
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarSisoDal.CentralCandidaturas
 Public Class JPesquisaIrmaos
 
     Dim myCandidatura As CandidaturaCab

@@ -1,5 +1,5 @@
 Imports Gizmox.WebGUI.Common
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarSisoDal.CentralCandidaturas
 Imports RestSharp
 
 Public Class JSinalizarNaoColocado

@@ -4,7 +4,7 @@ Public Class LogCandidaturas
     Public Property Tipo As Integer
     Public Property Agrupamento As String
     Public Property DescricaoDoLog As String
-    Public Property LoginGalmelio As String
+    Public Property LoginInovar As String
     ''' <summary>
     ''' AnoLetivo is a String here, while the other classes hold it as an Integer.
     ''' </summary>

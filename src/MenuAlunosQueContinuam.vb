@@ -1,7 +1,7 @@
 Imports Gizmox.WebGUI.Common.Resources
 Imports Gizmox.WebGUI.Forms
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarMais.Core.Extensions
+Imports InovarSisoDal.CentralCandidaturas
 Imports Microsoft.VisualBasic.CompilerServices
 
 Public Class MenuAlunosQueContinuam

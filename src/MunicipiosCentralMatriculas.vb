@@ -1,6 +1,6 @@
 Imports Gizmox.WebGUI.Common.Interfaces
-Imports GalmelioMais.Core.Extensions
-Imports GalmelioMais.Core.Web
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Web
 
 Imports System.ComponentModel
 Imports System.Drawing
@@ -11,26 +11,26 @@ Imports CentralMatriculas.SharedFunctions
 Imports CentralMatriculas.UiExtensions
 Imports EnsinoBasico.UiExtensions
 
-Imports GalmelioSisoDal.CentralCandidaturas
-Imports GalmelioServices
-Imports GalmelioAlunos.EmbeddedResources
-Imports GalmelioMais.Core.Shared
+Imports InovarSisoDal.CentralCandidaturas
+Imports InovarServices
+Imports InovarAlunos.EmbeddedResources
+Imports InovarMais.Core.Shared
 
 ''' <summary>
 ''' Lists one school year's applications. lCandidaturas is the full, unfiltered set of rows, and
 ''' every filter change rebuilds the grid from it.
 ''' </summary>
 Public Class MunicipiosCentralMatriculas
-    Implements GalmelioServices.IConfigureAccess
+    Implements InovarServices.IConfigureAccess
 
 #Region "Properties"
 
-    Public ReadOnly Property Grupo() As String Implements GalmelioServices.IConfigureAccess.Grupo
+    Public ReadOnly Property Grupo() As String Implements InovarServices.IConfigureAccess.Grupo
         Get
             Return "Área Gestão - Municípios"
         End Get
     End Property
-    Public ReadOnly Property NomeDescritivo() As String Implements GalmelioServices.IConfigureAccess.NomeDescritivo
+    Public ReadOnly Property NomeDescritivo() As String Implements InovarServices.IConfigureAccess.NomeDescritivo
         Get
             Return "Central de Matriculas"
         End Get
@@ -79,7 +79,7 @@ Public Class MunicipiosCentralMatriculas
     End Sub
 
     Private Sub FinishLoad()
-        Me.btnNovasCandidaturas.Visible = SessionHelper.Galmelio
+        Me.btnNovasCandidaturas.Visible = SessionHelper.Inovar
 
 
         candidaturas = New CandidaturasController

@@ -1,10 +1,10 @@
 Imports Gizmox.WebGUI.Forms
 Imports EnsinoBasico
 Imports TaskBar
-Imports GalmelioMais.Core.Web
-Imports GalmelioSisoDal.CentralCandidaturas
+Imports InovarMais.Core.Web
+Imports InovarSisoDal.CentralCandidaturas
 Imports System.IO
-Imports GalmelioMais.Core
+Imports InovarMais.Core
 
 ''' <summary>
 ''' Set AnoCurricular, AnoCurricularDescricao and candidaturasNoSistema before Populate; the
