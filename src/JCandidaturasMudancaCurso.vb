@@ -113,7 +113,7 @@ Public Class JCandidaturasMudancaCurso
         Dim dt = New DataTable
         dt.SetStructure()
         dt.Rows.Add(0, "<Escola>")
-        For Each e As DTOEscolasAgrup In New EscolaService().DaListaEscolasAgrupamento(SessionHelper.IdEscola)
+        For Each e As DTOEscolasAgrup In New EscolaService().DaListaEscolaAgrupamento(SessionHelper.IdEscola)
             dt.Rows.Add(e.PK_EscolaAgrupamento, e.NomeEscola)
         Next
         dt.AcceptChanges()

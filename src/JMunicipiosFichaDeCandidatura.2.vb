@@ -58,6 +58,8 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         PreencheEscolas()
         PreencheEscalaoAbonoFamilia()
         PreencheDados()
+        UpdateAnotacao(candidatura.Anotacoes)
+        pnlAnotacao.Visible = True
         GereCondicional()
         grpOpcoes.Enabled = True
         btnAreaInfluencia.Enabled = True

@@ -492,7 +492,10 @@ Partial Class JMunicipiosFichaDeCandidatura
     End Sub
 
     Private Sub pnlAnotacao_Click(sender As Object, e As EventArgs) Handles pnlAnotacao.Click
-
+        Dim anotacao As New ctrlAnotacao With {.Location = New Point(pnlAnotacao.Right - 447, pnlAnotacao.Bottom)}
+        anotacao.Populate(candidatura.Id, candidatura.Anotacoes, AddressOf UpdateAnotacao)
+        Me.Controls.Add(anotacao)
+        anotacao.BringToFront()
     End Sub
     Private Sub btCondicional_Click(sender As Object, e As EventArgs) Handles btCondicional.Click
 

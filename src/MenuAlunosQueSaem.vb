@@ -100,7 +100,7 @@ Public Class MenuAlunosQueSaem : Inherits InovarMais.Core.Web.UserControlBase
         If DG.Rows.Count = 0 Then Exit Sub       'bug Gizmox
 
         Dim excelBytes = EnsinoBasico.UiExtensions.ExportToNewByteArrayExcel(DG.ToDataTableByHeaderText(True, Nothing), False)
-        Me.SendFile(excelBytes, "AlunosQueSaem.xls", DownloadContentType.ExcelFile)
+        Me.SendFile(excelBytes, "AlunosQueSaem.xls", DownloadContentType.Excel)
     End Sub
 
 

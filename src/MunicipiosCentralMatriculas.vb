@@ -103,6 +103,7 @@ Public Class MunicipiosCentralMatriculas
         dt.Rows.Add(2, "Mostrar candidaturas com sinalização NEE")
         dt.Rows.Add(3, "Mostrar candidaturas com sinalização de irmãos")
         dt.Rows.Add(4, "Mostrar candidatos com uma só preferência")
+        dt.Rows.Add(5, "Mostrar candidaturas com anotações")
 
         cmbFiltros.SetDataSource(dt, "Key", "Value")
         cmbFiltros.TrySetAutoDropDownWidth()

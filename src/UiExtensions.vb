@@ -2289,6 +2289,13 @@ Public Module UiExtensions
         Return nomeCurso
 
     End Function
+
+    ''' <summary>
+    ''' True when the agrupamento is one of those the central manages (SharedFunctions.ListaAgrupamentos).
+    ''' </summary>
+    Public Function EscolaCentral(ByVal codigoAgrupamento As Integer) As Boolean
+        Return SharedFunctions.ListaAgrupamentos().Contains(codigoAgrupamento)
+    End Function
 #End Region
 
 End Module
