@@ -2,7 +2,6 @@ Imports InovarMais.Core.Web
 Imports System.Drawing
 Imports Gizmox.WebGUI.Common.Resources
 Imports InovarAlunos.EmbeddedResources
-Imports EnsinoBasico = InovarMais.core.EnsinoBasico
 Imports Gizmox.WebGUI.Forms
 Imports InovarMais.Core.Extensions
 Imports InovarMais.Core

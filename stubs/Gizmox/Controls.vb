@@ -1,0 +1,157 @@
+' Stand-in for the Visual WebGUI framework (Gizmox.WebGUI.Forms): its controls, as subclasses of the
+' System.Windows.Forms controls with the Visual WebGUI members the program's files use.
+' CustomTemplate, CustomStyle and AllowDrag name web skins and browser drag behaviour; here they are
+' kept as plain values (CustomTemplate is read back through ControlExtensions.CustomTemplate).
+Imports System.ComponentModel
+Imports SWF = System.Windows.Forms
+
+Namespace Gizmox.WebGUI.Forms
+
+    Public Class Button
+        Inherits SWF.Button
+        Implements ICustomTemplate
+
+        Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
+    End Class
+
+    Public Class Label
+        Inherits SWF.Label
+        Implements ICustomTemplate
+
+        Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
+        Public Property BorderColor As BorderColor
+        Public Property BorderWidth As BorderWidth
+
+        Protected Overrides Sub OnPaint(e As SWF.PaintEventArgs)
+            MyBase.OnPaint(e)
+            Bordas.Pinta(e.Graphics, ClientRectangle, BorderColor, BorderWidth)
+        End Sub
+    End Class
+
+    Public Class TextBox
+        Inherits SWF.TextBox
+        Implements ICustomTemplate
+
+        Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
+        Public Property AllowDrag As Boolean
+
+        ''' <summary>Raised when the user presses Enter in the box.</summary>
+        Public Event EnterKeyDown As SWF.KeyEventHandler
+
+        Protected Overrides Sub OnKeyDown(e As SWF.KeyEventArgs)
+            MyBase.OnKeyDown(e)
+            If e.KeyCode = SWF.Keys.Enter Then RaiseEvent EnterKeyDown(Me, e)
+        End Sub
+    End Class
+
+    Public Class MaskedTextBox
+        Inherits SWF.MaskedTextBox
+        Implements ICustomTemplate
+
+        Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
+        Public Property CustomStyle As String = ""
+        Public Property AllowDrag As Boolean
+    End Class
+
+    Public Class CheckBox
+        Inherits SWF.CheckBox
+        Implements ICustomTemplate
+
+        Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
+    End Class
+
+    Public Class RadioButton
+        Inherits SWF.RadioButton
+    End Class
+
+    Public Class ComboBox
+        Inherits SWF.ComboBox
+        Implements ICustomTemplate
+
+        Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
+        Public Property AllowDrag As Boolean
+    End Class
+
+    Public Class GroupBox
+        Inherits SWF.GroupBox
+        Implements ICustomTemplate
+
+        Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
+    End Class
+
+    Public Class Panel
+        Inherits SWF.Panel
+
+        Public Property BorderColor As BorderColor
+        Public Property BorderWidth As BorderWidth
+
+        Protected Overrides Sub OnPaint(e As SWF.PaintEventArgs)
+            MyBase.OnPaint(e)
+            Bordas.Pinta(e.Graphics, ClientRectangle, BorderColor, BorderWidth)
+        End Sub
+    End Class
+
+    Public Class LinkLabel
+        Inherits SWF.LinkLabel
+
+        ''' <summary>True would run the click in the browser only; False (the only value used) raises LinkClicked.</summary>
+        Public Property ClientMode As Boolean
+
+        Protected Overrides Sub OnLinkClicked(e As SWF.LinkLabelLinkClickedEventArgs)
+            MyBase.OnLinkClicked(New LinkLabelLinkClickedEventArgs(e.Link, e.Button))
+        End Sub
+    End Class
+
+    Public Class LinkLabelLinkClickedEventArgs
+        Inherits SWF.LinkLabelLinkClickedEventArgs
+
+        Public Sub New(link As SWF.LinkLabel.Link, button As SWF.MouseButtons)
+            MyBase.New(link, button)
+        End Sub
+    End Class
+
+    Public Class TabControl
+        Inherits SWF.TabControl
+        Implements ISupportInitialize
+
+        Public Property SelectedItem As SWF.TabPage
+            Get
+                Return SelectedTab
+            End Get
+            Set(value As SWF.TabPage)
+                SelectedTab = value
+            End Set
+        End Property
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+            SuspendLayout()
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+            ResumeLayout()
+        End Sub
+    End Class
+
+    Public Class TabPage
+        Inherits SWF.TabPage
+    End Class
+
+    Public Class ToolTip
+        Inherits SWF.ToolTip
+    End Class
+
+    Public Class UserControl
+        Inherits SWF.UserControl
+        Implements ICustomTemplate
+
+        Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
+        Public Property CustomStyle As String = ""
+        Public Property BorderWidth As BorderWidth
+
+        Protected Overrides Sub OnPaint(e As SWF.PaintEventArgs)
+            MyBase.OnPaint(e)
+            Bordas.Pinta(e.Graphics, ClientRectangle, Nothing, BorderWidth)
+        End Sub
+    End Class
+
+End Namespace
