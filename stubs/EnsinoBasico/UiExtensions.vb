@@ -10,7 +10,7 @@ Namespace EnsinoBasico
 
     Public Module UiExtensions
 
-        ''' <summary>Configure/edit button look: a gear-like icon.</summary>
+        ''' <summary>Configure button look: a ring (settings) icon.</summary>
         <Extension()> Public Sub SetBtConfigTemplate(coluna As DataGridViewColumn)
             Botao(coluna, "config", "Configurar")
         End Sub
@@ -60,14 +60,43 @@ Namespace EnsinoBasico
         End Function
 
         Private ReadOnly Icones As New Dictionary(Of String, Bitmap)
+        Private ReadOnly ColunasLigadas As New ConditionalWeakTable(Of DataGridViewColumn, Bitmap)
 
+        ''' <summary>
+        ''' Gives the column its tooltip and icon. The icon is put in the column's cells that have no value, now
+        ''' and in the rows added later (Mono's grid draws a red cross, not the column's image, for an empty
+        ''' image cell).
+        ''' </summary>
         Private Sub Botao(coluna As DataGridViewColumn, tipo As String, dica As String)
             If coluna Is Nothing Then Return
+            Dim imagem = Icone(tipo)
             coluna.ToolTipText = dica
-            ' an image cell without a value shows its style's NullValue
-            coluna.DefaultCellStyle.NullValue = Icone(tipo)
-            Dim imagem = TryCast(coluna, DataGridViewImageColumn)
-            If imagem IsNot Nothing Then imagem.Image = Icone(tipo)
+            coluna.DefaultCellStyle.NullValue = imagem
+            Dim colunaImagem = TryCast(coluna, DataGridViewImageColumn)
+            If colunaImagem IsNot Nothing Then colunaImagem.Image = imagem
+            Dim grelha = coluna.DataGridView
+            If grelha Is Nothing Then Return
+            SyncLock ColunasLigadas
+                Dim anterior As Bitmap = Nothing
+                If ColunasLigadas.TryGetValue(coluna, anterior) Then ColunasLigadas.Remove(coluna)
+                ColunasLigadas.Add(coluna, imagem)
+                If anterior Is Nothing Then
+                    AddHandler grelha.RowsAdded, Sub(sender, e) PoeIcones(grelha, coluna, e.RowIndex, e.RowCount)
+                End If
+            End SyncLock
+            PoeIcones(grelha, coluna, 0, grelha.Rows.Count)
+        End Sub
+
+        Private Sub PoeIcones(grelha As DataGridView, coluna As DataGridViewColumn, primeira As Integer, quantas As Integer)
+            Dim imagem As Bitmap = Nothing
+            If coluna.DataGridView IsNot grelha OrElse Not ColunasLigadas.TryGetValue(coluna, imagem) Then Return
+            If Not TypeOf coluna.CellTemplate Is DataGridViewImageCell Then Return
+            For i = Math.Max(primeira, 0) To Math.Min(primeira + quantas, grelha.Rows.Count) - 1
+                Dim linha = grelha.Rows(i)
+                If linha.IsNewRow Then Continue For
+                Dim celula = linha.Cells(coluna.Index)
+                If celula.Value Is Nothing OrElse TypeOf celula.Value Is DBNull Then celula.Value = imagem
+            Next
         End Sub
 
         ''' <summary>A 16×16 icon drawn with plain shapes (no image files or fonts needed).</summary>

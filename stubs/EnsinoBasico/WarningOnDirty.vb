@@ -5,11 +5,12 @@ Imports System.Windows.Forms
 Namespace EnsinoBasico
 
     ''' <summary>
-    ''' Once SetControlsToHandlerWhenDirty has hooked a container's controls, any change to one of them
-    ''' (text, selection, tick, value, grid cell) sets IsInEditMode, whether or not the code made the change,
-    ''' so callers clear IsInEditMode after filling a form. The warning is the save button of the container's
-    ''' form (btnGuardar, btnGravar or btnEnviar) taking the template given to SetWarningCostumeTemplate while
-    ''' the form is dirty and warnings are enabled; otherwise it keeps its original template.
+    ''' Once SetControlsToHandlerWhenDirty has hooked a container's controls, any change to one of them (text,
+    ''' selection, tick, value; grids are filled by code and are not watched) sets IsInEditMode, whether or
+    ''' not the code made the change, so callers clear IsInEditMode after filling a form. The warning is the
+    ''' save button of the container's form (btnGuardar, btnGravar or btnEnviar) taking the template given to
+    ''' SetWarningCostumeTemplate while the form is dirty and warnings are enabled; otherwise it keeps its
+    ''' original template.
     ''' </summary>
     Public Class WarningOnDirty
 
@@ -63,7 +64,6 @@ Namespace EnsinoBasico
                 Case TypeOf controlo Is NumericUpDown : RemoveHandler DirectCast(controlo, NumericUpDown).ValueChanged, h
                 Case TypeOf controlo Is CheckedListBox : RemoveHandler DirectCast(controlo, CheckedListBox).ItemCheck, AddressOf MudouItem
                 Case TypeOf controlo Is ListBox : RemoveHandler DirectCast(controlo, ListBox).SelectedIndexChanged, h
-                Case TypeOf controlo Is DataGridView : RemoveHandler DirectCast(controlo, DataGridView).CellValueChanged, AddressOf MudouCelula
             End Select
         End Sub
 
@@ -99,7 +99,6 @@ Namespace EnsinoBasico
                 Case TypeOf controlo Is NumericUpDown : AddHandler DirectCast(controlo, NumericUpDown).ValueChanged, h
                 Case TypeOf controlo Is CheckedListBox : AddHandler DirectCast(controlo, CheckedListBox).ItemCheck, AddressOf MudouItem
                 Case TypeOf controlo Is ListBox : AddHandler DirectCast(controlo, ListBox).SelectedIndexChanged, h
-                Case TypeOf controlo Is DataGridView : AddHandler DirectCast(controlo, DataGridView).CellValueChanged, AddressOf MudouCelula
                 Case Else : Return
             End Select
             _ligados.Add(controlo)
@@ -110,10 +109,6 @@ Namespace EnsinoBasico
         End Sub
 
         Private Sub MudouItem(sender As Object, e As ItemCheckEventArgs)
-            Mudou(sender, e)
-        End Sub
-
-        Private Sub MudouCelula(sender As Object, e As DataGridViewCellEventArgs)
             Mudou(sender, e)
         End Sub
 

@@ -2,7 +2,6 @@
 ' curricular years the central uses (the same tables the program keeps in CentralCandidaturasService), and the
 ' municipality of an agrupamento read from the MISI database.
 Imports InovarMais.Core
-Imports InovarMais.Core.[Shared]
 
 Namespace InovarSisoDal.CentralCandidaturas
 

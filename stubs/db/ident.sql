@@ -71,7 +71,8 @@ INSERT INTO D_EncarregadoEducacao (PK_EncarregadoEducacao, Nome, NIF, Residencia
   (10, 'Vítor Fonseca', '210000010', 'Praceta das Oliveiras, 2', 2),
   (11, 'Graça Moura', '210000011', 'Rua do Castelo, 5', 1),
   (12, 'Helena Correia', '210000012', 'Rua do Rio, 30', 3),
-  (13, 'Manuel Teixeira', '210000013', 'Rua da Fonte, 8', 2);
+  (13, 'Manuel Teixeira', '210000013', 'Rua da Fonte, 8', 2),
+  (14, 'Sónia Lemos', '210000014', 'Rua do Pinhal, 21', 3);
 
 -- Pupils. The Gonçalves siblings (2, 3, 7, 14) share parents and guardian; 14 is in the vocational database.
 INSERT INTO I_IdentAluno (PK_IdentAluno, NumeroProcesso, Nome, Residencia, Id_Codigo_Postal, Nascimento, Id_TipoDocIdent, OutroDocIdent, NFiscal, Pai, Mae) VALUES
@@ -90,4 +91,5 @@ INSERT INTO I_IdentAluno (PK_IdentAluno, NumeroProcesso, Nome, Residencia, Id_Co
   (13, 1013, 'Henrique Batista Moura', 'Rua do Castelo, 5', 1, '2011-03-03 00:00:00', 5, '31000013 2 ZY4', 271000013, 'Rui Batista', 'Graça Moura'),
   (14, 1014, 'Miguel Conceição Gonçalves', 'Rua das Flores, 10', 1, '2004-09-09 00:00:00', 5, '31000014 3 ZY5', 271000014, 'Joaquim Gonçalves', 'Maria da Conceição Gonçalves'),
   (15, 1015, 'Ana Rita Correia', 'Rua do Rio, 30', 3, '2005-02-28 00:00:00', 3, 'P1234567', 271000015, 'Mário Correia', 'Helena Correia'),
-  (16, 1016, 'Rafael Gaspar Teixeira', 'Rua da Fonte, 8', 2, '2005-06-30 00:00:00', 5, '31000016 5 ZY7', 271000016, 'Manuel Teixeira', 'Lúcia Gaspar');
+  (16, 1016, 'Rafael Gaspar Teixeira', 'Rua da Fonte, 8', 2, '2005-06-30 00:00:00', 5, '31000016 5 ZY7', 271000016, 'Manuel Teixeira', 'Lúcia Gaspar'),
+  (17, 1017, 'Gonçalo Lemos Barros', 'Rua do Pinhal, 21', 3, '2014-01-15 00:00:00', 5, '31000017 6 ZY8', 271000017, 'Artur Barros', 'Sónia Lemos');

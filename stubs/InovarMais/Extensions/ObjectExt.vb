@@ -50,9 +50,9 @@ Namespace InovarMais.Core.Extensions
                 Return novo
             End If
 
-            ' Held as ValueType/Object of a class, never as a plain Object: VB copies a boxed structure
-            ' (RuntimeHelpers.GetObjectValue) whenever an Object-typed value is passed on, which would
-            ' lose the fields set below.
+            ' A boxed structure is held as ValueType, not Object: VB copies a boxed structure
+            ' (RuntimeHelpers.GetObjectValue) whenever an Object-typed value is passed on, and the fields
+            ' set below would be lost in that copy.
             Dim copiaObj As ValueType = Nothing
             Dim copiaRef As Object = Nothing
             If tipo.IsValueType Then

@@ -1,0 +1,73 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports Mono.Data.Sqlite
+
+''' <summary>
+''' The ground every test stands on, built once per run: the school databases from stubs/db in a temporary folder
+''' (the program's DataDirectory), the central server's replacement started in-process on a free port with its seed
+''' store, and the school row pointed at it. Message boxes answer Yes and are recorded instead of shown.
+''' </summary>
+Public NotInheritable Class Ambiente
+    Public Shared Property Pasta As String
+    Public Shared Property Central As Global.Central.Servidor
+    Public Shared Property Raiz As String
+
+    Public Shared Sub Garantir()
+        If Central IsNot Nothing Then Return
+        Raiz = AppDomain.CurrentDomain.BaseDirectory
+        While Not File.Exists(Path.Combine(Raiz, "CentralMatriculas.slnx"))
+            Raiz = Path.GetDirectoryName(Raiz.TrimEnd("/"c))
+        End While
+        Pasta = Path.Combine(Path.GetTempPath(), "cm-testes-" & Guid.NewGuid.ToString("N"))
+        Using p = Process.Start(New ProcessStartInfo("bash", """" & Path.Combine(Raiz, "stubs/db/criar.sh") & """ """ & Pasta & """") With {.UseShellExecute = False})
+            p.WaitForExit()
+            If p.ExitCode <> 0 Then Throw New InvalidOperationException("criar.sh failed")
+        End Using
+        Dim loja = Path.Combine(Pasta, "central.json")
+        File.Copy(Path.Combine(Raiz, "stubs/Central/seed.json"), loja)
+        Dim livre As New TcpListener(IPAddress.Loopback, 0)
+        livre.Start()
+        Dim porta = CType(livre.LocalEndpoint, IPEndPoint).Port
+        livre.Stop()
+        Using cn As New SqliteConnection("Data Source=" & Path.Combine(Pasta, "ident.db"))
+            cn.Open()
+            Using cmd As New SqliteCommand("UPDATE D_Escola SET EndpointCentralMatriculas = @url", cn)
+                cmd.Parameters.AddWithValue("@url", "http://127.0.0.1:" & porta)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        AppDomain.CurrentDomain.SetData("DataDirectory", Pasta)
+        EnsinoBasico.MyMsg.Resposta = Function(m) True
+        Central = New Global.Central.Servidor(porta, loja)
+        Central.Start()
+    End Sub
+
+    ''' <summary>Pumps the message loop until the condition holds, for at most a few seconds.</summary>
+    Public Shared Function Espera(condicao As Func(Of Boolean), Optional segundos As Integer = 10) As Boolean
+        Dim fim = Now.AddSeconds(segundos)
+        While Now < fim
+            Application.DoEvents()
+            If condicao() Then Return True
+            Threading.Thread.Sleep(20)
+        End While
+        Return condicao()
+    End Function
+
+    ''' <summary>The open form of type T, once it shows.</summary>
+    Public Shared Function Aberto(Of T As Form)() As T
+        Dim f As T = Nothing
+        Espera(Function()
+                   f = Application.OpenForms.OfType(Of T)().LastOrDefault()
+                   Return f IsNot Nothing
+               End Function)
+        Return f
+    End Function
+
+    Public Shared Sub FechaTudo()
+        For Each f In Application.OpenForms.Cast(Of Form)().ToList()
+            f.Close()
+        Next
+        Application.DoEvents()
+    End Sub
+End Class
