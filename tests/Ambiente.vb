@@ -64,6 +64,22 @@ Public NotInheritable Class Ambiente
         Return f
     End Function
 
+    ''' <summary>Starts Form1 as the program does and returns the MenuCM its Load shows.</summary>
+    Public Shared Function AbreMenu() As MenuCM
+        Garantir()
+        FechaTudo()
+        Dim principal As New Form1()
+        principal.Show()
+        Application.DoEvents()
+        Return principal.Controls.OfType(Of MenuCM)().Single()
+    End Function
+
+    ''' <summary>Picks the curricular year in the menu's combo, as a user does.</summary>
+    Public Shared Sub EscolheAno(menu As MenuCM, idAno As Integer)
+        menu.cmbAno.SelectedValue = idAno
+        Application.DoEvents()
+    End Sub
+
     Public Shared Sub FechaTudo()
         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
             f.Close()

@@ -128,6 +128,13 @@ Namespace InovarMais.Core
                     Using da As New SqliteDataAdapter(cmd)
                         da.Fill(dt)
                     End Using
+                    ' An expression column (no declared type) of an empty result has no type: make it text, as
+                    ' such columns are (substring, isnull, CONVERT, CASE), so that Merge with a filled result works.
+                    If dt.Rows.Count = 0 Then
+                        For Each c As DataColumn In dt.Columns
+                            If c.DataType Is GetType(Object) Then c.DataType = GetType(String)
+                        Next
+                    End If
                     Return dt
                 End Using
             End Using
