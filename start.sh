@@ -8,7 +8,7 @@ dotnet build CentralMatriculas.slnx -nologo -v q -clp:ErrorsOnly
 app=src/bin/Debug/net48
 bash stubs/db/criar.sh "$app/data"
 [ -f "$app/data/central.json" ] || cp stubs/Central/seed.json "$app/data/central.json"
-export MONO_IOMAP=all
+export MONO_IOMAP=all LANG=pt_PT.UTF-8
 mono stubs/Central/bin/Debug/net48/Central.exe 8765 "$app/data/central.json" &
 central=$!
 trap 'kill $central 2>/dev/null' EXIT
