@@ -2,7 +2,7 @@
 # Builds everything and runs the xunit tests under Mono with a virtual X display; ends with the
 # plain line "N passed, N failed" read from xunit's XML result.
 set -u
-export LANG=${LANG:-pt_PT.UTF-8} MONO_IOMAP=all
+export LANG=pt_PT.UTF-8 MONO_IOMAP=all
 cd "$(dirname "$0")/.."
 dotnet build CentralMatriculas.slnx -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
 xml="$(mktemp -t xunit-XXXXXX.xml)"
