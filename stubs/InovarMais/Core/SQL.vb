@@ -206,7 +206,7 @@ Namespace InovarMais.Core
         ''' that SQLite finds ambiguous across the whole FROM although one table of the joins so far holds them.
         ''' String literals are left untouched.
         ''' </summary>
-        Friend Function Reescreve(sql As String, nomePrincipal As String, cn As SqliteConnection) As String
+        Private Function Reescreve(sql As String, nomePrincipal As String, cn As SqliteConnection) As String
             Dim literais As New List(Of String)
             Dim s = Regex.Replace(sql, "'(?:[^']|'')*'", Function(m) Guarda(literais, m.Value))
             s = Regex.Replace(s, "\b(\w+)\s*\.\s*dbo\s*\.",
@@ -379,7 +379,7 @@ Namespace InovarMais.Core
                 .Esquema = r.Groups(1).Value, .Nome = r.Groups(2).Value, .Apelido = r.Groups(3).Value,
                 .Colunas = ColunasDe(cn, r.Groups(1).Value, r.Groups(2).Value)}).ToList()
 
-            Dim nome As New Regex("(?<![\w." & Abre & "])([A-Za-z_]\w*)(?![\w.]|\s*\()")
+            Dim nome As New Regex("(?<![\w.@" & Abre & "])([A-Za-z_]\w*)(?![\w.]|\s*\()")
             Dim trocas As New List(Of Tuple(Of Integer, Integer, String))
             For k = 1 To refs.Count - 1
                 Dim inicioSeg = refs(k).Index + refs(k).Length
