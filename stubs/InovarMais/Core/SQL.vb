@@ -89,7 +89,7 @@ Namespace InovarMais.Core
         ''' The full path of the item's SQLite file (the Data Source of its connection string), or Nothing when it has
         ''' none. |DataDirectory| is the AppDomain's "DataDirectory", else the folder "data" beside the program.
         ''' </summary>
-        Private Function FicheiroDe(bd As BdItem) As String
+        Friend Function FicheiroDe(bd As BdItem) As String
             Dim cnn = LigacaoDe(bd)
             If String.IsNullOrWhiteSpace(cnn) Then Return Nothing
             Dim b As New DbConnectionStringBuilder()
