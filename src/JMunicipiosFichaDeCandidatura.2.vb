@@ -63,10 +63,10 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         grpOpcoes.Enabled = True
         btnAreaInfluencia.Enabled = True
 
-        ' Only recomputed when there are lines, and only from the highest preference number. With
+        ' Only recomputed when there are lines, from the highest curricular year among them. With
         ' no lines, CentralPermiteEdicao keeps whatever value the caller set, False by default.
         If candidatura.LinhasCandidatura.Any Then
-            CentralPermiteEdicao = SharedFunctions.CentralPermiteEdicao(candidatura.LinhasCandidatura.Max(Function(l) l.OrdemPreferencia))
+            CentralPermiteEdicao = SharedFunctions.CentralPermiteEdicao(candidatura.LinhasCandidatura.Max(Function(l) l.AnoCurricular))
         End If
 
         btnGuardar.Enabled = CentralPermiteEdicao

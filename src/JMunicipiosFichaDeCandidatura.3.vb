@@ -223,6 +223,7 @@ Partial Class JMunicipiosFichaDeCandidatura
 
     Private Sub AtualizaAreas(_candidatura As CandidaturaCab)
         candidatura = _candidatura
+        PreencheEscolas()
     End Sub
     Private Sub btnGuardar_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
         ' Only one warning shows at a time, and nothing is sent until both checks pass. Reason
@@ -314,13 +315,13 @@ Partial Class JMunicipiosFichaDeCandidatura
         d.EscalaoAbonoFamilia = candidatura.EscalaoAbonoFamilia
         d.Processo = candidatura.Processo
 
-        ' The attachment is uploaded before the header, and only when a file was picked in this
-        ' session. Unticking ReduzTurma deletes the stored attachment on every save.
-        If CKBReduzTurma.Checked AndAlso Not String.IsNullOrEmpty(nomeFicheiroRTP) Then
+        ' The attachment (of ReduzTurma or CEI, which share it) is uploaded before the header, and
+        ' only when a file was picked in this session. With both unticked, every save deletes it.
+        If (CKBReduzTurma.Checked OrElse ckbCEI.Checked) AndAlso Not String.IsNullOrEmpty(nomeFicheiroRTP) Then
             CentralCandidaturasService.EnviaAnexoRTP(candidatura.Id, ficheiroRTP, nomeFicheiroRTP, "/api/candidaturas/SaveRTP")
         End If
 
-        If CKBReduzTurma.Checked = False Then
+        If CKBReduzTurma.Checked = False AndAlso ckbCEI.Checked = False Then
             CentralCandidaturasService.DeleteAnexoRTP("/api/candidaturas/DeleteRTP/{0}".FormatWith(candidatura.Id))
         End If
 

@@ -1,46 +1,329 @@
+Imports System.IO
 Imports System.Reflection
 Imports InovarSisoDal.CentralCandidaturas
+Imports SWF = System.Windows.Forms
 
-''' <summary>The application card (JMunicipiosFichaDeCandidatura) and its dialogs, opened from the grid cells.</summary>
+''' <summary>
+''' The application card (JMunicipiosFichaDeCandidatura) and its dialogs, opened from the grid cells. Seed pupils used
+''' (each by one job): Sofia, João, Leonor (opening); Rui (save, proofs, verified, postal code, not placed); Diogo
+''' (exclusion); Beatriz (deferral); Leonor (areas, option line, annotation); Catarina (course option, in a changed store).
+''' </summary>
 Public Class FichaTests
 
-    Private Shared Sub Clica(grelha As Gizmox.WebGUI.Forms.DataGridView, coluna As Integer, linha As Integer, Optional duplo As Boolean = False)
-        Dim m = GetType(System.Windows.Forms.DataGridView).GetMethod(If(duplo, "OnCellDoubleClick", "OnCellClick"), BindingFlags.NonPublic Or BindingFlags.Instance)
-        m.Invoke(grelha, {New System.Windows.Forms.DataGridViewCellEventArgs(coluna, linha)})
+    Private Shared Sub Clica(grelha As SWF.DataGridView, coluna As Integer, linha As Integer, Optional duplo As Boolean = False)
+        grelha.CurrentCell = grelha.Rows(linha).Cells(coluna)
+        Invoca(grelha, If(duplo, "OnCellDoubleClick", "OnCellClick"), New SWF.DataGridViewCellEventArgs(coluna, linha))
+    End Sub
+
+    ''' <summary>Raises a protected On... of a control (a panel's Click, a link's LinkClicked).</summary>
+    Private Shared Sub Invoca(c As Object, metodo As String, e As EventArgs)
+        Dim t = c.GetType()
+        Dim m As MethodInfo = Nothing
+        While m Is Nothing
+            m = t.GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
+            t = t.BaseType
+        End While
+        m.Invoke(c, {e})
         Application.DoEvents()
     End Sub
 
+    Private Shared Function Linha(grelha As SWF.DataGridView, coluna As Integer, texto As String) As Integer
+        Return grelha.Rows.Cast(Of SWF.DataGridViewRow)().Single(Function(r) CStr(r.Cells(coluna).Value) = texto).Index
+    End Function
+
+    Private Shared Function Ctl(Of T As SWF.Control)(f As SWF.Control, nome As String) As T
+        Return DirectCast(f.Controls.Find(nome, True).Single(), T)
+    End Function
+
+    Private Shared Function Menu(idAno As Integer) As MenuCM
+        EnsinoBasico.MyMsg.Mostradas.Clear()
+        EnsinoBasico.MyMsg.Resposta = Function(p) True
+        Dim m = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(m, idAno)
+        Return m
+    End Function
+
     ''' <summary>Picks the year in the menu and clicks the edit cell of the pupil's row in the candidates tab.</summary>
     Private Shared Function AbreFicha(idAno As Integer, nome As String) As JMunicipiosFichaDeCandidatura
-        Dim menu = Ambiente.AbreMenu()
-        Ambiente.EscolheAno(menu, idAno)
-        Dim cand = menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
-        Dim row = cand.dgMatriculas.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells(cand.dgtNome.Index).Value) = nome)
-        Clica(cand.dgMatriculas, cand.dgtEditar.Index, row.Index)
+        Dim cand = Menu(idAno).TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
+        Clica(cand.dgMatriculas, cand.dgtEditar.Index, Linha(cand.dgMatriculas, cand.dgtNome.Index, nome))
         Return Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
     End Function
 
-    <Fact>
-    Public Sub Explora0()
-        Dim menu = Ambiente.AbreMenu()
-        For Each a In {1, 5, 6, 9, 10, 14, 15, 16}
-            Try
-                Ambiente.EscolheAno(menu, a)
-                Dim cand = menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
-                Console.WriteLine("ano {0}: {1}", a, String.Join(", ", cand.dgMatriculas.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(cand.dgtNome.Index).Value))))
-            Catch ex As Exception
-                Console.WriteLine("ano {0}: {1}", a, ex.Message)
-            End Try
-        Next
+    Private Shared Function NaCentral(id As Integer) As CandidaturaCab
+        Return New CandidaturasController().getCandidaturaByID(id)
+    End Function
+
+    Private Shared Function Mostrou(parte As String) As Boolean
+        Return Ambiente.Espera(Function() EnsinoBasico.MyMsg.Mostradas.ToList().Any(Function(m) m.Contains(parte)))
+    End Function
+
+    ''' <summary>Runs corpo on the central's store changed by altera, then puts the store back as it was.</summary>
+    Private Shared Sub ComCentral(altera As Action(Of Global.Central.Armazem), corpo As Action)
+        Ambiente.Garantir()
+        Dim loja = Path.Combine(Ambiente.Pasta, "central.json")
+        Dim antes = File.ReadAllText(loja)
+        Ambiente.Central.Stop()
+        Dim a = Global.Central.Armazem.Carrega(loja)
+        altera(a)
+        a.Grava(loja)
+        Ambiente.Central.Start()
+        Try
+            corpo()
+        Finally
+            Ambiente.FechaTudo()
+            Ambiente.Central.Stop()
+            File.WriteAllText(loja, antes)
+            Ambiente.Central.Start()
+        End Try
     End Sub
 
     <Fact>
-    Public Sub Explora()
+    Public Sub AbreDasTresGrelhasPreenchidaESoGravaComAJanelaDeEdicaoDoAnoAberta()
+        ' Candidates tab, 10.º ano, whose editing window the central keeps closed (the other years' are open).
+        Dim f = AbreFicha(14, "Sofia Ribeiro Costa")
+        Assert.Equal("CC 310000087ZZ8", f.txtDocIndAluno.Text)
+        Assert.True(f.CKBReduzTurma.Checked AndAlso f.ckbCEI.Checked AndAlso f.lblRTP.Visible)
+        Assert.Equal({"1", "2"}, f.dgEscolas.Rows.Cast(Of SWF.DataGridViewRow)().Select(Function(r) CStr(r.Cells(f.dgtOpcao.Index).Value)))
+        Assert.Equal("Sim", f.dgEscolas.Rows(0).Cells(f.dgtRA.Index).Value)
+        ' Only the own group's line (and one of a group outside the central's list) opens a dialog.
+        Assert.NotNull(f.dgEscolas.Rows(0).Tag)
+        Assert.Null(f.dgEscolas.Rows(1).Tag)
+        Assert.False(f.btnGuardar.Enabled)
+        Assert.Equal("Central de matriculas não está disponível para receber modificações na candidatura", f.ToolTip1.GetToolTip(f.btnGuardar))
+
+        ' Continuation tab: the edit cell of an application imported from the portal opens the card.
+        Dim cont = Menu(14).tabAlunosContinuacao.Controls.OfType(Of MenuAlunosQueContinuam)().Single()
+        Clica(cont.DG, cont.dgtEditar.Index, Linha(cont.DG, cont.dgtNome.Index, "João Conceição Gonçalves"))
+        f = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
+        Assert.Equal("João Conceição Gonçalves", f.txtNomeAluno.Text)
+        Assert.False(f.btnGuardar.Enabled)
+
+        ' Leaving tab, 5.º ano (open window): a double click opens it read-only.
+        Dim sai = Menu(9).tabAlunoSaida.Controls.OfType(Of MenuAlunosQueSaem)().Single()
+        Clica(sai.DG, 0, Linha(sai.DG, 0, "Rui Pedro Antunes"), duplo:=True)
+        f = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
+        Assert.Equal("Rui Pedro Antunes", f.txtNomeAluno.Text)
+        Assert.False(f.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub GuardaOsDadosComOComprovativoEscolhidoEDescarregaODeNovo()
+        Dim prova = Path.Combine(Path.GetTempPath(), "rtp-rui.pdf")
+        File.WriteAllText(prova, "relatorio tecnico-pedagogico do Rui")
+        Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Function() prova
+        Try
+            Dim f = AbreFicha(9, "Rui Pedro Antunes")
+            Assert.True(f.btnGuardar.Enabled)
+            ' Reduz turma is ticked but no proof is stored yet: the link says so.
+            Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
+            Assert.True(Mostrou("Não foi possivel recuperar o anexo"))
+            f.CKBReduzTurma.Checked = False
+            Assert.False(f.lblRTP.Visible)
+            f.CKBReduzTurma.Checked = True
+            Assert.True(f.CKBReduzTurma.Checked AndAlso f.lblRTP.Visible)
+            f.ckbRepetente.Checked = True
+            f.btnGuardar.PerformClick()
+            Assert.True(Mostrou("Candidatura atualizada com sucesso."))
+            Dim c = NaCentral(4)
+            Assert.True(c.NeeReduzTurma AndAlso c.Repetente)
+            Dim anexo = CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/4")
+            Assert.Equal("rtp-rui.pdf", anexo.Item1)
+            Assert.Equal(File.ReadAllBytes(prova), anexo.Item2)
+
+            ' Opened again, the link fetches the stored proof and hands it over.
+            Dim entregue = Path.Combine(Path.GetFullPath("ficheiros"), "rtp-rui.pdf")
+            File.Delete(entregue)
+            f = AbreFicha(9, "Rui Pedro Antunes")
+            Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
+            Assert.Equal(File.ReadAllBytes(prova), File.ReadAllBytes(entregue))
+        Finally
+            Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExcluiDaSeriacaoComJustificacaoEOComprovativoCEI()
+        Dim prova = Path.Combine(Path.GetTempPath(), "pei-diogo.pdf")
+        File.WriteAllText(prova, "programa educativo individual do Diogo")
+        Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Function() prova
+        Try
+            Dim f = AbreFicha(9, "Diogo Ferreira Lopes")
+            f.ckbExcluirDaSeriacao.Checked = True
+            Assert.True(f.cmbMotivoDaExclusao.Enabled)
+            ' Without a reason nothing is sent.
+            f.btnGuardar.PerformClick()
+            Assert.True(Mostrou("Tem de selecionar uma justificação"))
+            Assert.False(NaCentral(5).ExcluidaDaSeriacao)
+
+            f.cmbMotivoDaExclusao.SelectedIndex = 2
+            f.ckbCEI.Checked = True
+            Assert.True(f.ckbCEI.Checked AndAlso f.lblRTP.Visible)
+            f.btnGuardar.PerformClick()
+            Assert.True(Mostrou("Candidatura atualizada com sucesso."))
+            Dim c = NaCentral(5)
+            Assert.True(c.ExcluidaDaSeriacao AndAlso c.NeeCei)
+            Assert.Equal("Candidatura criada por engano", c.JustificacaoDaExclusao)
+            Assert.Equal("pei-diogo.pdf", CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/5").Item1)
+            ' The candidates grid shows the row as excluded.
+            Dim cand = Ambiente.Aberto(Of Form1)().Controls.OfType(Of MenuCM)().Single().TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
+            Dim r = cand.dgMatriculas.Rows(Linha(cand.dgMatriculas, cand.dgtNome.Index, "Diogo Ferreira Lopes"))
+            Assert.Equal(Drawing.Color.LightPink, r.DefaultCellStyle.BackColor)
+        Finally
+            Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Nothing
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MarcaComoVerificadaEDesmarcaQuandoACentralRecusa()
         Dim f = AbreFicha(9, "Rui Pedro Antunes")
-        Console.WriteLine("guardar={0} text={1} grid={2} nome={3} rt={4} cei={5} rtp={6} adiar={7} cond={8} condsec={9} anot={10}", f.btnGuardar.Enabled, f.Text, f.dgEscolas.Rows.Count, f.txtNomeAluno.Text, f.CKBReduzTurma.Checked, f.ckbCEI.Checked, f.lblRTP.Visible, f.btnAdiarIngresso.Visible, f.btCondicional.Visible, f.btCondicionalSecundario.Visible, f.pnlAnotacao.Visible)
-        For Each r As DataGridViewRow In f.dgEscolas.Rows
-            Console.WriteLine(String.Join(" | ", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(If(TypeOf c.Value Is String, c.Value, If(c.Value Is Nothing, "", c.Value.GetType.Name))))))
-        Next
-        Console.WriteLine(String.Join(";", EnsinoBasico.MyMsg.Mostradas))
+        Dim antes = f.ckbValidada.Checked
+        f.ckbValidada.Checked = Not antes
+        Assert.Equal(Not antes, NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 106).Validada)
+        f.ckbValidada.Checked = antes
+        Assert.Equal(antes, NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 106).Validada)
+
+        ' The central refuses an application with no line of this group (here taken away after the card opened).
+        f.Close()
+        f = AbreFicha(9, "Rui Pedro Antunes")
+        ComCentral(Sub(a) a.Candidatura(4).LinhasCandidatura.RemoveAll(Function(l) l.Id = 106),
+                   Sub()
+                       f.ckbValidada.Checked = True
+                       Assert.True(Mostrou("Não foi possível comunicar com a central do município"))
+                       Assert.False(f.ckbValidada.Checked)
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AdiaOIngressoDepoisDeConfirmado()
+        Dim f = AbreFicha(5, "Beatriz Sousa Martins")
+        Assert.True(f.btnAdiarIngresso.Visible)
+        EnsinoBasico.MyMsg.Resposta = Function(p) Not p.Contains("adiar o ingresso")
+        f.btnAdiarIngresso.PerformClick()
+        Ambiente.Espera(Function() False, 1)
+        Assert.True(f.Visible)
+        Assert.DoesNotContain(NaCentral(1).LinhasCandidatura, Function(l) l.InvalidadaPorForcaMaior)
+
+        EnsinoBasico.MyMsg.Resposta = Function(p) True
+        f.btnAdiarIngresso.PerformClick()
+        Assert.True(Ambiente.Espera(Function() f.IsDisposed))
+        Dim c = NaCentral(1)
+        Assert.Equal("Adiamento de ingresso aceite.", c.JustificacaoDaExclusao)
+        Assert.True(c.LinhasCandidatura.Where(Function(l) l.AnoCurricular = 5).All(Function(l) l.InvalidadaPorForcaMaior))
+        Assert.Contains(c.LinhasCandidatura, Function(l) l.AnoCurricular = 1 AndAlso l.CodigoEscola = 343903)
+        ' Opened again, the card shows the deferral instead of the exclusion.
+        f = AbreFicha(5, "Beatriz Sousa Martins")
+        Assert.True(f.lblAvisoAdiamento.Visible)
+        Assert.False(f.ckbExcluirDaSeriacao.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub AreasDeInfluenciaMarcaERemoveERefazAFichaAoFechar()
+        Dim f = AbreFicha(6, "Leonor Matos Fonseca")
+        f.btnAreaInfluencia.PerformClick()
+        Dim a = Ambiente.Aberto(Of JEditarAreasInfluencia)()
+        ' Row 0 is the first preference, of another group: read-only. Row 1 is the own school.
+        Clica(a.dg, a.colRA.Index, 0)
+        Clica(a.dg, a.colRA.Index, 1)
+        Assert.Equal("Área de influência", a.dg.Rows(1).Cells(a.colRA.Index).Value)
+        Assert.Equal({0, 1}, NaCentral(10).LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.SitInfluenciaMoradaAluno))
+        a.Close()
+        Ambiente.Espera(Function() a.IsDisposed)
+        Assert.Equal("Sim", f.dgEscolas.Rows(1).Cells(f.dgtRA.Index).Value)
+
+        f.btnAreaInfluencia.PerformClick()
+        a = Ambiente.Aberto(Of JEditarAreasInfluencia)()
+        Clica(a.dg, a.colRA.Index, 1)
+        Assert.True(Ambiente.Espera(Function() NaCentral(10).LinhasCandidatura.Single(Function(l) l.Id = 116).SitInfluenciaMoradaAluno = 0))
+        Assert.True(Ambiente.Espera(Function() CStr(a.dg.Rows(1).Cells(a.colRA.Index).Value) = "Marcar"))
+        a.Close()
+    End Sub
+
+    <Fact>
+    Public Sub AreaDeInfluenciaComCodigoPostalDeForaDoMunicipioPerguntaAntes()
+        Dim f = AbreFicha(9, "Rui Pedro Antunes")
+        f.btnAreaInfluencia.PerformClick()
+        Dim a = Ambiente.Aberto(Of JEditarAreasInfluencia)()
+        Dim pergunta As String = Nothing
+        EnsinoBasico.MyMsg.Resposta = Function(p)
+                                          pergunta = p
+                                          Return False
+                                      End Function
+        Clica(a.dg, a.colEEE.Index, 1)
+        Assert.True(Ambiente.Espera(Function() pergunta IsNot Nothing))
+        Assert.Contains("'4730-120' não foi detetado", pergunta)
+        Assert.Equal(0, NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 106).SitInfluenciaMoradaTrabalhoEncEduc)
+        a.Close()
+    End Sub
+
+    <Fact>
+    Public Sub EditaALinhaComIrmaosEncontradosPeloProcesso()
+        Dim f = AbreFicha(6, "Leonor Matos Fonseca")
+        Clica(f.dgEscolas, f.dgtImagem.Index, 1)
+        Dim e = Ambiente.Aberto(Of JMunicipiosInserirEscolaCandidatura)()
+        e.btPesquisa.PerformClick()
+        Dim p = Ambiente.Aberto(Of JPesquisaIrmaos)()
+        Ctl(Of SWF.TextBox)(p, "txtProcesso").Text = "1003"
+        Ctl(Of SWF.Button)(p, "btAdd").PerformClick()
+        Ctl(Of SWF.Button)(p, "btnAreaInfluencia").PerformClick()
+        Assert.Equal("Inês Conceição Gonçalves", e.txtNomeIrmao.Text)
+        Assert.True(Ctl(Of SWF.CheckBox)(e, "ckb4").Checked)
+        Ctl(Of SWF.Button)(e, "btnEnviar").PerformClick()
+        Dim r = Ambiente.Aberto(Of EnsinoBasico.JErrosProgressBar)()
+        Assert.Contains("atualizada com sucesso", r.Erro)
+        Dim l = NaCentral(10).LinhasCandidatura.Single(Function(x) x.Id = 116)
+        Assert.Equal("Inês Conceição Gonçalves", l.NomesIrmaos)
+        Assert.Equal("4,", l.AnosFreqIrmaos)
+        Assert.Equal({1003}, l.ProcessosDosIrmaos)
+        Assert.Equal("Sim", f.dgEscolas.Rows.Cast(Of SWF.DataGridViewRow)().Single(Function(x) CStr(x.Cells(f.dgtOpcao.Index).Value) = "2").Cells(f.dgtIrmaos.Index).Value)
+    End Sub
+
+    <Fact>
+    Public Sub SinalizaNaoColocadoNumaLinhaDeAgrupamentoForaDaLista()
+        Dim f = AbreFicha(9, "Rui Pedro Antunes")
+        ' Row 0: the first preference, of group 999001, which is not in SharedFunctions.ListaAgrupamentos.
+        Clica(f.dgEscolas, f.dgtImagem.Index, 0)
+        Dim s = Ambiente.Aberto(Of JSinalizarNaoColocado)()
+        s.ckbNaoColocado.Checked = True
+        s.btnGuardar.PerformClick()
+        Assert.True(Ambiente.Espera(Function() s.IsDisposed))
+        Assert.True(NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 105).ConfirmadoComoNaoColocado)
+        Assert.Equal(2, f.dgEscolas.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AnotacaoGuardadaNaCentralEMostradaNaFicha()
+        Dim f = AbreFicha(6, "Leonor Matos Fonseca")
+        Assert.True(f.pnlAnotacao.Visible)
+        Assert.Equal("Sem anotações", f.ToolTip1.GetToolTip(f.pnlAnotacao))
+        Invoca(f.pnlAnotacao, "OnClick", EventArgs.Empty)
+        Dim c = f.Controls.OfType(Of ctrlAnotacao)().Single()
+        c.txtAnotacao.Text = "  Confirmar morada com o EE  "
+        c.btnGuardar.PerformClick()
+        Assert.False(c.Visible)
+        Assert.Equal("Com anotações", f.ToolTip1.GetToolTip(f.pnlAnotacao))
+        Assert.Equal("Confirmar morada com o EE", NaCentral(10).Anotacoes)
+        f = AbreFicha(6, "Leonor Matos Fonseca")
+        Assert.Equal("Com anotações", f.ToolTip1.GetToolTip(f.pnlAnotacao))
+        Invoca(f.pnlAnotacao, "OnClick", EventArgs.Empty)
+        Assert.Equal("Confirmar morada com o EE", f.Controls.OfType(Of ctrlAnotacao)().Single().txtAnotacao.Text)
+    End Sub
+
+    <Fact>
+    Public Sub AcrescentaOpcaoParaOCursoQueORepetenteFrequenta()
+        ' The seed's Catarina (repeats the 10.º ano) made visible in the candidates tab, with the sending window open.
+        ComCentral(Sub(a)
+                       a.Candidatura(9).IdMatriculaDoPortal = "M20210009"
+                       a.Janelas.Single(Function(j) j.AnoCurricular = 14).EnvioAberto = True
+                   End Sub,
+                   Sub()
+                       Dim f = AbreFicha(14, "Catarina Luís Vieira")
+                       Assert.True(f.btCondicionalSecundario.Visible)
+                       f.btCondicionalSecundario.PerformClick()
+                       Dim cursos = NaCentral(9).LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.CodigoCurso)
+                       Assert.Equal({280, 278}, cursos)
+                       Assert.Equal(2, f.dgEscolas.Rows.Count)
+                       Assert.False(f.btCondicionalSecundario.Visible)
+                   End Sub)
     End Sub
 End Class
