@@ -326,4 +326,32 @@ Public Class FichaTests
                        Assert.False(f.btCondicionalSecundario.Visible)
                    End Sub)
     End Sub
+
+    <Fact>
+    Public Sub AcrescentaOpcaoCondicionalParaOJIQueFrequenta()
+        ' GereCondicional offers it for a child of 5 on 15 September who turns 6 by 1 January, with no first preference but
+        ' a vocational one (the grid lists only applications with a first preference): such an application is added.
+        ComCentral(Sub(a)
+                       ' A copy of Beatriz's header (same school, group and addresses) for another child and line.
+                       Dim c As New CandidaturaCab
+                       For Each p In GetType(CandidaturaCab).GetProperties().Where(Function(x) x.CanWrite)
+                           p.SetValue(c, p.GetValue(a.Candidatura(1)))
+                       Next
+                       c.Id = 9101 : c.NumeroDeIdentificacao = "CC 399999990ZZ9" : c.NomeAluno = "Vasco Condicional Teste"
+                       c.DataNascimento = New Date(2015, 11, 20) : c.IdMatriculaDoPortal = "M20219101" : c.JustificacaoDaExclusao = ""
+                       c.LinhasCandidatura = New List(Of CandidaturaLinha) From {New CandidaturaLinha With {
+                           .Id = 9201, .AnoCurricular = 5, .OrdemPreferencia = 1, .CodigoEscola = 343902, .CodigoAgrupamento = 172376,
+                           .CodigoMunicipio = 1110, .CodigoCurso = 521, .CursoProfissional = True}}
+                       a.Candidaturas.Add(c)
+                   End Sub,
+                   Sub()
+                       Dim f = AbreFicha(5, "Vasco Condicional Teste")
+                       Assert.True(f.btCondicional.Visible)
+                       f.btCondicional.PerformClick()
+                       Dim nova = NaCentral(9101).LinhasCandidatura.Single(Function(l) l.OrdemPreferencia = 2)
+                       Assert.Equal({1, 480, 343903}, {nova.AnoCurricular, nova.CodigoCurso, nova.CodigoEscola})
+                       Assert.Equal(2, f.dgEscolas.Rows.Count)
+                       Assert.Equal("JI Teste", f.dgEscolas.Rows(1).Cells(f.dgtEscola.Index).Value)
+                   End Sub)
+    End Sub
 End Class

@@ -391,18 +391,19 @@ Partial Public Class Servidor
         Return Resposta.Texto(200, "Adiamento de ingresso registado")
     End Function
 
-    ' A conditional 1.º ano line in the requester's group, at last year's school when it has the 1.º ciclo there.
+    ' The conditional option of a child who may enter the 1.º ano: a pre-school line in the requester's group, at the
+    ' JI the child attends (last year's school) when it is one of the group's, else at the group's JI.
     Private Function LinhaCondicional(p As Pedido) As Resposta
         Dim c = _armazem.Candidatura(p.ArgInt(0))
         If c Is Nothing Then Return Resposta.ComRazao(404, "Candidatura nao encontrada")
-        Dim ja = c.LinhasCandidatura.FirstOrDefault(Function(x) x.AnoCurricular = 5 AndAlso x.CodigoAgrupamento = p.Agrupamento)
+        Dim ja = c.LinhasCandidatura.FirstOrDefault(Function(x) Armazem.MesmoAno(x.AnoCurricular, 1) AndAlso x.CodigoAgrupamento = p.Agrupamento)
         If ja IsNot Nothing Then Return Resposta.Json(ja)
         Dim doAgr = _armazem.Escolas.Where(Function(e) e.CodigoAgrupamento = p.Agrupamento).ToList()
-        Dim escola = doAgr.FirstOrDefault(Function(e) e.Codigo = c.CodigoEscolaAnoAnterior AndAlso e.Cursos.Contains(521))
-        If escola Is Nothing Then escola = doAgr.FirstOrDefault(Function(e) e.Cursos.Contains(521))
+        Dim escola = doAgr.FirstOrDefault(Function(e) e.Codigo = c.CodigoEscolaAnoAnterior AndAlso e.Cursos.Contains(480))
+        If escola Is Nothing Then escola = doAgr.FirstOrDefault(Function(e) e.Cursos.Contains(480))
         Dim l As New CandidaturaLinha With {
-            .Id = _armazem.NovoIdLinha(), .AnoLetivo = c.AnoLetivo, .AnoCurricular = 5,
-            .CodigoCurso = 521, .NomeCurso = "1.º Ciclo do Ensino Básico",
+            .Id = _armazem.NovoIdLinha(), .AnoLetivo = c.AnoLetivo, .AnoCurricular = 1,
+            .CodigoCurso = 480, .NomeCurso = "Ensino Pré-Escolar",
             .CodigoAgrupamento = p.Agrupamento, .CodigoMunicipio = p.Municipio,
             .CodigoEscola = If(escola IsNot Nothing, escola.Codigo, c.CodigoEscolaAnoAnterior),
             .OrdemPreferencia = If(c.LinhasCandidatura.Any(), c.LinhasCandidatura.Max(Function(x) x.OrdemPreferencia), 0) + 1}
