@@ -116,7 +116,7 @@ Public Class AlunosQueSaemController
                                     .Distinct() _
                                     .ToList()
 
-        Dim lRel = lIds.Where(Function(x) lIds2.Contains(x.OutroDocIdent) OrElse lIds2.Contains(x.OutroDocIdentX)).Select(Function(x) x.Pk_IdentAluno).ToList()
+        Dim lRel = lIds.Where(Function(x) lIds2.Any(Function(n) CheckId(n, x.OutroDocIdentX, x.OutroDocIdent))).Select(Function(x) x.Pk_IdentAluno).ToList()
 
         ' A student matched both ways appears twice here. That is harmless inside the IN
         ' filter.

@@ -271,7 +271,7 @@ Public Class MenuCM
     Private Sub CallFiltragem()
 
         Dim PesquisarPor As String = txtFiltro.Text.StripAccents()
-        If PesquisarPor = marcaAguaPesquisa Then PesquisarPor = ""
+        If txtFiltro.Text = marcaAguaPesquisa Then PesquisarPor = ""
 
         If ctrlCandidatos IsNot Nothing _
             Then ctrlCandidatos.btnFiltro_Click(PesquisarPor)

@@ -120,9 +120,10 @@ Public Class MunicipiosCentralMatriculas
         Dim lEscolaCurso As New List(Of Municipio.EscolaECursoParaCombo)
 
 
-        ' NomeEscola already carries the "Nª Opção - " prefix. FiltraOferta compares against that
-        ' full string, so values passed back must come from this list.
-        Dim lOfertas = From l In lCandidaturas Select l.NomeEscola, l.NomeCurso Distinct
+        ' The school is the full name of the row's own-group line, not the shown NomeEscola with
+        ' its "Nª Opção - " prefix: MenuCM keeps only the group's school names, and FiltraOferta and
+        ' the continuation tab compare against the full name.
+        Dim lOfertas = From l In lCandidaturas Select NomeEscola = l.OriginalObject.LinhasCandidatura.First(Function(x) x.CodigoAgrupamento = GetCodAgrupamento).NomeEscola, l.NomeCurso Distinct
 
         lOfertas.ForEach(Sub(x)
                              lEscolaCurso.Add(New Municipio.EscolaECursoParaCombo With {.Curso = x.NomeCurso, .Escola = x.NomeEscola})
@@ -349,7 +350,7 @@ Public Class MunicipiosCentralMatriculas
         If Not String.IsNullOrEmpty(filtroEscola) OrElse Not String.IsNullOrEmpty(filtroCurso) Then
             ' When either value is set, both must match exactly. An empty filterCurso therefore
             ' drops rows whose course is not empty.
-            tNewList.RemoveAll(Function(x) x.NomeEscola <> filtroEscola OrElse x.NomeCurso <> filtroCurso)
+            tNewList.RemoveAll(Function(x) x.OriginalObject.LinhasCandidatura.First(Function(l) l.CodigoAgrupamento = GetCodAgrupamento).NomeEscola <> filtroEscola OrElse x.NomeCurso <> filtroCurso)
 
         End If
 

@@ -1,0 +1,173 @@
+Imports System.IO
+Imports System.IO.Compression
+Imports System.Reflection
+
+''' <summary>The main screen: the year, the search, the offer and filter combos, the Excel exports and the placement lists.</summary>
+Public Class MenuTests
+
+    Private Shared Function Candidatos(menu As MenuCM) As MunicipiosCentralMatriculas
+        Return menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
+    End Function
+
+    Private Shared Function QueSaem(menu As MenuCM) As MenuAlunosQueSaem
+        Return menu.tabAlunoSaida.Controls.OfType(Of MenuAlunosQueSaem)().Single()
+    End Function
+
+    Private Shared Function QueContinuam(menu As MenuCM) As MenuAlunosQueContinuam
+        Return menu.tabAlunosContinuacao.Controls.OfType(Of MenuAlunosQueContinuam)().Single()
+    End Function
+
+    ''' <summary>The values of one column of a grid, row by row.</summary>
+    Private Shared Function Coluna(dg As DataGridView, indice As Integer) As String()
+        Return dg.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(indice).Value)).ToArray()
+    End Function
+
+    Private Shared Sub Pesquisa(menu As MenuCM, texto As String)
+        menu.txtFiltro.Text = texto
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(menu.txtFiltro, {New KeyEventArgs(Keys.Enter)})
+    End Sub
+
+    Private Shared Function Ficheiro(nome As String) As String
+        Dim caminho = Path.GetFullPath(Path.Combine(Configuration.ConfigurationManager.AppSettings("PastaFicheiros"), nome))
+        If File.Exists(caminho) Then File.Delete(caminho)
+        Return caminho
+    End Function
+
+    <Fact>
+    Public Sub EscolherOAnoPreencheOsTresSeparadoresEOZeroLimpa()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 9)
+
+        Dim cand = Candidatos(menu)
+        Assert.True(menu.PAFuncionalidades.Enabled)
+        Assert.Equal({"Diogo Ferreira Lopes", "Rui Pedro Antunes"}, Coluna(cand.dgMatriculas, 1))
+        Assert.Equal({"1ª Opção - EB e Secundária Teste", "2ª Opção - EB e Secundária Teste"}, Coluna(cand.dgMatriculas, 4))
+        Assert.Equal("N.º de candidatos: 2", cand.Label6.Text)
+        Assert.Equal("Importação não realizada", cand.lblAviso.Text)
+        ' Rui's first preference is a school of another municipality: he leaves.
+        Assert.Equal({"Rui Pedro Antunes"}, Coluna(QueSaem(menu).DG, 0))
+        Assert.Equal("N.º de alunos: 1", QueSaem(menu).lblNRegistos.Text)
+        Assert.Equal({"Diogo Ferreira Lopes", "Inês Conceição Gonçalves", "Rui Pedro Antunes"}, Coluna(QueContinuam(menu).DG, 0))
+        ' The pending complaint opens by itself.
+        Dim reclamacoes = Ambiente.Aberto(Of JReclamacao)()
+        Assert.Equal({"Diogo Ferreira Lopes"}, Coluna(reclamacoes.dg, 1))
+
+        Ambiente.EscolheAno(menu, 5)
+        Assert.Equal("Última importação a 10-05-2021 10:30", cand.lblAviso.Text)
+        Assert.Equal({"Beatriz Sousa Martins"}, Coluna(cand.dgMatriculas, 1))
+
+        menu.cmbAno.SelectedIndex = 0
+        Application.DoEvents()
+        Assert.False(menu.PAFuncionalidades.Enabled)
+        Assert.Equal(0, cand.dgMatriculas.Rows.Count)
+        Assert.Equal(0, QueSaem(menu).DG.Rows.Count)
+        Assert.Equal(0, QueContinuam(menu).DG.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub PesquisarPorNomeProcessoOuIdNosTresSeparadoresELimpar()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 9)
+        ' The box starts with the watermark, which is no search.
+        menu.btnFiltro.PerformClick()
+        Assert.Equal(2, Candidatos(menu).dgMatriculas.Rows.Count)
+        Assert.Equal(3, QueContinuam(menu).DG.Rows.Count)
+
+        ' Rui's ID number ("BI 12345678").
+        Pesquisa(menu, "12345678")
+        Assert.Equal({"Rui Pedro Antunes"}, Coluna(Candidatos(menu).dgMatriculas, 1))
+        Assert.Equal({"Rui Pedro Antunes"}, Coluna(QueSaem(menu).DG, 0))
+        Assert.Equal({"Rui Pedro Antunes"}, Coluna(QueContinuam(menu).DG, 0))
+
+        ' Whole words, OR-ed, accents ignored: a process number and a name.
+        menu.txtFiltro.Text = "1005 Inês"
+        menu.btnFiltro.PerformClick()
+        Assert.Equal({"Diogo Ferreira Lopes"}, Coluna(Candidatos(menu).dgMatriculas, 1))
+        Assert.Equal({"Diogo Ferreira Lopes", "Inês Conceição Gonçalves"}, Coluna(QueContinuam(menu).DG, 0))
+        Assert.Empty(Coluna(QueSaem(menu).DG, 0))
+
+        menu.btnLimpar.PerformClick()
+        Assert.Equal("", menu.txtFiltro.Text)
+        Assert.Equal(2, Candidatos(menu).dgMatriculas.Rows.Count)
+        Assert.Equal(1, QueSaem(menu).DG.Rows.Count)
+        Assert.Equal(3, QueContinuam(menu).DG.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub FiltrarPorOferta()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 9)
+
+        Dim ofertas = Enumerable.Range(0, menu.cmbOfertas.Items.Count).Select(Function(i) menu.cmbOfertas.GetItemText(menu.cmbOfertas.Items(i))).ToArray()
+        Assert.Equal({"<Todas as ofertas>", "EB e Secundária Teste - 2.º Ciclo"}, ofertas)
+
+        menu.cmbOfertas.SelectedIndex = 1
+        Assert.Equal(2, Candidatos(menu).dgMatriculas.Rows.Count)
+        ' Rui's first preference is elsewhere.
+        Assert.Equal({"Diogo Ferreira Lopes", "Inês Conceição Gonçalves"}, Coluna(QueContinuam(menu).DG, 0))
+
+        menu.cmbOfertas.SelectedIndex = 0
+        Assert.Equal(3, QueContinuam(menu).DG.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub FiltrosDoSeparadorDeCandidaturas()
+        Dim menu = Ambiente.AbreMenu()
+        ' An annotation written as the card does, before the year is read.
+        CentralCandidaturasService.EnviaAnotacao(11, "Falta o comprovativo de morada")
+        Ambiente.EscolheAno(menu, 14)
+        Dim cand = Candidatos(menu)
+        Dim filtro = Function(n As Integer)
+                         cand.cmbFiltros.SelectedValue = n
+                         Return Coluna(cand.dgMatriculas, 1)
+                     End Function
+
+        Assert.Equal(6, cand.cmbFiltros.Items.Count)
+        Assert.Equal(3, filtro(1).Length)
+        Assert.Equal({"Sofia Ribeiro Costa"}, filtro(2))
+        Assert.Equal({"João Conceição Gonçalves"}, filtro(3))
+        Assert.Empty(filtro(4))
+        Assert.Equal({"Ana Rita Correia"}, filtro(5))
+        Assert.Equal(3, filtro(0).Length)
+    End Sub
+
+    <Fact>
+    Public Sub ExportarCandidaturasEAlunosQueSaemParaExcel()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 9)
+        Dim candidaturas = Ficheiro("Candidaturas.xls"), saem = Ficheiro("AlunosQueSaem.xls")
+
+        Candidatos(menu).btExcel.PerformClick()
+        menu.TabControl1.SelectedTab = menu.tabAlunoSaida
+        QueSaem(menu).btExcel.PerformClick()
+
+        Dim linhas = MiniExcelLibs.MiniExcel.Query(candidaturas, useHeaderRow:=True, excelType:=MiniExcelLibs.ExcelType.XLSX).Cast(Of IDictionary(Of String, Object))().ToList()
+        Assert.Equal({"Diogo Ferreira Lopes", "Rui Pedro Antunes"}, linhas.Select(Function(l) CStr(l("Nome"))))
+        Assert.Equal("M20210004", linhas(1)("ID portal"))
+        Dim fora = MiniExcelLibs.MiniExcel.Query(saem, useHeaderRow:=True, excelType:=MiniExcelLibs.ExcelType.XLSX).Cast(Of IDictionary(Of String, Object))().ToList()
+        Assert.Equal({"Rui Pedro Antunes"}, fora.Select(Function(l) CStr(l("Nome"))))
+        Assert.Equal("1004", CStr(fora(0)("Processo")))
+    End Sub
+
+    <Fact>
+    Public Sub DescarregarAsListasDeColocacao()
+        Dim menu = Ambiente.AbreMenu()
+        Dim zip = Ficheiro("colocados.zip")
+        GetType(System.Windows.Forms.LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .Invoke(menu.lblDocs, {New System.Windows.Forms.LinkLabelLinkClickedEventArgs(menu.lblDocs.Links(0))})
+        Dim docs = Ambiente.Aberto(Of JDocumentos)()
+        Assert.Equal({"Ensino Pré-Escolar", "1.º Ano, Ensino Básico"}, Coluna(docs.DG, 0))
+
+        docs.DG.CurrentCell = docs.DG.Rows(1).Cells(docs.dgtExcel.Index)
+        GetType(System.Windows.Forms.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .Invoke(docs.DG, {New DataGridViewCellEventArgs(docs.dgtExcel.Index, 1)})
+
+        Using arquivo = ZipFile.OpenRead(zip)
+            Using leitor As New StreamReader(arquivo.GetEntry("colocados.csv").Open())
+                Dim linhas = leitor.ReadToEnd().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                Assert.StartsWith("Escola;Curso;Ano", linhas(0))
+                Assert.Contains(linhas, Function(l) l.Contains("Beatriz Sousa Martins") AndAlso l.EndsWith(";Sim"))
+            End Using
+        End Using
+    End Sub
+End Class
