@@ -142,8 +142,9 @@ Public Class MunicipiosCentralMatriculas
             rowIndexEdicao = e.RowIndex
 
             ' After these steps, allcan holds only applications that have a line in the current
-            ' grouping flagged with siblings at the school.
-            Dim allcan = (From c In lCandidaturas Select c.OriginalObject).ToList
+            ' grouping flagged with siblings at the school. It is a copy: the loaded applications keep
+            ' all their lines for the filters.
+            Dim allcan = DeepClone((From c In lCandidaturas Select c.OriginalObject).ToList)
             allcan.ForEach(Sub(x)
                                x.LinhasCandidatura.RemoveAll(Function(f) Not f.TemIrmaosNaEscola)
                            End Sub)

@@ -132,6 +132,27 @@ Public Class MenuTests
     End Sub
 
     <Fact>
+    Public Sub OsFiltrosVeemTodasAsLinhasDepoisDeAbrirUmaFicha()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 5)
+        Dim cand = Candidatos(menu), dg = cand.dgMatriculas
+        dg.CurrentCell = dg.Rows(0).Cells(cand.dgtEditar.Index)
+        GetType(System.Windows.Forms.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .Invoke(dg, {New DataGridViewCellEventArgs(cand.dgtEditar.Index, 0)})
+        Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)().Close()
+        Application.DoEvents()
+
+        ' Beatriz's own-group line is verified, and she has two preferences.
+        cand.cmbFiltros.SelectedValue = 1
+        Assert.Equal(0, dg.Rows.Count)
+        cand.cmbFiltros.SelectedValue = 4
+        Assert.Equal(0, dg.Rows.Count)
+        cand.cmbFiltros.SelectedValue = 0
+        menu.cmbOfertas.SelectedIndex = 1
+        Assert.Equal({"Beatriz Sousa Martins"}, Coluna(dg, 1))
+    End Sub
+
+    <Fact>
     Public Sub ExportarCandidaturasEAlunosQueSaemParaExcel()
         Dim menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 9)
