@@ -181,6 +181,9 @@ Public Class MenuAlunosQueContinuam
 
     Public Sub cmbAno_SelectedValueChanged(idAno As Integer)
         _idAno = idAno
+        ' As in the applications tab, a new year starts unfiltered: MenuCM refills the offer combo
+        ' with "<Todas as ofertas>" selected without calling Filtra.
+        filtroEscola = "" : filtroCurso = "" : filtroTexto = ""
         centralPermiteEdicao = SharedFunctions.CentralPermiteEdicao(idAno)
 
         ' This local controller shadows the field and is only used for the import date.

@@ -94,6 +94,18 @@ Public Class MenuTests
     End Sub
 
     <Fact>
+    Public Sub QuemSaiSemAplicacaoDaCentralTambemSePesquisa()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 6)
+        ' Leonor applied under a provisional id ("CI 1"): she is found by her process number.
+        Assert.Equal({"Leonor Matos Fonseca"}, Coluna(QueSaem(menu).DG, 0))
+        Pesquisa(menu, "1012")
+        Assert.Equal({"Leonor Matos Fonseca"}, Coluna(QueSaem(menu).DG, 0))
+        ' The other tabs hide the process of a provisional id.
+        Assert.Equal(0, Candidatos(menu).dgMatriculas.Rows.Count)
+    End Sub
+
+    <Fact>
     Public Sub FiltrarPorOferta()
         Dim menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 9)
@@ -107,6 +119,13 @@ Public Class MenuTests
         Assert.Equal({"Diogo Ferreira Lopes", "Inês Conceição Gonçalves"}, Coluna(QueContinuam(menu).DG, 0))
 
         menu.cmbOfertas.SelectedIndex = 0
+        Assert.Equal(3, QueContinuam(menu).DG.Rows.Count)
+
+        ' Another year starts with every offer.
+        menu.cmbOfertas.SelectedIndex = 1
+        Ambiente.EscolheAno(menu, 14)
+        Assert.Equal(0, menu.cmbOfertas.SelectedIndex)
+        Assert.Equal(3, Candidatos(menu).dgMatriculas.Rows.Count)
         Assert.Equal(3, QueContinuam(menu).DG.Rows.Count)
     End Sub
 
