@@ -192,22 +192,26 @@ Public Class MenuTests
     <Fact>
     Public Sub DescarregarAsListasDeColocacao()
         Dim menu = Ambiente.AbreMenu()
-        Dim zip = Ficheiro("colocados.zip")
         GetType(System.Windows.Forms.LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance) _
             .Invoke(menu.lblDocs, {New System.Windows.Forms.LinkLabelLinkClickedEventArgs(menu.lblDocs.Links(0))})
         Dim docs = Ambiente.Aberto(Of JDocumentos)()
         Assert.Equal({"Ensino Pré-Escolar", "1.º Ano, Ensino Básico"}, Coluna(docs.DG, 0))
 
-        docs.DG.CurrentCell = docs.DG.Rows(1).Cells(docs.dgtExcel.Index)
-        GetType(System.Windows.Forms.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance) _
-            .Invoke(docs.DG, {New DataGridViewCellEventArgs(docs.dgtExcel.Index, 1)})
+        Dim lista = Function(coluna As Integer, entrada As String) As String()
+                        Dim zip = Ficheiro("colocados.zip")
+                        docs.DG.CurrentCell = docs.DG.Rows(1).Cells(coluna)
+                        GetType(System.Windows.Forms.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance) _
+                            .Invoke(docs.DG, {New DataGridViewCellEventArgs(coluna, 1)})
+                        Using arquivo = ZipFile.OpenRead(zip), leitor As New StreamReader(arquivo.GetEntry(entrada).Open())
+                            Return leitor.ReadToEnd().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                        End Using
+                    End Function
 
-        Using arquivo = ZipFile.OpenRead(zip)
-            Using leitor As New StreamReader(arquivo.GetEntry("colocados.csv").Open())
-                Dim linhas = leitor.ReadToEnd().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                Assert.StartsWith("Escola;Curso;Ano", linhas(0))
-                Assert.Contains(linhas, Function(l) l.Contains("Beatriz Sousa Martins") AndAlso l.EndsWith(";Sim"))
-            End Using
-        End Using
+        ' The Excel cell gives the list as CSV, the PDF cell as text; Beatriz is placed in the 1st year.
+        Dim csv = lista(docs.dgtExcel.Index, "colocados.csv")
+        Assert.StartsWith("Escola;Curso;Ano", csv(0))
+        Assert.Contains(csv, Function(l) l.Contains("Beatriz Sousa Martins") AndAlso l.EndsWith(";Sim"))
+        Dim texto = lista(docs.dgtPdf.Index, "colocados.txt")
+        Assert.Contains(texto, Function(l) l.Contains("Beatriz Sousa Martins") AndAlso l.TrimEnd().EndsWith("| Sim"))
     End Sub
 End Class
