@@ -36,7 +36,7 @@ Public Class CandidaturasMudancaCursoController
         Dim aluno As New DALIDENT.IdentAluno(DALIDENT.IdentAluno.Columns.NumeroProcesso, processo)
 
 
-        If aluno Is Nothing Then
+        If aluno.IsNew Then
             Return New ResultadoOperacao(False, "Número de processo inválido")
         End If
 
@@ -135,7 +135,7 @@ Public Class CandidaturasMudancaCursoController
         linha.AnoCurricular = 14
         linha.AnoLetivo = Candidatura.AnoLetivo
         linha.CodigoAgrupamento = Candidatura.CodigoAgrupamentoAnoAnterior
-        linha.CodigoEscola = codigoEscolas
+        linha.CodigoEscola = CInt(New DALIDENT.EscolasAgrupamento(codigoEscolas).CodigoEscolaMISI)
         linha.CodigoMunicipio = CodigoMunicipio
         linha.DisciplinasDesejadas = disciplinas
         linha.NomeCurso = nomeCurso
@@ -150,7 +150,7 @@ Public Class CandidaturasMudancaCursoController
         listaCandidaturas.Add(Candidatura)
 
         Dim resultadoExportacao = CentralCandidaturasService.EnviaCandidaturasV2(Candidatura.CodigoMunicipio, Candidatura.CodigoAgrupamentoMISIEnvio,
-                                                                                 listaCandidaturas, AnoLetivo, UserName, Nothing)
+                                                                                 listaCandidaturas, Candidatura.AnoLetivo, UserName, Nothing)
 
         Dim result As New ResultadoOperacao
         ' Sucesso is True whenever the service returns. Failures for individual applications
