@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports Mono.Data.Sqlite
 
 ''' <summary>
@@ -26,10 +24,7 @@ Public NotInheritable Class Ambiente
         End Using
         Dim loja = Path.Combine(Pasta, "central.json")
         File.Copy(Path.Combine(Raiz, "stubs/Central/seed.json"), loja)
-        Dim livre As New TcpListener(IPAddress.Loopback, 0)
-        livre.Start()
-        Dim porta = CType(livre.LocalEndpoint, IPEndPoint).Port
-        livre.Stop()
+        Dim porta = Global.Central.Servidor.PortaLivre()
         Using cn As New SqliteConnection("Data Source=" & Path.Combine(Pasta, "ident.db"))
             cn.Open()
             Using cmd As New SqliteCommand("UPDATE D_Escola SET EndpointCentralMatriculas = @url", cn)
