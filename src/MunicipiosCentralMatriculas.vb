@@ -368,7 +368,7 @@ Public Class MunicipiosCentralMatriculas
                                 linha.TemIrmaosNaEscola = True) Then Continue For
                 Case 4 'So uma preferencia
                     If row.OriginalObject.LinhasCandidatura.Count > 1 Then Continue For
-                    If row.OriginalObject.LinhasCandidatura.First.CodigoAgrupamento = GetCodAgrupamento Then Continue For
+                    If row.OriginalObject.LinhasCandidatura.First.CodigoAgrupamento <> GetCodAgrupamento Then Continue For
                 Case 5 'anotações
                     If String.IsNullOrEmpty(row.OriginalObject.Anotacoes) Then Continue For
 

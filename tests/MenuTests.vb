@@ -133,7 +133,7 @@ Public Class MenuTests
     Public Sub FiltrosDoSeparadorDeCandidaturas()
         Dim menu = Ambiente.AbreMenu()
         ' An annotation written as the card does, before the year is read.
-        CentralCandidaturasService.EnviaAnotacao(11, "Falta o comprovativo de morada")
+        CentralCandidaturasService.EnviaAnotacao(7, "Falta o comprovativo de morada")
         Ambiente.EscolheAno(menu, 14)
         Dim cand = Candidatos(menu)
         Dim filtro = Function(n As Integer)
@@ -145,8 +145,9 @@ Public Class MenuTests
         Assert.Equal(3, filtro(1).Length)
         Assert.Equal({"Sofia Ribeiro Costa"}, filtro(2))
         Assert.Equal({"João Conceição Gonçalves"}, filtro(3))
-        Assert.Empty(filtro(4))
-        Assert.Equal({"Ana Rita Correia"}, filtro(5))
+        ' Ana applied to this group only.
+        Assert.Equal({"Ana Rita Correia"}, filtro(4))
+        Assert.Equal({"João Conceição Gonçalves"}, filtro(5))
         Assert.Equal(3, filtro(0).Length)
     End Sub
 
