@@ -121,12 +121,12 @@ Public Class MenuTests
         menu.cmbOfertas.SelectedIndex = 0
         Assert.Equal(3, QueContinuam(menu).DG.Rows.Count)
 
-        ' Another year starts with every offer.
+        ' Another year starts with every offer (other tests may add applications of the 10th year).
         menu.cmbOfertas.SelectedIndex = 1
         Ambiente.EscolheAno(menu, 14)
         Assert.Equal(0, menu.cmbOfertas.SelectedIndex)
-        Assert.Equal(3, Candidatos(menu).dgMatriculas.Rows.Count)
-        Assert.Equal(3, QueContinuam(menu).DG.Rows.Count)
+        Assert.Contains("Sofia Ribeiro Costa", Coluna(Candidatos(menu).dgMatriculas, 1))
+        Assert.Contains("Sofia Ribeiro Costa", Coluna(QueContinuam(menu).DG, 0))
     End Sub
 
     <Fact>
