@@ -11,8 +11,17 @@ Public NotInheritable Class Ambiente
     Public Shared Property Central As Global.Central.Servidor
     Public Shared Property Raiz As String
 
+    ''' <summary>
+    ''' Builds the ground on the first call; every call gives the central back its seed store, so each test starts
+    ''' from the same applications whatever ran before it.
+    ''' </summary>
     Public Shared Sub Garantir()
-        If Central IsNot Nothing Then Return
+        If Central IsNot Nothing Then
+            Central.Stop()
+            File.Copy(Path.Combine(Raiz, "stubs/Central/seed.json"), Path.Combine(Pasta, "central.json"), True)
+            Central.Start()
+            Return
+        End If
         Raiz = AppDomain.CurrentDomain.BaseDirectory
         While Not File.Exists(Path.Combine(Raiz, "CentralMatriculas.slnx"))
             Raiz = Path.GetDirectoryName(Raiz.TrimEnd("/"c))
