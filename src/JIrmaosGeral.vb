@@ -147,10 +147,13 @@ Public Class JIrmaosGeral
         Next
 
         Dim allNomes = String.Join("; ", allIrmaos.Select(Function(x) x.Nome))
-        Dim allAnos As String = String.Join("; ", allIrmaos.Select(Function(x) x.Ano))
-        ' Names and years are joined with "; " in row order, so they line up. With nothing ticked,
-        ' empty strings and an empty list are sent.
+        ' Years go in the line editor's form, each followed by a comma ("5,11,"), so its boxes
+        ' are ticked again when the line is opened there. With nothing ticked, empty strings and
+        ' an empty list are sent.
+        Dim allAnos As String = String.Concat(allIrmaos.Select(Function(x) x.Ano & ","))
         Dim allProcessos As List(Of Integer) = allIrmaos.Select(Function(x) x.Processo).ToList
+        ' The shown line keeps what was sent, so coming back to it ticks these siblings again.
+        currentCandEscola.ProcessosDosIrmaos = allProcessos
 
         Dim upd As New UpdateIrmaosAnos() With {
             .IdCandidatura = currentCandEscola.Id,

@@ -39,24 +39,25 @@ INSERT INTO D_EscolasAgrupamento (PK_EscolaAgrupamento, CodigoEscolaMISI, NomeEs
   (2, '343902', 'Escola Básica n.º 1 Teste', 1),
   (3, '343903', 'Jardim de Infância Teste', 1);
 
--- 1 = pre-school (2-4 its age groups), 5-13 = 1st-9th year, 14-16 = 10th-12th year.
+-- 1 = pre-school (2-4 its age groups), 5-13 = 1st-9th year, 14-16 = 10th-12th year. A school year's Designacao is its
+-- bare number: the sibling search shows it as "<n>º <class>" and the line editor's year boxes (ckb1..ckb12) match it.
 INSERT INTO D_NomeAnoEscolar (PK_NomeAnoEscolar, Designacao, NomeAbreviadoParaTurma) VALUES
   (1, 'Educação Pré-Escolar', 'PE'),
   (2, 'Pré-Escolar 3 anos', 'PE3'),
   (3, 'Pré-Escolar 4 anos', 'PE4'),
   (4, 'Pré-Escolar 5 anos', 'PE5'),
-  (5, '1.º Ano', '1.º'),
-  (6, '2.º Ano', '2.º'),
-  (7, '3.º Ano', '3.º'),
-  (8, '4.º Ano', '4.º'),
-  (9, '5.º Ano', '5.º'),
-  (10, '6.º Ano', '6.º'),
-  (11, '7.º Ano', '7.º'),
-  (12, '8.º Ano', '8.º'),
-  (13, '9.º Ano', '9.º'),
-  (14, '10.º Ano', '10.º'),
-  (15, '11.º Ano', '11.º'),
-  (16, '12.º Ano', '12.º');
+  (5, '1', '1.º'),
+  (6, '2', '2.º'),
+  (7, '3', '3.º'),
+  (8, '4', '4.º'),
+  (9, '5', '5.º'),
+  (10, '6', '6.º'),
+  (11, '7', '7.º'),
+  (12, '8', '8.º'),
+  (13, '9', '9.º'),
+  (14, '10', '10.º'),
+  (15, '11', '11.º'),
+  (16, '12', '12.º');
 
 INSERT INTO D_EncarregadoEducacao (PK_EncarregadoEducacao, Nome, NIF, Residencia, FK_CodigoPostal) VALUES
   (1, 'Maria da Conceição Gonçalves', '210000001', 'Rua das Flores, 10', 1),

@@ -1,0 +1,189 @@
+Imports InovarSisoDal.CentralCandidaturas
+Imports SWF = System.Windows.Forms
+
+''' <summary>
+''' Siblings: the review school by school (candidates tab, filter 3, JIrmaosGeral) and the pick for one option line
+''' (line editor → JPesquisaIrmaos). João Conceição Gonçalves (application 7, year 14) has the own group's line 110 at
+''' 343901, where last year Miguel (vocational, 11th) and Marta (5th) were enrolled. Every test ticks its siblings
+''' explicitly, so the order of the tests does not matter, and line 110 always keeps some sibling (filter 3 needs it).
+''' </summary>
+Public Class IrmaosTests
+    Private Const Miguel = "Miguel Conceição Gonçalves", Marta = "Marta Simões Araújo"
+
+    ''' <summary>Candidates tab of year 14, filter "irmãos", edit cell on João: the review opens on his line 110.</summary>
+    Private Shared Function AbreRevisao() As JIrmaosGeral
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 14)
+        Dim tab = menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
+        tab.cmbFiltros.SelectedValue = 3
+        Application.DoEvents()
+        UiJob9.Clica(tab.dgMatriculas, tab.dgtEditar.Index, UiJob9.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
+        Return Ambiente.Aberto(Of JIrmaosGeral)()
+    End Function
+
+    ''' <summary>Ticks exactly the rows of these process numbers.</summary>
+    Private Shared Sub Marca(dg As SWF.DataGridView, ParamArray processos As Integer())
+        For Each r As SWF.DataGridViewRow In dg.Rows
+            r.Cells(0).Value = processos.Contains(CInt(r.Cells(1).Value))
+        Next
+    End Sub
+
+    Private Shared Function Marcadas(editor As JMunicipiosInserirEscolaCandidatura) As String()
+        Return editor.FlowLayoutPanel1.Controls.OfType(Of SWF.CheckBox)().Where(Function(c) c.Checked).Select(Function(c) c.Name).OrderBy(Function(n) n).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub RevisaIrmaosEscolaAEscola()
+        Dim f = AbreRevisao()
+        Dim dg = UiJob9.Ctl(Of SWF.DataGridView)(f, "DG")
+        Assert.StartsWith("1/2 - Escola Básica e Secundária Teste", f.lblCandAtual.Text)
+        Assert.Equal("João Conceição Gonçalves", UiJob9.Ctl(Of SWF.TextBox)(f, "txtAluno").Text)
+        ' found by the two surnames, in the vocational database; João himself is not offered
+        Assert.Equal({"1014|" & Miguel & "|11º TGEI2"}, UiJob9.Linhas(dg, 1, 2, 3))
+
+        UiJob9.Ctl(Of SWF.TextBox)(f, "txtProcesso").Text = "1006"
+        UiJob9.Ctl(Of SWF.Button)(f, "btAdd").PerformClick()
+        Assert.Equal({"1006|" & Marta, "1014|" & Miguel}, UiJob9.Linhas(dg, 1, 2))
+        Assert.True(CBool(dg.Rows(0).Cells(0).Value))
+        Marca(dg, 1006, 1014)
+        UiJob9.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
+        Application.DoEvents()
+
+        Assert.StartsWith("2/2 - Escola Secundária do Vale", f.lblCandAtual.Text)
+        Dim l = UiJob9.Linha(7, 110)
+        Assert.Equal(Marta & "; " & Miguel, l.NomesIrmaos)
+        Assert.Equal({1006, 1014}, l.ProcessosDosIrmaos)
+        Assert.True(l.TemIrmaosNaEscola)
+
+        ' back to the line just applied: the search hit shows as saved, ticked; and unticked once applied so
+        f.btAntes.PerformClick()
+        Assert.StartsWith("1/2", f.lblCandAtual.Text)
+        Assert.Equal({"True|1014"}, UiJob9.Linhas(dg, 0, 1))
+        Marca(dg)
+        UiJob9.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
+        f.btAntes.PerformClick()
+        Assert.Equal({"False|1014"}, UiJob9.Linhas(dg, 0, 1))
+        Marca(dg, 1014)
+        UiJob9.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
+        Assert.Equal({1014}, UiJob9.Linha(7, 110).ProcessosDosIrmaos)
+    End Sub
+
+    <Fact>
+    Public Sub AnosDaRevisaoVoltamAMarcarAsCaixasDoEditorDaLinha()
+        Dim f = AbreRevisao()
+        Dim dg = UiJob9.Ctl(Of SWF.DataGridView)(f, "DG")
+        UiJob9.Ctl(Of SWF.TextBox)(f, "txtProcesso").Text = "1006"
+        UiJob9.Ctl(Of SWF.Button)(f, "btAdd").PerformClick()
+        Marca(dg, 1006, 1014)
+        UiJob9.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
+        Application.DoEvents()
+        Assert.Equal("5,11,", UiJob9.Linha(7, 110).AnosFreqIrmaos)
+
+        Dim editor = AbreEditorDaLinha110()
+        Assert.Equal(Marta & "; " & Miguel, editor.txtNomeIrmao.Text)
+        Assert.Equal({"ckb11", "ckb5"}, Marcadas(editor))
+    End Sub
+
+    ''' <summary>João's card from the candidates tab of year 14, then the help cell of line 110.</summary>
+    Private Shared Function AbreEditorDaLinha110() As JMunicipiosInserirEscolaCandidatura
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 14)
+        Dim tab = menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
+        UiJob9.Clica(tab.dgMatriculas, tab.dgtEditar.Index, UiJob9.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
+        Dim ficha = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
+        Dim linha = ficha.dgEscolas.Rows.Cast(Of SWF.DataGridViewRow)().First(Function(r) CType(r.Tag, CandidaturaLinha).Id = 110)
+        UiJob9.Clica(ficha.dgEscolas, ficha.dgtImagem.Index, linha.Index)
+        Return Ambiente.Aberto(Of JMunicipiosInserirEscolaCandidatura)()
+    End Function
+
+    <Fact>
+    Public Sub EscolheIrmaosDeUmaLinhaEDevolveOsAoEditor()
+        Dim editor = AbreEditorDaLinha110()
+        editor.btPesquisa.PerformClick()
+        Dim p = Ambiente.Aberto(Of JPesquisaIrmaos)()
+        Dim dg = UiJob9.Ctl(Of SWF.DataGridView)(p, "DG")
+        Assert.Equal("João Conceição Gonçalves", UiJob9.Ctl(Of SWF.TextBox)(p, "txtAluno").Text)
+        Assert.Contains("1014|" & Miguel & "|11º TGEI2", UiJob9.Linhas(dg, 1, 2, 3))
+        Marca(dg, 1014)
+        UiJob9.Ctl(Of SWF.Button)(p, "btnAreaInfluencia").PerformClick()
+        Application.DoEvents()
+
+        Assert.False(p.Visible)
+        Assert.Equal(Miguel, editor.txtNomeIrmao.Text)
+        Assert.Equal({"ckb11"}, Marcadas(editor))
+        ' saved with the line
+        UiJob9.Ctl(Of SWF.Button)(editor, "btnEnviar").PerformClick()
+        Application.DoEvents()
+        Dim l = UiJob9.Linha(7, 110)
+        Assert.Equal(Miguel, l.NomesIrmaos)
+        Assert.Equal("11,", l.AnosFreqIrmaos)
+        Assert.Equal({1014}, l.ProcessosDosIrmaos)
+    End Sub
+
+    <Fact>
+    Public Sub ProcuraPorProcessoSoNaEscolaENavegaDentroDosLimites()
+        Dim f = AbreRevisao()
+        Dim dg = UiJob9.Ctl(Of SWF.DataGridView)(f, "DG")
+        Dim antes = dg.Rows.Count
+        EnsinoBasico.MyMsg.Mostradas.Clear()
+        ' not a number; Inês (1003) was at another school of the group; nobody has 9999
+        For Each processo In {"abc", "1003", "9999"}
+            UiJob9.Ctl(Of SWF.TextBox)(f, "txtProcesso").Text = processo
+            UiJob9.Ctl(Of SWF.Button)(f, "btAdd").PerformClick()
+        Next
+        Assert.Equal({"Processo inválido.", "Processo inválido.", "Processo inválido."}, EnsinoBasico.MyMsg.Mostradas)
+        Assert.Equal(antes, dg.Rows.Count)
+
+        f.btAntes.PerformClick()
+        Assert.StartsWith("1/2", f.lblCandAtual.Text)
+        f.btDepois.PerformClick()
+        f.btDepois.PerformClick()
+        Assert.StartsWith("2/2", f.lblCandAtual.Text)
+        ' the other group's school: last year's pupils of the own group are not searched there
+        Assert.Equal(0, dg.Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub PesquisaEncontraPorApelidosEscritosSemAcentos()
+        Ambiente.Garantir()
+        Dim nenhum As New List(Of String)
+        Dim achados = Function(escola As Integer, aluno As List(Of String), ee As List(Of String)) _
+            PesquisaIrmaosService.SearchForStudent(2020, escola, aluno, ee).Select(Function(i) i.Processo).OrderBy(Function(x) x).ToArray()
+        ' Inês Conceição Gonçalves, at 343902
+        Assert.Equal({1003}, achados(343902, PesquisaIrmaosService.GetListDoisApelidos("Ines Conceicao Goncalves"), nenhum))
+        ' by the guardian's surnames ("Maria da Conceição Gonçalves"), without accents and in capitals: Tomás at 343903
+        Assert.Equal({1002}, achados(343903, PesquisaIrmaosService.GetListDoisApelidos("Ze Ninguem"), PesquisaIrmaosService.GetListDoisApelidos("MARIA DA CONCEICAO GONCALVES")))
+        ' at 343901: João from the regular database and Miguel from the vocational one
+        Assert.Equal({1007, 1014}, achados(343901, {"conceicao", "goncalves"}.ToList(), nenhum))
+    End Sub
+End Class
+
+''' <summary>Small UI steps the sibling and continuation tests share.</summary>
+Friend Module UiJob9
+    ''' <summary>Clicks a grid cell as the user does (raises CellClick).</summary>
+    Sub Clica(dg As SWF.DataGridView, coluna As Integer, linha As Integer)
+        GetType(SWF.DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
+            .Invoke(dg, {New SWF.DataGridViewCellEventArgs(coluna, linha)})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>A control of a form by its designer name (for the forms whose fields are private).</summary>
+    Function Ctl(Of T As SWF.Control)(f As SWF.Control, nome As String) As T
+        Return CType(f.Controls.Find(nome, True).First(), T)
+    End Function
+
+    ''' <summary>Index of the first row with a cell holding this text.</summary>
+    Function Fila(dg As SWF.DataGridView, texto As String) As Integer
+        Return dg.Rows.Cast(Of SWF.DataGridViewRow)().First(Function(r) r.Cells.Cast(Of SWF.DataGridViewCell)().Any(Function(c) Equals(c.Value, texto))).Index
+    End Function
+
+    ''' <summary>The rows as "a|b|c" of the given columns.</summary>
+    Function Linhas(dg As SWF.DataGridView, ParamArray colunas As Integer()) As String()
+        Return dg.Rows.Cast(Of SWF.DataGridViewRow)().Select(Function(r) String.Join("|", colunas.Select(Function(c) Convert.ToString(r.Cells(c).Value)))).ToArray()
+    End Function
+
+    ''' <summary>A line as the central has it now, read through the program's controller.</summary>
+    Function Linha(idCandidatura As Integer, idLinha As Integer) As CandidaturaLinha
+        Return New CandidaturasController().getCandidaturaByID(idCandidatura).LinhasCandidatura.First(Function(l) l.Id = idLinha)
+    End Function
+End Module
