@@ -251,7 +251,9 @@ Public Class MenuAlunosQueContinuam
     End Sub
 
     Private Sub RemoveCandidatura()
-        ' Depends on rowIndexClick still pointing at the row that opened the dialog.
+        ' Depends on rowIndexClick still pointing at the row that opened the dialog. The row's object
+        ' is a copy, so the application is also taken out of the list the grid is drawn from.
+        lCandidaturas.RemoveAll(Function(x) x.OriginalObject.Id = DirectCast(DirectCast(DG.Rows(rowIndexClick), DataGridViewBand).Tag, DGRowObject).OriginalObject.Id)
         DG.Rows.Remove(DG.Rows(rowIndexClick))
     End Sub
 
@@ -295,6 +297,8 @@ Public Class MenuAlunosQueContinuam
         [or].OriginalObject.NeeCei = cei
         [or].OriginalObject.NeeReduzTurma = reduz
         [or].OriginalObject.EscalaoAbonoFamilia = abono
+        ' The row's object is a copy of the list's; the list keeps it, so a redrawn grid shows the same.
+        lCandidaturas(lCandidaturas.FindIndex(Function(x) x.OriginalObject.Id = [or].OriginalObject.Id)) = [or]
 
         Dim anyValida As Boolean = [or].OriginalObject.LinhasCandidatura.Any(Function(x) _
             x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento AndAlso x.Validada)

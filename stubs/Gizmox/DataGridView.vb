@@ -69,6 +69,14 @@ Namespace Gizmox.WebGUI.Forms
 
     Public Class DataGridViewRow
         Inherits SWF.DataGridViewRow
+
+        ' Every row the grid makes from its template has a style of its own, so colouring one row leaves the others
+        ' as they are (Mono's Windows Forms hands the template's style object itself to each row it clones).
+        Public Overrides Function Clone() As Object
+            Dim linha = CType(MyBase.Clone(), SWF.DataGridViewRow)
+            If HasDefaultCellStyle Then linha.DefaultCellStyle = New SWF.DataGridViewCellStyle(DefaultCellStyle)
+            Return linha
+        End Function
     End Class
 
     Public Class DataGridViewCellStyle
