@@ -1,6 +1,4 @@
 Imports System.IO
-Imports System.Net
-Imports System.Net.Sockets
 Imports Mono.Data.Sqlite
 
 ''' <summary>
@@ -13,8 +11,17 @@ Public NotInheritable Class Ambiente
     Public Shared Property Central As Global.Central.Servidor
     Public Shared Property Raiz As String
 
+    ''' <summary>
+    ''' Builds the ground on the first call; every call gives the central back its seed store, so each test starts
+    ''' from the same applications whatever ran before it.
+    ''' </summary>
     Public Shared Sub Garantir()
-        If Central IsNot Nothing Then Return
+        If Central IsNot Nothing Then
+            Central.Stop()
+            File.Copy(Path.Combine(Raiz, "stubs/Central/seed.json"), Path.Combine(Pasta, "central.json"), True)
+            Central.Start()
+            Return
+        End If
         Raiz = AppDomain.CurrentDomain.BaseDirectory
         While Not File.Exists(Path.Combine(Raiz, "CentralMatriculas.slnx"))
             Raiz = Path.GetDirectoryName(Raiz.TrimEnd("/"c))
@@ -26,10 +33,7 @@ Public NotInheritable Class Ambiente
         End Using
         Dim loja = Path.Combine(Pasta, "central.json")
         File.Copy(Path.Combine(Raiz, "stubs/Central/seed.json"), loja)
-        Dim livre As New TcpListener(IPAddress.Loopback, 0)
-        livre.Start()
-        Dim porta = CType(livre.LocalEndpoint, IPEndPoint).Port
-        livre.Stop()
+        Dim porta = Global.Central.Servidor.PortaLivre()
         Using cn As New SqliteConnection("Data Source=" & Path.Combine(Pasta, "ident.db"))
             cn.Open()
             Using cmd As New SqliteCommand("UPDATE D_Escola SET EndpointCentralMatriculas = @url", cn)

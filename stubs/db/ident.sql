@@ -39,13 +39,13 @@ INSERT INTO D_EscolasAgrupamento (PK_EscolaAgrupamento, CodigoEscolaMISI, NomeEs
   (2, '343902', 'Escola Básica n.º 1 Teste', 1),
   (3, '343903', 'Jardim de Infância Teste', 1);
 
--- 1 = pre-school (2-4 its age groups), 5-13 = 1st-9th year, 14-16 = 10th-12th year. Designacao is the year as the
--- program shows it ("4" + "º " + class) and as the line editor's sibling-year boxes are named (ckbPre, ckb1..ckb12).
+-- 1 = pre-school (2-4 its age groups), 5-13 = 1st-9th year, 14-16 = 10th-12th year. A school year's Designacao is its
+-- bare number: the sibling search shows it as "<n>º <class>" and the line editor's year boxes (ckb1..ckb12) match it.
 INSERT INTO D_NomeAnoEscolar (PK_NomeAnoEscolar, Designacao, NomeAbreviadoParaTurma) VALUES
-  (1, 'Pre', 'PE'),
-  (2, 'Pre', 'PE3'),
-  (3, 'Pre', 'PE4'),
-  (4, 'Pre', 'PE5'),
+  (1, 'Educação Pré-Escolar', 'PE'),
+  (2, 'Pré-Escolar 3 anos', 'PE3'),
+  (3, 'Pré-Escolar 4 anos', 'PE4'),
+  (4, 'Pré-Escolar 5 anos', 'PE5'),
   (5, '1', '1.º'),
   (6, '2', '2.º'),
   (7, '3', '3.º'),
