@@ -9,6 +9,17 @@ Imports SWF = System.Windows.Forms
 ''' (exclusion); Beatriz (deferral); Leonor (areas, option line, annotation); Catarina (course option, in a changed store).
 ''' </summary>
 Public Class FichaTests
+    Implements IDisposable
+
+    ''' <summary>Leaves the ground as other tests expect it: prompts answered Yes, no file picked, no form open (dialogs first).</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        EnsinoBasico.MyMsg.Resposta = Function(p) True
+        Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Nothing
+        For Each f In Application.OpenForms.Cast(Of Form)().Reverse().ToList()
+            f.Close()
+            Application.DoEvents()
+        Next
+    End Sub
 
     Private Shared Sub Clica(grelha As SWF.DataGridView, coluna As Integer, linha As Integer, Optional duplo As Boolean = False)
         grelha.CurrentCell = grelha.Rows(linha).Cells(coluna)
@@ -35,19 +46,31 @@ Public Class FichaTests
         Return DirectCast(f.Controls.Find(nome, True).Single(), T)
     End Function
 
-    Private Shared Function Menu(idAno As Integer) As MenuCM
+    ''' <summary>Opens the menu (the central back at its seed), changes the central's store if asked, picks the year.</summary>
+    Private Shared Function Menu(idAno As Integer, Optional altera As Action(Of Global.Central.Armazem) = Nothing) As MenuCM
         EnsinoBasico.MyMsg.Mostradas.Clear()
         EnsinoBasico.MyMsg.Resposta = Function(p) True
         Dim m = Ambiente.AbreMenu()
+        If altera IsNot Nothing Then AlteraCentral(altera)
         Ambiente.EscolheAno(m, idAno)
         Return m
     End Function
 
-    ''' <summary>Picks the year in the menu and clicks the edit cell of the pupil's row in the candidates tab.</summary>
-    Private Shared Function AbreFicha(idAno As Integer, nome As String) As JMunicipiosFichaDeCandidatura
-        Dim cand = Menu(idAno).TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
+    Private Shared Function Candidatos(idAno As Integer, Optional altera As Action(Of Global.Central.Armazem) = Nothing) As MunicipiosCentralMatriculas
+        Return Menu(idAno, altera).TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
+    End Function
+
+    ''' <summary>Clicks the edit cell of the pupil's row in the candidates tab.</summary>
+    Private Shared Function Abre(cand As MunicipiosCentralMatriculas, nome As String) As JMunicipiosFichaDeCandidatura
+        Dim antes = Application.OpenForms.OfType(Of JMunicipiosFichaDeCandidatura)().ToList()
+        antes.ForEach(Sub(f) f.Close())
+        Ambiente.Espera(Function() antes.All(Function(f) f.IsDisposed))
         Clica(cand.dgMatriculas, cand.dgtEditar.Index, Linha(cand.dgMatriculas, cand.dgtNome.Index, nome))
         Return Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
+    End Function
+
+    Private Shared Function AbreFicha(idAno As Integer, nome As String) As JMunicipiosFichaDeCandidatura
+        Return Abre(Candidatos(idAno), nome)
     End Function
 
     Private Shared Function NaCentral(id As Integer) As CandidaturaCab
@@ -58,24 +81,14 @@ Public Class FichaTests
         Return Ambiente.Espera(Function() EnsinoBasico.MyMsg.Mostradas.ToList().Any(Function(m) m.Contains(parte)))
     End Function
 
-    ''' <summary>Runs corpo on the central's store changed by altera, then puts the store back as it was.</summary>
-    Private Shared Sub ComCentral(altera As Action(Of Global.Central.Armazem), corpo As Action)
-        Ambiente.Garantir()
+    ''' <summary>Changes the central's store (the next test's Ambiente.Garantir puts the seed back).</summary>
+    Private Shared Sub AlteraCentral(altera As Action(Of Global.Central.Armazem))
         Dim loja = Path.Combine(Ambiente.Pasta, "central.json")
-        Dim antes = File.ReadAllText(loja)
         Ambiente.Central.Stop()
         Dim a = Global.Central.Armazem.Carrega(loja)
         altera(a)
         a.Grava(loja)
         Ambiente.Central.Start()
-        Try
-            corpo()
-        Finally
-            Ambiente.FechaTudo()
-            Ambiente.Central.Stop()
-            File.WriteAllText(loja, antes)
-            Ambiente.Central.Start()
-        End Try
     End Sub
 
     <Fact>
@@ -112,34 +125,31 @@ Public Class FichaTests
         Dim prova = Path.Combine(Path.GetTempPath(), "rtp-rui.pdf")
         File.WriteAllText(prova, "relatorio tecnico-pedagogico do Rui")
         Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Function() prova
-        Try
-            Dim f = AbreFicha(9, "Rui Pedro Antunes")
-            Assert.True(f.btnGuardar.Enabled)
-            ' Reduz turma is ticked but no proof is stored yet: the link says so.
-            Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
-            Assert.True(Mostrou("Não foi possivel recuperar o anexo"))
-            f.CKBReduzTurma.Checked = False
-            Assert.False(f.lblRTP.Visible)
-            f.CKBReduzTurma.Checked = True
-            Assert.True(f.CKBReduzTurma.Checked AndAlso f.lblRTP.Visible)
-            f.ckbRepetente.Checked = True
-            f.btnGuardar.PerformClick()
-            Assert.True(Mostrou("Candidatura atualizada com sucesso."))
-            Dim c = NaCentral(4)
-            Assert.True(c.NeeReduzTurma AndAlso c.Repetente)
-            Dim anexo = CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/4")
-            Assert.Equal("rtp-rui.pdf", anexo.Item1)
-            Assert.Equal(File.ReadAllBytes(prova), anexo.Item2)
+        Dim cand = Candidatos(9)
+        Dim f = Abre(cand, "Rui Pedro Antunes")
+        Assert.True(f.btnGuardar.Enabled)
+        ' Reduz turma is ticked but no proof is stored yet: the link says so.
+        Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
+        Assert.True(Mostrou("Não foi possivel recuperar o anexo"))
+        f.CKBReduzTurma.Checked = False
+        Assert.False(f.lblRTP.Visible)
+        f.CKBReduzTurma.Checked = True
+        Assert.True(f.CKBReduzTurma.Checked AndAlso f.lblRTP.Visible)
+        f.ckbRepetente.Checked = True
+        f.btnGuardar.PerformClick()
+        Assert.True(Mostrou("Candidatura atualizada com sucesso."))
+        Dim c = NaCentral(4)
+        Assert.True(c.NeeReduzTurma AndAlso c.Repetente)
+        Dim anexo = CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/4")
+        Assert.Equal("rtp-rui.pdf", anexo.Item1)
+        Assert.Equal(File.ReadAllBytes(prova), anexo.Item2)
 
-            ' Opened again, the link fetches the stored proof and hands it over.
-            Dim entregue = Path.Combine(Path.GetFullPath("ficheiros"), "rtp-rui.pdf")
-            File.Delete(entregue)
-            f = AbreFicha(9, "Rui Pedro Antunes")
-            Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
-            Assert.Equal(File.ReadAllBytes(prova), File.ReadAllBytes(entregue))
-        Finally
-            Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Nothing
-        End Try
+        ' Opened again, the link fetches the stored proof and hands it over.
+        Dim entregue = Path.Combine(Path.GetFullPath("ficheiros"), "rtp-rui.pdf")
+        File.Delete(entregue)
+        f = Abre(cand, "Rui Pedro Antunes")
+        Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
+        Assert.Equal(File.ReadAllBytes(prova), File.ReadAllBytes(entregue))
     End Sub
 
     <Fact>
@@ -147,31 +157,27 @@ Public Class FichaTests
         Dim prova = Path.Combine(Path.GetTempPath(), "pei-diogo.pdf")
         File.WriteAllText(prova, "programa educativo individual do Diogo")
         Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Function() prova
-        Try
-            Dim f = AbreFicha(9, "Diogo Ferreira Lopes")
-            f.ckbExcluirDaSeriacao.Checked = True
-            Assert.True(f.cmbMotivoDaExclusao.Enabled)
-            ' Without a reason nothing is sent.
-            f.btnGuardar.PerformClick()
-            Assert.True(Mostrou("Tem de selecionar uma justificação"))
-            Assert.False(NaCentral(5).ExcluidaDaSeriacao)
+        Dim f = AbreFicha(9, "Diogo Ferreira Lopes")
+        f.ckbExcluirDaSeriacao.Checked = True
+        Assert.True(f.cmbMotivoDaExclusao.Enabled)
+        ' Without a reason nothing is sent.
+        f.btnGuardar.PerformClick()
+        Assert.True(Mostrou("Tem de selecionar uma justificação"))
+        Assert.False(NaCentral(5).ExcluidaDaSeriacao)
 
-            f.cmbMotivoDaExclusao.SelectedIndex = 2
-            f.ckbCEI.Checked = True
-            Assert.True(f.ckbCEI.Checked AndAlso f.lblRTP.Visible)
-            f.btnGuardar.PerformClick()
-            Assert.True(Mostrou("Candidatura atualizada com sucesso."))
-            Dim c = NaCentral(5)
-            Assert.True(c.ExcluidaDaSeriacao AndAlso c.NeeCei)
-            Assert.Equal("Candidatura criada por engano", c.JustificacaoDaExclusao)
-            Assert.Equal("pei-diogo.pdf", CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/5").Item1)
-            ' The candidates grid shows the row as excluded.
-            Dim cand = Ambiente.Aberto(Of Form1)().Controls.OfType(Of MenuCM)().Single().TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
-            Dim r = cand.dgMatriculas.Rows(Linha(cand.dgMatriculas, cand.dgtNome.Index, "Diogo Ferreira Lopes"))
-            Assert.Equal(Drawing.Color.LightPink, r.DefaultCellStyle.BackColor)
-        Finally
-            Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Nothing
-        End Try
+        f.cmbMotivoDaExclusao.SelectedIndex = 2
+        f.ckbCEI.Checked = True
+        Assert.True(f.ckbCEI.Checked AndAlso f.lblRTP.Visible)
+        f.btnGuardar.PerformClick()
+        Assert.True(Mostrou("Candidatura atualizada com sucesso."))
+        Dim c = NaCentral(5)
+        Assert.True(c.ExcluidaDaSeriacao AndAlso c.NeeCei)
+        Assert.Equal("Candidatura criada por engano", c.JustificacaoDaExclusao)
+        Assert.Equal("pei-diogo.pdf", CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/5").Item1)
+        ' The candidates grid shows the row as excluded.
+        Dim cand = Ambiente.Aberto(Of Form1)().Controls.OfType(Of MenuCM)().Single().TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
+        Dim r = cand.dgMatriculas.Rows(Linha(cand.dgMatriculas, cand.dgtNome.Index, "Diogo Ferreira Lopes"))
+        Assert.Equal(Drawing.Color.LightPink, r.DefaultCellStyle.BackColor)
     End Sub
 
     <Fact>
@@ -184,19 +190,16 @@ Public Class FichaTests
         Assert.Equal(antes, NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 106).Validada)
 
         ' The central refuses an application with no line of this group (here taken away after the card opened).
-        f.Close()
-        f = AbreFicha(9, "Rui Pedro Antunes")
-        ComCentral(Sub(a) a.Candidatura(4).LinhasCandidatura.RemoveAll(Function(l) l.Id = 106),
-                   Sub()
-                       f.ckbValidada.Checked = True
-                       Assert.True(Mostrou("Não foi possível comunicar com a central do município"))
-                       Assert.False(f.ckbValidada.Checked)
-                   End Sub)
+        AlteraCentral(Sub(a) a.Candidatura(4).LinhasCandidatura.RemoveAll(Function(l) l.Id = 106))
+        f.ckbValidada.Checked = True
+        Assert.True(Mostrou("Não foi possível comunicar com a central do município"))
+        Assert.False(f.ckbValidada.Checked)
     End Sub
 
     <Fact>
     Public Sub AdiaOIngressoDepoisDeConfirmado()
-        Dim f = AbreFicha(5, "Beatriz Sousa Martins")
+        Dim cand = Candidatos(5)
+        Dim f = Abre(cand, "Beatriz Sousa Martins")
         Assert.True(f.btnAdiarIngresso.Visible)
         EnsinoBasico.MyMsg.Resposta = Function(p) Not p.Contains("adiar o ingresso")
         f.btnAdiarIngresso.PerformClick()
@@ -212,7 +215,7 @@ Public Class FichaTests
         Assert.True(c.LinhasCandidatura.Where(Function(l) l.AnoCurricular = 5).All(Function(l) l.InvalidadaPorForcaMaior))
         Assert.Contains(c.LinhasCandidatura, Function(l) l.AnoCurricular = 1 AndAlso l.CodigoEscola = 343903)
         ' Opened again, the card shows the deferral instead of the exclusion.
-        f = AbreFicha(5, "Beatriz Sousa Martins")
+        f = Abre(cand, "Beatriz Sousa Martins")
         Assert.True(f.lblAvisoAdiamento.Visible)
         Assert.False(f.ckbExcluirDaSeriacao.Visible)
     End Sub
@@ -236,7 +239,6 @@ Public Class FichaTests
         Clica(a.dg, a.colRA.Index, 1)
         Assert.True(Ambiente.Espera(Function() NaCentral(10).LinhasCandidatura.Single(Function(l) l.Id = 116).SitInfluenciaMoradaAluno = 0))
         Assert.True(Ambiente.Espera(Function() CStr(a.dg.Rows(1).Cells(a.colRA.Index).Value) = "Marcar"))
-        a.Close()
     End Sub
 
     <Fact>
@@ -253,7 +255,6 @@ Public Class FichaTests
         Assert.True(Ambiente.Espera(Function() pergunta IsNot Nothing))
         Assert.Contains("'4730-120' não foi detetado", pergunta)
         Assert.Equal(0, NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 106).SitInfluenciaMoradaTrabalhoEncEduc)
-        a.Close()
     End Sub
 
     <Fact>
@@ -293,7 +294,8 @@ Public Class FichaTests
 
     <Fact>
     Public Sub AnotacaoGuardadaNaCentralEMostradaNaFicha()
-        Dim f = AbreFicha(6, "Leonor Matos Fonseca")
+        Dim cand = Candidatos(6)
+        Dim f = Abre(cand, "Leonor Matos Fonseca")
         Assert.True(f.pnlAnotacao.Visible)
         Assert.Equal("Sem anotações", f.ToolTip1.GetToolTip(f.pnlAnotacao))
         Invoca(f.pnlAnotacao, "OnClick", EventArgs.Empty)
@@ -303,7 +305,7 @@ Public Class FichaTests
         Assert.False(c.Visible)
         Assert.Equal("Com anotações", f.ToolTip1.GetToolTip(f.pnlAnotacao))
         Assert.Equal("Confirmar morada com o EE", NaCentral(10).Anotacoes)
-        f = AbreFicha(6, "Leonor Matos Fonseca")
+        f = Abre(cand, "Leonor Matos Fonseca")
         Assert.Equal("Com anotações", f.ToolTip1.GetToolTip(f.pnlAnotacao))
         Invoca(f.pnlAnotacao, "OnClick", EventArgs.Empty)
         Assert.Equal("Confirmar morada com o EE", f.Controls.OfType(Of ctrlAnotacao)().Single().txtAnotacao.Text)
@@ -312,46 +314,39 @@ Public Class FichaTests
     <Fact>
     Public Sub AcrescentaOpcaoParaOCursoQueORepetenteFrequenta()
         ' The seed's Catarina (repeats the 10.º ano) made visible in the candidates tab, with the sending window open.
-        ComCentral(Sub(a)
-                       a.Candidatura(9).IdMatriculaDoPortal = "M20210009"
-                       a.Janelas.Single(Function(j) j.AnoCurricular = 14).EnvioAberto = True
-                   End Sub,
-                   Sub()
-                       Dim f = AbreFicha(14, "Catarina Luís Vieira")
-                       Assert.True(f.btCondicionalSecundario.Visible)
-                       f.btCondicionalSecundario.PerformClick()
-                       Dim cursos = NaCentral(9).LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.CodigoCurso)
-                       Assert.Equal({280, 278}, cursos)
-                       Assert.Equal(2, f.dgEscolas.Rows.Count)
-                       Assert.False(f.btCondicionalSecundario.Visible)
-                   End Sub)
+        Dim f = Abre(Candidatos(14, Sub(a)
+                                        a.Candidatura(9).IdMatriculaDoPortal = "M20210009"
+                                        a.Janelas.Single(Function(j) j.AnoCurricular = 14).EnvioAberto = True
+                                    End Sub), "Catarina Luís Vieira")
+        Assert.True(f.btCondicionalSecundario.Visible)
+        f.btCondicionalSecundario.PerformClick()
+        Assert.Equal({280, 278}, NaCentral(9).LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.CodigoCurso))
+        Assert.Equal(2, f.dgEscolas.Rows.Count)
+        Assert.False(f.btCondicionalSecundario.Visible)
     End Sub
 
     <Fact>
     Public Sub AcrescentaOpcaoCondicionalParaOJIQueFrequenta()
         ' GereCondicional offers it for a child of 5 on 15 September who turns 6 by 1 January, with no first preference but
-        ' a vocational one (the grid lists only applications with a first preference): such an application is added.
-        ComCentral(Sub(a)
-                       ' A copy of Beatriz's header (same school, group and addresses) for another child and line.
-                       Dim c As New CandidaturaCab
-                       For Each p In GetType(CandidaturaCab).GetProperties().Where(Function(x) x.CanWrite)
-                           p.SetValue(c, p.GetValue(a.Candidatura(1)))
-                       Next
-                       c.Id = 9101 : c.NumeroDeIdentificacao = "CC 399999990ZZ9" : c.NomeAluno = "Vasco Condicional Teste"
-                       c.DataNascimento = New Date(2015, 11, 20) : c.IdMatriculaDoPortal = "M20219101" : c.JustificacaoDaExclusao = ""
-                       c.LinhasCandidatura = New List(Of CandidaturaLinha) From {New CandidaturaLinha With {
-                           .Id = 9201, .AnoCurricular = 5, .OrdemPreferencia = 1, .CodigoEscola = 343902, .CodigoAgrupamento = 172376,
-                           .CodigoMunicipio = 1110, .CodigoCurso = 521, .CursoProfissional = True}}
-                       a.Candidaturas.Add(c)
-                   End Sub,
-                   Sub()
-                       Dim f = AbreFicha(5, "Vasco Condicional Teste")
-                       Assert.True(f.btCondicional.Visible)
-                       f.btCondicional.PerformClick()
-                       Dim nova = NaCentral(9101).LinhasCandidatura.Single(Function(l) l.OrdemPreferencia = 2)
-                       Assert.Equal({1, 480, 343903}, {nova.AnoCurricular, nova.CodigoCurso, nova.CodigoEscola})
-                       Assert.Equal(2, f.dgEscolas.Rows.Count)
-                       Assert.Equal("JI Teste", f.dgEscolas.Rows(1).Cells(f.dgtEscola.Index).Value)
-                   End Sub)
+        ' a vocational one (the grid lists only applications with a first preference): such an application is added,
+        ' a copy of Beatriz's header (same school, group and addresses) for another child and line.
+        Dim f = Abre(Candidatos(5, Sub(a)
+                                       Dim c As New CandidaturaCab
+                                       For Each p In GetType(CandidaturaCab).GetProperties().Where(Function(x) x.CanWrite)
+                                           p.SetValue(c, p.GetValue(a.Candidatura(1)))
+                                       Next
+                                       c.Id = 9101 : c.NumeroDeIdentificacao = "CC 399999990ZZ9" : c.NomeAluno = "Vasco Condicional Teste"
+                                       c.DataNascimento = New Date(2015, 11, 20) : c.IdMatriculaDoPortal = "M20219101"
+                                       c.LinhasCandidatura = New List(Of CandidaturaLinha) From {New CandidaturaLinha With {
+                                           .Id = 9201, .AnoCurricular = 5, .OrdemPreferencia = 1, .CodigoEscola = 343902,
+                                           .CodigoAgrupamento = 172376, .CodigoMunicipio = 1110, .CodigoCurso = 521, .CursoProfissional = True}}
+                                       a.Candidaturas.Add(c)
+                                   End Sub), "Vasco Condicional Teste")
+        Assert.True(f.btCondicional.Visible)
+        f.btCondicional.PerformClick()
+        Dim nova = NaCentral(9101).LinhasCandidatura.Single(Function(l) l.OrdemPreferencia = 2)
+        Assert.Equal({1, 480, 343903}, {nova.AnoCurricular, nova.CodigoCurso, nova.CodigoEscola})
+        Assert.Equal(2, f.dgEscolas.Rows.Count)
+        Assert.Equal("JI Teste", f.dgEscolas.Rows(1).Cells(f.dgtEscola.Index).Value)
     End Sub
 End Class
