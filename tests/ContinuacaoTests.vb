@@ -42,9 +42,8 @@ Public Class ContinuacaoTests
 
     ''' <summary>Puts Gonçalo's continuation application, opens the menu on the 1st year and returns the tab.</summary>
     Private Shared Function Separador() As MenuAlunosQueContinuam
-        Ambiente.Garantir()
-        Envia(Candidatura(Nothing, 5, 343902, 172376))
         menu = Ambiente.AbreMenu()
+        Envia(Candidatura(Nothing, 5, 343902, 172376))
         Ambiente.EscolheAno(menu, 5)
         EnsinoBasico.MyMsg.Mostradas.Clear()
         Return menu.tabAlunosContinuacao.Controls.OfType(Of MenuAlunosQueContinuam)().Single()

@@ -79,14 +79,17 @@ Public Class IrmaosTests
         Application.DoEvents()
         Assert.Equal("5,11,", UiJob9.Linha(7, 110).AnosFreqIrmaos)
 
-        Dim editor = AbreEditorDaLinha110()
+        f.Close()
+        Dim menu = Application.OpenForms.OfType(Of Form1)().Single().Controls.OfType(Of MenuCM)().Single()
+        menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single().cmbFiltros.SelectedValue = 0
+        Dim editor = AbreEditorDaLinha110(menu)
         Assert.Equal(Marta & "; " & Miguel, editor.txtNomeIrmao.Text)
         Assert.Equal({"ckb11", "ckb5"}, Marcadas(editor))
     End Sub
 
     ''' <summary>João's card from the candidates tab of year 14, then the help cell of line 110.</summary>
-    Private Shared Function AbreEditorDaLinha110() As JMunicipiosInserirEscolaCandidatura
-        Dim menu = Ambiente.AbreMenu()
+    Private Shared Function AbreEditorDaLinha110(Optional menu As MenuCM = Nothing) As JMunicipiosInserirEscolaCandidatura
+        If menu Is Nothing Then menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 14)
         Dim tab = menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
         UiJob9.Clica(tab.dgMatriculas, tab.dgtEditar.Index, UiJob9.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
