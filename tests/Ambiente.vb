@@ -90,4 +90,14 @@ Public NotInheritable Class Ambiente
         Next
         Application.DoEvents()
     End Sub
+
+    ''' <summary>Changes the central's store (e.g. opens a window, adds an application); the next Garantir puts the seed back.</summary>
+    Public Shared Sub AlteraCentral(altera As Action(Of Global.Central.Armazem))
+        Dim loja = Path.Combine(Pasta, "central.json")
+        Central.Stop()
+        Dim a = Global.Central.Armazem.Carrega(loja)
+        altera(a)
+        a.Grava(loja)
+        Central.Start()
+    End Sub
 End Class

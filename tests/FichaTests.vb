@@ -51,7 +51,7 @@ Public Class FichaTests
         EnsinoBasico.MyMsg.Mostradas.Clear()
         EnsinoBasico.MyMsg.Resposta = Function(p) True
         Dim m = Ambiente.AbreMenu()
-        If altera IsNot Nothing Then AlteraCentral(altera)
+        If altera IsNot Nothing Then Ambiente.AlteraCentral(altera)
         Ambiente.EscolheAno(m, idAno)
         Return m
     End Function
@@ -80,16 +80,6 @@ Public Class FichaTests
     Private Shared Function Mostrou(parte As String) As Boolean
         Return Ambiente.Espera(Function() EnsinoBasico.MyMsg.Mostradas.ToList().Any(Function(m) m.Contains(parte)))
     End Function
-
-    ''' <summary>Changes the central's store (the next test's Ambiente.Garantir puts the seed back).</summary>
-    Private Shared Sub AlteraCentral(altera As Action(Of Global.Central.Armazem))
-        Dim loja = Path.Combine(Ambiente.Pasta, "central.json")
-        Ambiente.Central.Stop()
-        Dim a = Global.Central.Armazem.Carrega(loja)
-        altera(a)
-        a.Grava(loja)
-        Ambiente.Central.Start()
-    End Sub
 
     <Fact>
     Public Sub AbreDasTresGrelhasPreenchidaESoGravaComAJanelaDeEdicaoDoAnoAberta()
@@ -190,7 +180,7 @@ Public Class FichaTests
         Assert.Equal(antes, NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 106).Validada)
 
         ' The central refuses an application with no line of this group (here taken away after the card opened).
-        AlteraCentral(Sub(a) a.Candidatura(4).LinhasCandidatura.RemoveAll(Function(l) l.Id = 106))
+        Ambiente.AlteraCentral(Sub(a) a.Candidatura(4).LinhasCandidatura.RemoveAll(Function(l) l.Id = 106))
         f.ckbValidada.Checked = True
         Assert.True(Mostrou("Não foi possível comunicar com a central do município"))
         Assert.False(f.ckbValidada.Checked)

@@ -101,7 +101,10 @@ Public Class IrmaosTests
 
     <Fact>
     Public Sub EscolheIrmaosDeUmaLinhaEDevolveOsAoEditor()
-        Dim editor = AbreEditorDaLinha110()
+        Dim menu = Ambiente.AbreMenu()
+        ' Line 110 is of the 10.º ano, whose editing window the seed keeps closed: opened, so that the editor can save.
+        Ambiente.AlteraCentral(Sub(a) a.Janelas.Single(Function(j) j.AnoLetivo = 2021 AndAlso j.AnoCurricular = 14).EdicaoAberta = True)
+        Dim editor = AbreEditorDaLinha110(menu)
         editor.btPesquisa.PerformClick()
         Dim p = Ambiente.Aberto(Of JPesquisaIrmaos)()
         Dim dg = UiJob9.Ctl(Of SWF.DataGridView)(p, "DG")
