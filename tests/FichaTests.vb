@@ -4,9 +4,9 @@ Imports InovarSisoDal.CentralCandidaturas
 Imports SWF = System.Windows.Forms
 
 ''' <summary>
-''' The application card (JMunicipiosFichaDeCandidatura) and its dialogs, opened from the grid cells. Seed pupils used
-''' (each by one job): Sofia, João, Leonor (opening); Rui (save, proofs, verified, postal code, not placed); Diogo
-''' (exclusion); Beatriz (deferral); Leonor (areas, option line, annotation); Catarina (course option, in a changed store).
+''' The application card (JMunicipiosFichaDeCandidatura) and its dialogs, opened from the grid cells as a user does, on the
+''' seeded databases and the central's seed store (put back at each menu opened). The central's windows in the seed: the
+''' 10.º ano (14) closed for editing and sending, the 6.º ano (10) closed for sending, every other year open.
 ''' </summary>
 Public Class FichaTests
     Implements IDisposable
