@@ -248,7 +248,7 @@ Public Class CandidaturasController
             Dim CEI As Boolean = DataRows.Try(Of Boolean)(rows.First, Matricula.Columns.CEI)
             Dim ReduzTurma As Boolean = DataRows.Try(rows.First, Matricula.Columns.ReduzTurma) = 1
             Dim EscalaoAbanoFamilia As Integer = DataRows.Try(rows.First, Matricula.Columns.EscalaoAbonoFamilia)
-            Dim AvaliacaoMatricula As Integer = DataRows.Try(rows.First, AvaliacaoMatriculaTurma.Columns.Fk_AvaliacaoMatricula)
+            Dim AvaliacaoMatricula As Integer = DataRows.Try(rows.First, AvaliacaoMatriculaTurma.Columns.Fk_AvaliacaoMatricula, 0)
 
             Dim Repetente As Boolean = False
 

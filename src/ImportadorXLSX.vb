@@ -761,7 +761,7 @@ Public Class ImportadorXLSX
         ' -1 keeps the IN list non-empty when no student was found.
         If Not distinctIdsAluno.Any Then distinctIdsAluno.Add(-1)
 
-        ' The query loads enrolments of students found by document, in the year from
+        ' The query loads enrolments of students found by document, in the year before
         ' GetAnoLetivoCentral, excluding situations 2 and 3.
         Dim availableMatriculasDoAnoAnterior = SQL.Q(BdItem.Servidor2,
             InovarDal.DALENSINOBASICO.DB.Select(Matricula.Columns.Fk_Aluno,
@@ -787,7 +787,7 @@ Public Class ImportadorXLSX
              & " Where " _
              & Turma.Columns.AnoLectivo _
              & " = " _
-             & SharedFunctions.GetAnoLetivoCentral.ToString() _
+             & (SharedFunctions.GetAnoLetivoCentral - 1).ToString() _
              & " And " _
              & Matricula.Columns.Fk_Aluno _
              & " in (" & String.Join(", ", distinctIdsAluno) & ") And " _

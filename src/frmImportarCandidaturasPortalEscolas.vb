@@ -130,8 +130,4 @@ Public Class frmImportarCandidaturasPortalEscolas
         Return ret
     End Function
 
-    Private Sub frmImportarCandidaturasPortalEscolas_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        RaiseEvent CandidaturasImportadas()
-    End Sub
-
 End Class

@@ -36,29 +36,31 @@ def linha(processo, estado, nome, documento, **mais):
 
 
 LINHAS = [
-    # a pupil the school does not know: last year's school from the sheet, escalão from the sheet
+    # a pupil the school does not know: last year's school and the escalão from the sheet
     linha("P2021100", "Submetida", "Carolina Nova Ramos", "39000001 1 ZZ1",
-          **{"Nome Completo EE": "Sandra Nova Ramos", "Endereco Residencia EE": "Rua Nova, 3",
-             "Postal Residencia EE": "4700-001", "Localidade Residencia EE": "Localidade Teste",
-             "Email EE": "sandra@exemplo.pt", "N Telemovel EE": "912000001", "Endereco Aluno": "Rua Nova, 3",
-             "Codigo Postal Aluno": "4700-001", "Localidade Aluno": "Localidade Teste",
-             "Codigo Escalao Abono Familia": "Escalão 3", "Nome Escola Sit Anterior": "Jardim de Infância do Vale",
-             "Codigo Escola Misi Sit Anterior": "344003", "Codigo Agrup Misi Sit Anterior": "172431"},
-          **opcao(1, "343902", "Escola Básica n.º 1 Teste", irmaos="Sim"), **opcao(2, "344002", "Escola Básica do Vale")),
-    # a pupil enrolled last year (pre-school, Tomás): schools by code, by name and a private one; late
-    linha("P2021101", "Submetida", "Tomás Conceição Gonçalves", "31000002 1 ZZ2",
-          **{"Matricula fora de prazo": "Sim", "Tipo Relacao": "Avó", "Nome Completo EE": "Rosa Gonçalves",
-             "Endereco Residencia EE": "Avenida do Mar, 90", "Postal Residencia EE": "4710-250",
-             "Localidade Residencia EE": "Aldeia do Vale", "Endereco Aluno": "Rua das Flores, 10",
-             "Codigo Postal Aluno": "4700-001", "Localidade Aluno": "Localidade Teste",
+          **{"Nascimento Aluno": "2009-05-05", "Nome Completo EE": "Sandra Nova Ramos",
+             "Endereco Residencia EE": "Rua Nova, 3", "Postal Residencia EE": "4700-001",
+             "Localidade Residencia EE": "Localidade Teste", "Email EE": "sandra@exemplo.pt",
+             "N Telemovel EE": "912000001", "Endereco Aluno": "Rua Nova, 3", "Codigo Postal Aluno": "4700-001",
+             "Localidade Aluno": "Localidade Teste", "Codigo Escalao Abono Familia": "Escalão 3",
+             "Nome Escola Sit Anterior": "Escola Básica do Vale", "Codigo Escola Misi Sit Anterior": "344002",
+             "Codigo Agrup Misi Sit Anterior": "172431", "Lingua Estrangeira 1": "LE II - Francês"},
+          **opcao(1, "343901", "Escola Básica e Secundária Teste", ano="7", irmaos="Sim"),
+          **opcao(2, "344001", "Escola Secundária do Vale", ano="7")),
+    # a pupil enrolled here last year (Diogo, 5.º ano, did not pass): schools by code, by name and a private one
+    linha("P2021101", "Submetida", "Diogo Ferreira Lopes", "31000005 4 ZZ5",
+          **{"Nascimento Aluno": "05/11/2009", "Matricula fora de prazo": "Sim", "Tipo Relacao": "Avó",
+             "Nome Completo EE": "Rosa Lopes", "Endereco Residencia EE": "Avenida do Mar, 90",
+             "Postal Residencia EE": "4710-250", "Localidade Residencia EE": "Aldeia do Vale",
+             "Endereco Aluno": "Rua Nova, 7", "Codigo Postal Aluno": "4710-250", "Localidade Aluno": "Aldeia do Vale",
              "Codigo Escalao Abono Familia": "Escalão A", "Necessidades Especificas": "Sim"},
-          **opcao(1, "999999", "Escola Básica do Vale"), **opcao(2, "343902", "Escola Básica n.º 1 Teste"),
-          **opcao(3, "1", "Colégio Teste")),
-    # annulled on the portal: its application is deleted
-    linha("P2021199", "Anulado", "Vasco Anulado Reis", "39000099 9 ZZ9", **opcao(1, "343902", "Escola Básica n.º 1 Teste")),
-    # an application for the 5.º ano only: not one for the year imported
-    linha("P2021102", "Submetida", "Rita Quinto Alves", "39000002 2 ZZ2",
-          **{"Nascimento Aluno": "2011-01-01"}, **opcao(1, "343901", "Escola Básica e Secundária Teste", ano="5")),
+          **opcao(1, "999999", "Escola Secundária do Vale", ano="7"),
+          **opcao(2, "343901", "Escola Básica e Secundária Teste", ano="7"), **opcao(3, "1", "Colégio Teste", ano="7")),
+    # annulled on the portal: its application, if any, is deleted
+    linha("P2021199", "Anulado", "Vasco Anulado Reis", "39000099 9 ZZ9",
+          **opcao(1, "343901", "Escola Básica e Secundária Teste", ano="7")),
+    # an application for the 1.º ano only: not one for the 7.º ano
+    linha("P2021102", "Submetida", "Rita Primeiro Alves", "39000002 2 ZZ2", **opcao(1, "343902", "Escola Básica n.º 1 Teste")),
 ]
 
 

@@ -15,7 +15,7 @@ Namespace InovarDal.DALMISI
         End Function
     End Class
 
-    ''' <summary>A public school (Escolas_MISI); Agrup_Id is its group's code, none for a school outside any group.</summary>
+    ''' <summary>A public school (Escolas_MISI); Agrup_Id is its group's code, 0 for a school outside any group (Agrup_IdHasValue False).</summary>
     Public Class Escolas_Misi
         Inherits RecordBase(Of Escolas_Misi)
 
@@ -73,11 +73,11 @@ Namespace InovarDal.DALMISI
             End Set
         End Property
 
-        Public Property Agrup_Id As Integer?
+        Public Property Agrup_Id As Integer
             Get
-                Return GetColumnValue(Of Integer?)("Agrup_ID")
+                Return GetColumnValue(Of Integer?)("Agrup_ID").GetValueOrDefault()
             End Get
-            Set(value As Integer?)
+            Set(value As Integer)
                 SetColumnValue("Agrup_ID", value)
             End Set
         End Property
@@ -93,7 +93,7 @@ Namespace InovarDal.DALMISI
 
         Public ReadOnly Property Agrup_IdHasValue As Boolean
             Get
-                Return Agrup_Id.HasValue
+                Return GetColumnValue(Of Integer?)("Agrup_ID").HasValue
             End Get
         End Property
 
@@ -110,7 +110,7 @@ Namespace InovarDal.DALMISI
         ''' <summary>The group's code; for a school outside any group, its own code.</summary>
         Public ReadOnly Property Cod_Agrupamento As Integer
             Get
-                Return If(Agrup_Id, Cod_Escola)
+                Return If(Agrup_IdHasValue, Agrup_Id, Cod_Escola)
             End Get
         End Property
 
