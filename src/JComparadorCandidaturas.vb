@@ -31,8 +31,7 @@ Public Class JComparadorCandidaturas
             ' Lines without a semicolon, such as blank lines, add no row.
             If l2.Length <> 1 Then
                 Dim rowNr As Integer
-                dgComparador.Rows.Add()
-                rowNr = dgComparador.Rows.Count - 1
+                rowNr = dgComparador.Rows.Add()
 
                 ' Each row must have no more fields than the header, or Cells(c) goes past the
                 ' last column.

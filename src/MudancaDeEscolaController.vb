@@ -55,7 +55,7 @@ Public Class MudancaDeEscolaController
             Dados.CodigoEscola = codMisi
             Dados.CodigoEscolaAntiga = linha.CodigoEscola
             Dados.CodigoMunicipio = cand.CodigoMunicipio
-            Dados.CodigoAgrupamento = cand.CodigoAgrupamentoMISIEnvio
+            Dados.CodigoAgrupamento = linha.CodigoAgrupamento
             Dados.AnosEscolariedadeDosIrmaos = linha.AnosFreqIrmaos
             Dados.NomeDosIrmaos = linha.NomesIrmaos
             Dados.IPSS = linha.FrequentouIpssDaArea

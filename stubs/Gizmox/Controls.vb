@@ -51,6 +51,16 @@ Namespace Gizmox.WebGUI.Forms
         Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
         Public Property CustomStyle As String = ""
         Public Property AllowDrag As Boolean
+
+        ''' <summary>Nothing is no text, as in Visual WebGUI (Mono's MaskedTextBox throws on it).</summary>
+        Public Overrides Property Text As String
+            Get
+                Return MyBase.Text
+            End Get
+            Set(value As String)
+                MyBase.Text = If(value, "")
+            End Set
+        End Property
     End Class
 
     Public Class CheckBox
