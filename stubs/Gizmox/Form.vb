@@ -20,8 +20,9 @@ Namespace Gizmox.WebGUI.Forms
         Public Shadows Function ShowDialog() As SWF.DialogResult
             Dim dono = FormAtivo()
             If dono IsNot Nothing Then
-                Owner = dono
-                ' Modal-like: bringing the owner forward brings the open dialog forward instead.
+                ' Not made the dialog's Owner: a Visual WebGUI dialog outlives the form that opened it (a result is
+                ' shown just before that form closes), while Windows Forms (Mono) takes an owned form down with it.
+                ' Modal-like: bringing the opener forward brings the open dialog forward instead.
                 Dim volta As EventHandler = Sub() If Visible Then Activate()
                 AddHandler dono.Activated, volta
                 AddHandler FormClosed, Sub() RemoveHandler dono.Activated, volta
