@@ -39,7 +39,7 @@ Public Class JGerarCandidaturasRepetentes
         lIDsComCandidatura = (From x In lCandidaturas Select x.NumeroDeIdentificacao).Distinct().ToList()
         ' Students already leaving are treated like those with an application and are also hidden;
         ' repeats across the two lists only matter to Contains, so they are harmless.
-        lIDsComCandidatura.AddRange((From x In ListaAlunosQueSaem Select x.cabecalhoCentral.NumeroDeIdentificacao).Distinct().ToList())
+        lIDsComCandidatura.AddRange((From x In ListaAlunosQueSaem Where x.cabecalhoCentral IsNot Nothing Select x.cabecalhoCentral.NumeroDeIdentificacao).Distinct().ToList())
 
         PreencheDG()
 

@@ -4,7 +4,7 @@ Imports RestSharp
 
 ''' <summary>
 ''' Jobs 2, 6, 7 and 8 of MenuCM's options combo: complaints, the comparator, the mass school change and the
-''' continuation applications. Each test makes its own applications in a curricular year the seed leaves empty.
+''' continuation applications. Tests that need applications send their own, in a curricular year the seed leaves empty.
 ''' </summary>
 Public Class OpcoesTests
 
@@ -12,7 +12,7 @@ Public Class OpcoesTests
     Private Shared Function Envia(nome As String, documento As String, ParamArray linhas As CandidaturaLinha()) As String
         Dim c As New CandidaturaCab With {.NomeAluno = nome, .NumeroDeIdentificacao = documento, .AnoLetivo = 2021, .CodigoMunicipio = 1110,
                                           .IdMatriculaDoPortal = "T-" & documento, .ImportadaDoPortal = True,
-                                          .DataNascimento = New Date(2010, 3, 1), .CodigoPostalAluno = "4700-001"}
+                                          .DataNascimento = New Date(2010, 3, 1)}
         c.LinhasCandidatura.AddRange(linhas)
         Return CentralCandidaturasService.EnviaCandidaturasV2(1110, 172376, {c}.ToList, 2021, "teste", Nothing).Single().Value
     End Function
@@ -49,8 +49,9 @@ Public Class OpcoesTests
     End Function
 
     ''' <summary>
-    ''' Option 2: the complaints of the Vale group against ours are listed; one is accepted (the área moves to
-    ''' the claimant's school), one contested, and the application of a third is opened.
+    ''' Option 2: two complaints of the Vale group against our school are listed; the application is opened from the
+    ''' first (its card loads though the application has no postal codes), that one is accepted (the área moves to the
+    ''' claimant's school) and the other contested.
     ''' </summary>
     <Fact>
     Public Sub ReclamacoesListaAceitaContestaEAbreACandidatura()
@@ -86,6 +87,29 @@ Public Class OpcoesTests
         alice = New CandidaturasController().getCandidaturaByID(alice.Id)
         Assert.Equal({1, 0}, alice.LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.SitInfluenciaMoradaResidenciaEncEduc))
         Assert.Equal({2, 1}, alice.LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.SitInfluenciaMoradaAluno))
+        Ambiente.FechaTudo()
+    End Sub
+
+    ''' <summary>
+    ''' A complaint the claimant withdrew after the list was read: the central refuses the decision, the row stays and
+    ''' the área stays with our school.
+    ''' </summary>
+    <Fact>
+    Public Sub ReclamacaoRetiradaNaoSaiDaLista()
+        Dim menu = Ambiente.AbreMenu()
+        Dim linhaNossa = Opcao(2, 12, 343901, 172376, 277)
+        linhaNossa.SitInfluenciaMoradaResidenciaEncEduc = 1
+        Envia("Bruno Retirado Sousa", "CC 39100002 2 ZZ2", Opcao(1, 12, 344001, 172431, 277), linhaNossa)
+        Dim pedido = New Dictionary(Of String, String) From {{"CodigoEscola", "344001"}, {"NumeroDeIdentificacao", "CC 39100002 2 ZZ2"}, {"AnoCurricular", "12"}}
+        PeloVale(Method.GET, "/api/areasinfluencia/SetReclamacaoResidenciaEE", pedido)
+        menu.cmbOpcoes.SelectedIndex = 2
+        Dim form = Ambiente.Aberto(Of JReclamacao)()
+        Assert.Equal(200, CInt(PeloVale(Method.GET, "/api/reclamacao/RemoveAreaInfluenciaEReclamacaoResidenciaEE", pedido).StatusCode))
+
+        ClicaCelula(form.dg, form.colAceitar.Index, Linha(form.dg, 1, "Bruno Retirado Sousa"))
+        Assert.Contains("Bruno Retirado Sousa", Nomes(form.dg, 1))
+        Dim bruno = DoAno(12, "Bruno Retirado Sousa")
+        Assert.Equal({0, 1}, bruno.LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.SitInfluenciaMoradaResidenciaEncEduc))
         Ambiente.FechaTudo()
     End Sub
 
@@ -202,7 +226,7 @@ Public Class OpcoesTests
     ''' <summary>
     ''' Option 8 for the 1.º ano: last year's pupils of that year who did not pass are listed (Gonçalo; Leonor
     ''' passed), filtered, all ticked and their continuation applications created; the tabs reload and say how
-    ''' many were sent. The application is deleted again at the end.
+    ''' many were sent.
     ''' </summary>
     <Fact>
     Public Sub CriaCandidaturasDeContinuacao()
@@ -222,25 +246,32 @@ Public Class OpcoesTests
         Assert.Equal(1, form.DG.Rows.Count)
         form.ckbAll.Checked = True
         form.btnGuardar.PerformClick()
-        Try
-            Assert.True(Ambiente.Espera(Function() form.IsDisposed))
-            Application.DoEvents()
-            Assert.Equal("Candidaturas enviadas com sucesso : 1", EnsinoBasico.MyMsg.Mostradas.Last())
-            Dim continuacao = CType(menu.tabAlunosContinuacao.Controls(0), MenuAlunosQueContinuam)
-            Assert.Contains("Gonçalo Lemos Barros", Nomes(continuacao.DG, 0))
-            Dim goncalo = New CandidaturasController().getCandidaturas(5).Single(Function(c) c.NumeroDeIdentificacao = "CC 31000017")
-            Assert.Equal({1017, 343902}, {goncalo.Processo, goncalo.CodigoEscolaAnoAnterior})
-            Assert.Equal("1:5:343902/172376/521", String.Join(" ", goncalo.LinhasCandidatura.Select(Function(l) $"{l.OrdemPreferencia}:{l.AnoCurricular}:{l.CodigoEscola}/{l.CodigoAgrupamento}/{l.CodigoCurso}")))
-        Finally
-            CentralCandidaturasService.ApagaCandidaturaDeContinuacao("CC 31000017", 2021, 172376, 1110, 5, "teste")
-            Ambiente.FechaTudo()
-        End Try
+        Assert.True(Ambiente.Espera(Function() form.IsDisposed))
+        Application.DoEvents()
+        Assert.Equal("Candidaturas enviadas com sucesso : 1", EnsinoBasico.MyMsg.Mostradas.Last())
+        Dim continuacao = CType(menu.tabAlunosContinuacao.Controls(0), MenuAlunosQueContinuam)
+        Assert.Contains("Gonçalo Lemos Barros", Nomes(continuacao.DG, 0))
+        Dim goncalo = New CandidaturasController().getCandidaturas(5).Single(Function(c) c.NumeroDeIdentificacao = "CC 31000017")
+        Assert.Equal({1017, 343902}, {goncalo.Processo, goncalo.CodigoEscolaAnoAnterior})
+        Assert.Equal("1:5:343902/172376/521", String.Join(" ", goncalo.LinhasCandidatura.Select(Function(l) $"{l.OrdemPreferencia}:{l.AnoCurricular}:{l.CodigoEscola}/{l.CodigoAgrupamento}/{l.CodigoCurso}")))
+        Ambiente.FechaTudo()
     End Sub
 
-    ''' <summary>Option 8 while the central's sending window of the 10.º ano is closed: the refusal is reported.</summary>
+    ''' <summary>
+    ''' Option 8 for the 2.º ano, which Leonor leaves under a provisional id (found by her process number, with no
+    ''' central application read): the window opens, with nobody to list. For the 10.º ano, whose sending window is
+    ''' closed: the central's refusal is reported.
+    ''' </summary>
     <Fact>
-    Public Sub CandidaturasDeContinuacaoComACentralFechada()
+    Public Sub CandidaturasDeContinuacaoComQuemSaiOuACentralFechada()
         Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 6)
+        FechaReclamacoes()
+        menu.cmbOpcoes.SelectedIndex = 8
+        Assert.Equal(0, Ambiente.Aberto(Of JGerarCandidaturasRepetentes)().DG.Rows.Count)
+        Ambiente.FechaTudo()
+
+        menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 14)
         FechaReclamacoes()
         EnsinoBasico.MyMsg.Mostradas.Clear()
