@@ -202,7 +202,8 @@ Public Class OpcoesTests
 
     ''' <summary>
     ''' Option 7 acts on the tab in view: nothing on the leaving tab; on the continuation tab, its own
-    ''' applications (Leonor's continuation application of the 2.º ano, second preference at the Escola Básica n.º 1).
+    ''' applications (Leonor's continuation application of the 2.º ano, second preference at the Escola Básica n.º 1),
+    ''' and nothing is changed until a destination is chosen.
     ''' </summary>
     <Fact>
     Public Sub MudancaDeEscolaSegueOSeparador()
@@ -220,6 +221,11 @@ Public Class OpcoesTests
         form.cmbEscola.SelectedValue = 343902
         Assert.Equal({"Leonor Matos Fonseca"}, Nomes(form.DG, 2))
         Assert.Equal({"2"}, Nomes(form.DG, 3))
+        ' no destination chosen: nothing is sent
+        EnsinoBasico.MyMsg.Mostradas.Clear()
+        form.btGuardar.PerformClick()
+        Assert.Equal({"Não selecionou uma escola destino."}, EnsinoBasico.MyMsg.Mostradas)
+        Assert.False(form.IsDisposed)
         Ambiente.FechaTudo()
     End Sub
 
