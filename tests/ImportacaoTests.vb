@@ -5,7 +5,7 @@ Imports MiniExcelLibs
 
 ''' <summary>
 ''' Job 1 of the options combo: importing the portal's applications from its .xlsx export
-''' (tests/PortalEscolas.xlsx, written by tests/PortalEscolas.py) for the 7.º ano (id 11), a year with no seeded applications.
+''' (tests/PortalEscolas.xlsx) for the 7.º ano (id 11), a year with no seeded applications.
 ''' </summary>
 Public Class ImportacaoTests
     Private Const Ano7 As Integer = 11
