@@ -7,7 +7,7 @@ cd "$(dirname "$0")/.."
 dotnet build CentralMatriculas.slnx -nologo -v q -clp:ErrorsOnly || { echo "0 passed, 1 failed"; exit 1; }
 xml="$(mktemp -t xunit-XXXXXX.xml)"
 pkgs="$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //; s:/*$::')"
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$pkgs/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
+timeout 2400 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$pkgs/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
   tests/bin/Debug/net48/Tests.dll -noshadow -parallel none -xml "$xml" "$@"
 rc=$?
 read -r p f < <(grep -o '<assembly [^>]*>' "$xml" 2>/dev/null \
