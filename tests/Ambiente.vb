@@ -84,6 +84,34 @@ Public NotInheritable Class Ambiente
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Raises a protected On... of a control (a grid's CellClick, a panel's Click, a link's LinkClicked).</summary>
+    Public Shared Sub Invoca(c As Object, metodo As String, e As EventArgs)
+        Dim t = c.GetType()
+        Dim m As Reflection.MethodInfo = Nothing
+        While m Is Nothing
+            m = t.GetMethod(metodo, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly)
+            t = t.BaseType
+        End While
+        m.Invoke(c, {e})
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>Clicks (or double-clicks) a grid cell as the user does.</summary>
+    Public Shared Sub Clica(grelha As DataGridView, coluna As Integer, linha As Integer, Optional duplo As Boolean = False)
+        grelha.CurrentCell = grelha.Rows(linha).Cells(coluna)
+        Invoca(grelha, If(duplo, "OnCellDoubleClick", "OnCellClick"), New DataGridViewCellEventArgs(coluna, linha))
+    End Sub
+
+    ''' <summary>Index of the first row whose cell in that column holds the text.</summary>
+    Public Shared Function Linha(grelha As DataGridView, coluna As Integer, texto As String) As Integer
+        Return grelha.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(coluna).Value) = texto).Index
+    End Function
+
+    ''' <summary>A control of a form by its designer name (for the forms whose fields are private).</summary>
+    Public Shared Function Ctl(Of T As Control)(f As Control, nome As String) As T
+        Return CType(f.Controls.Find(nome, True).First(), T)
+    End Function
+
     Public Shared Sub FechaTudo()
         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
             f.Close()

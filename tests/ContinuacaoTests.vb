@@ -51,7 +51,7 @@ Public Class ContinuacaoTests
 
     ''' <summary>The edit cell of Gonçalo's row.</summary>
     Private Shared Function Abre(tab As MenuAlunosQueContinuam) As JExclusaoDaSeriacao
-        UiJob9.Clica(tab.DG, tab.dgtEditar.Index, UiJob9.Fila(tab.DG, Nome))
+        Ambiente.Clica(tab.DG, tab.dgtEditar.Index, UiJob9.Fila(tab.DG, Nome))
         Return Ambiente.Aberto(Of JExclusaoDaSeriacao)()
     End Function
 

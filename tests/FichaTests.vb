@@ -21,31 +21,6 @@ Public Class FichaTests
         Next
     End Sub
 
-    Private Shared Sub Clica(grelha As SWF.DataGridView, coluna As Integer, linha As Integer, Optional duplo As Boolean = False)
-        grelha.CurrentCell = grelha.Rows(linha).Cells(coluna)
-        Invoca(grelha, If(duplo, "OnCellDoubleClick", "OnCellClick"), New SWF.DataGridViewCellEventArgs(coluna, linha))
-    End Sub
-
-    ''' <summary>Raises a protected On... of a control (a panel's Click, a link's LinkClicked).</summary>
-    Private Shared Sub Invoca(c As Object, metodo As String, e As EventArgs)
-        Dim t = c.GetType()
-        Dim m As MethodInfo = Nothing
-        While m Is Nothing
-            m = t.GetMethod(metodo, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.DeclaredOnly)
-            t = t.BaseType
-        End While
-        m.Invoke(c, {e})
-        Application.DoEvents()
-    End Sub
-
-    Private Shared Function Linha(grelha As SWF.DataGridView, coluna As Integer, texto As String) As Integer
-        Return grelha.Rows.Cast(Of SWF.DataGridViewRow)().Single(Function(r) CStr(r.Cells(coluna).Value) = texto).Index
-    End Function
-
-    Private Shared Function Ctl(Of T As SWF.Control)(f As SWF.Control, nome As String) As T
-        Return DirectCast(f.Controls.Find(nome, True).Single(), T)
-    End Function
-
     ''' <summary>Opens the menu (the central back at its seed), changes the central's store if asked, picks the year.</summary>
     Private Shared Function Menu(idAno As Integer, Optional altera As Action(Of Global.Central.Armazem) = Nothing) As MenuCM
         EnsinoBasico.MyMsg.Mostradas.Clear()
@@ -65,7 +40,7 @@ Public Class FichaTests
         Dim antes = Application.OpenForms.OfType(Of JMunicipiosFichaDeCandidatura)().ToList()
         antes.ForEach(Sub(f) f.Close())
         Ambiente.Espera(Function() antes.All(Function(f) f.IsDisposed))
-        Clica(cand.dgMatriculas, cand.dgtEditar.Index, Linha(cand.dgMatriculas, cand.dgtNome.Index, nome))
+        Ambiente.Clica(cand.dgMatriculas, cand.dgtEditar.Index, Ambiente.Linha(cand.dgMatriculas, cand.dgtNome.Index, nome))
         Return Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
     End Function
 
@@ -97,14 +72,14 @@ Public Class FichaTests
 
         ' Continuation tab: the edit cell of an application imported from the portal opens the card.
         Dim cont = Menu(14).tabAlunosContinuacao.Controls.OfType(Of MenuAlunosQueContinuam)().Single()
-        Clica(cont.DG, cont.dgtEditar.Index, Linha(cont.DG, cont.dgtNome.Index, "João Conceição Gonçalves"))
+        Ambiente.Clica(cont.DG, cont.dgtEditar.Index, Ambiente.Linha(cont.DG, cont.dgtNome.Index, "João Conceição Gonçalves"))
         f = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
         Assert.Equal("João Conceição Gonçalves", f.txtNomeAluno.Text)
         Assert.False(f.btnGuardar.Enabled)
 
         ' Leaving tab, 5.º ano (open window): a double click opens it read-only.
         Dim sai = Menu(9).tabAlunoSaida.Controls.OfType(Of MenuAlunosQueSaem)().Single()
-        Clica(sai.DG, 0, Linha(sai.DG, 0, "Rui Pedro Antunes"), duplo:=True)
+        Ambiente.Clica(sai.DG, 0, Ambiente.Linha(sai.DG, 0, "Rui Pedro Antunes"), duplo:=True)
         f = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
         Assert.Equal("Rui Pedro Antunes", f.txtNomeAluno.Text)
         Assert.False(f.Enabled)
@@ -119,7 +94,7 @@ Public Class FichaTests
         Dim f = Abre(cand, "Rui Pedro Antunes")
         Assert.True(f.btnGuardar.Enabled)
         ' Reduz turma is ticked but no proof is stored yet: the link says so.
-        Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
+        Ambiente.Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
         Assert.True(Mostrou("Não foi possivel recuperar o anexo"))
         f.CKBReduzTurma.Checked = False
         Assert.False(f.lblRTP.Visible)
@@ -138,7 +113,7 @@ Public Class FichaTests
         Dim entregue = Path.Combine(Path.GetFullPath("ficheiros"), "rtp-rui.pdf")
         File.Delete(entregue)
         f = Abre(cand, "Rui Pedro Antunes")
-        Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
+        Ambiente.Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
         Assert.Equal(File.ReadAllBytes(prova), File.ReadAllBytes(entregue))
     End Sub
 
@@ -166,7 +141,7 @@ Public Class FichaTests
         Assert.Equal("pei-diogo.pdf", CentralCandidaturasService.GetFile("/api/candidaturas/GetRTP/5").Item1)
         ' The candidates grid shows the row as excluded.
         Dim cand = Ambiente.Aberto(Of Form1)().Controls.OfType(Of MenuCM)().Single().TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
-        Dim r = cand.dgMatriculas.Rows(Linha(cand.dgMatriculas, cand.dgtNome.Index, "Diogo Ferreira Lopes"))
+        Dim r = cand.dgMatriculas.Rows(Ambiente.Linha(cand.dgMatriculas, cand.dgtNome.Index, "Diogo Ferreira Lopes"))
         Assert.Equal(Drawing.Color.LightPink, r.DefaultCellStyle.BackColor)
     End Sub
 
@@ -216,8 +191,8 @@ Public Class FichaTests
         f.btnAreaInfluencia.PerformClick()
         Dim a = Ambiente.Aberto(Of JEditarAreasInfluencia)()
         ' Row 0 is the first preference, of another group: read-only. Row 1 is the own school.
-        Clica(a.dg, a.colRA.Index, 0)
-        Clica(a.dg, a.colRA.Index, 1)
+        Ambiente.Clica(a.dg, a.colRA.Index, 0)
+        Ambiente.Clica(a.dg, a.colRA.Index, 1)
         Assert.Equal("Área de influência", a.dg.Rows(1).Cells(a.colRA.Index).Value)
         Assert.Equal({0, 1}, NaCentral(10).LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.SitInfluenciaMoradaAluno))
         a.Close()
@@ -226,7 +201,7 @@ Public Class FichaTests
 
         f.btnAreaInfluencia.PerformClick()
         a = Ambiente.Aberto(Of JEditarAreasInfluencia)()
-        Clica(a.dg, a.colRA.Index, 1)
+        Ambiente.Clica(a.dg, a.colRA.Index, 1)
         Assert.True(Ambiente.Espera(Function() NaCentral(10).LinhasCandidatura.Single(Function(l) l.Id = 116).SitInfluenciaMoradaAluno = 0))
         Assert.True(Ambiente.Espera(Function() CStr(a.dg.Rows(1).Cells(a.colRA.Index).Value) = "Marcar"))
     End Sub
@@ -241,7 +216,7 @@ Public Class FichaTests
                                           pergunta = p
                                           Return False
                                       End Function
-        Clica(a.dg, a.colEEE.Index, 1)
+        Ambiente.Clica(a.dg, a.colEEE.Index, 1)
         Assert.True(Ambiente.Espera(Function() pergunta IsNot Nothing))
         Assert.Contains("'4730-120' não foi detetado", pergunta)
         Assert.Equal(0, NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 106).SitInfluenciaMoradaTrabalhoEncEduc)
@@ -250,16 +225,16 @@ Public Class FichaTests
     <Fact>
     Public Sub EditaALinhaComIrmaosEncontradosPeloProcesso()
         Dim f = AbreFicha(6, "Leonor Matos Fonseca")
-        Clica(f.dgEscolas, f.dgtImagem.Index, 1)
+        Ambiente.Clica(f.dgEscolas, f.dgtImagem.Index, 1)
         Dim e = Ambiente.Aberto(Of JMunicipiosInserirEscolaCandidatura)()
         e.btPesquisa.PerformClick()
         Dim p = Ambiente.Aberto(Of JPesquisaIrmaos)()
-        Ctl(Of SWF.TextBox)(p, "txtProcesso").Text = "1003"
-        Ctl(Of SWF.Button)(p, "btAdd").PerformClick()
-        Ctl(Of SWF.Button)(p, "btnAreaInfluencia").PerformClick()
+        Ambiente.Ctl(Of SWF.TextBox)(p, "txtProcesso").Text = "1003"
+        Ambiente.Ctl(Of SWF.Button)(p, "btAdd").PerformClick()
+        Ambiente.Ctl(Of SWF.Button)(p, "btnAreaInfluencia").PerformClick()
         Assert.Equal("Inês Conceição Gonçalves", e.txtNomeIrmao.Text)
-        Assert.True(Ctl(Of SWF.CheckBox)(e, "ckb4").Checked)
-        Ctl(Of SWF.Button)(e, "btnEnviar").PerformClick()
+        Assert.True(Ambiente.Ctl(Of SWF.CheckBox)(e, "ckb4").Checked)
+        Ambiente.Ctl(Of SWF.Button)(e, "btnEnviar").PerformClick()
         Dim r = Ambiente.Aberto(Of EnsinoBasico.JErrosProgressBar)()
         Assert.Contains("atualizada com sucesso", r.Erro)
         Dim l = NaCentral(10).LinhasCandidatura.Single(Function(x) x.Id = 116)
@@ -273,7 +248,7 @@ Public Class FichaTests
     Public Sub SinalizaNaoColocadoNumaLinhaDeAgrupamentoForaDaLista()
         Dim f = AbreFicha(9, "Rui Pedro Antunes")
         ' Row 0: the first preference, of group 999001, which is not in SharedFunctions.ListaAgrupamentos.
-        Clica(f.dgEscolas, f.dgtImagem.Index, 0)
+        Ambiente.Clica(f.dgEscolas, f.dgtImagem.Index, 0)
         Dim s = Ambiente.Aberto(Of JSinalizarNaoColocado)()
         s.ckbNaoColocado.Checked = True
         s.btnGuardar.PerformClick()
@@ -288,7 +263,7 @@ Public Class FichaTests
         Dim f = Abre(cand, "Leonor Matos Fonseca")
         Assert.True(f.pnlAnotacao.Visible)
         Assert.Equal("Sem anotações", f.ToolTip1.GetToolTip(f.pnlAnotacao))
-        Invoca(f.pnlAnotacao, "OnClick", EventArgs.Empty)
+        Ambiente.Invoca(f.pnlAnotacao, "OnClick", EventArgs.Empty)
         Dim c = f.Controls.OfType(Of ctrlAnotacao)().Single()
         c.txtAnotacao.Text = "  Confirmar morada com o EE  "
         c.btnGuardar.PerformClick()
@@ -297,7 +272,7 @@ Public Class FichaTests
         Assert.Equal("Confirmar morada com o EE", NaCentral(10).Anotacoes)
         f = Abre(cand, "Leonor Matos Fonseca")
         Assert.Equal("Com anotações", f.ToolTip1.GetToolTip(f.pnlAnotacao))
-        Invoca(f.pnlAnotacao, "OnClick", EventArgs.Empty)
+        Ambiente.Invoca(f.pnlAnotacao, "OnClick", EventArgs.Empty)
         Assert.Equal("Confirmar morada com o EE", f.Controls.OfType(Of ctrlAnotacao)().Single().txtAnotacao.Text)
     End Sub
 

@@ -39,11 +39,6 @@ Public Class ImportacaoTests
         Return Global.Central.Armazem.Carrega(Path.Combine(Ambiente.Pasta, "central.json"))
     End Function
 
-    Private Shared Sub Clica(lnk As LinkLabel)
-        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance) _
-            .Invoke(lnk, {New LinkLabelLinkClickedEventArgs(New LinkLabel.Link(0, 1))})
-    End Sub
-
     <Fact>
     Public Sub ImportaAsCandidaturasDoPortalPeloMenu()
         Dim menu = Ambiente.AbreMenu()
@@ -54,7 +49,7 @@ Public Class ImportacaoTests
         Dim avisos = 0
         AddHandler form.CandidaturasImportadas, Sub() avisos += 1
 
-        Clica(form.lnkXml)
+        Ambiente.Invoca(form.lnkXml, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(New LinkLabel.Link(0, 1)))
         Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Nothing
 
         Dim resultado = Ambiente.Aberto(Of EnsinoBasico.JErrosProgressBar)()

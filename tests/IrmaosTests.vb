@@ -17,7 +17,7 @@ Public Class IrmaosTests
         Dim tab = menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
         tab.cmbFiltros.SelectedValue = 3
         Application.DoEvents()
-        UiJob9.Clica(tab.dgMatriculas, tab.dgtEditar.Index, UiJob9.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
+        Ambiente.Clica(tab.dgMatriculas, tab.dgtEditar.Index, UiJob9.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
         Return Ambiente.Aberto(Of JIrmaosGeral)()
     End Function
 
@@ -35,18 +35,18 @@ Public Class IrmaosTests
     <Fact>
     Public Sub RevisaIrmaosEscolaAEscola()
         Dim f = AbreRevisao()
-        Dim dg = UiJob9.Ctl(Of SWF.DataGridView)(f, "DG")
+        Dim dg = Ambiente.Ctl(Of SWF.DataGridView)(f, "DG")
         Assert.StartsWith("1/2 - Escola Básica e Secundária Teste", f.lblCandAtual.Text)
-        Assert.Equal("João Conceição Gonçalves", UiJob9.Ctl(Of SWF.TextBox)(f, "txtAluno").Text)
+        Assert.Equal("João Conceição Gonçalves", Ambiente.Ctl(Of SWF.TextBox)(f, "txtAluno").Text)
         ' found by the two surnames, in the vocational database; João himself is not offered
         Assert.Equal({"1014|" & Miguel & "|11º TGEI2"}, UiJob9.Linhas(dg, 1, 2, 3))
 
-        UiJob9.Ctl(Of SWF.TextBox)(f, "txtProcesso").Text = "1006"
-        UiJob9.Ctl(Of SWF.Button)(f, "btAdd").PerformClick()
+        Ambiente.Ctl(Of SWF.TextBox)(f, "txtProcesso").Text = "1006"
+        Ambiente.Ctl(Of SWF.Button)(f, "btAdd").PerformClick()
         Assert.Equal({"1006|" & Marta, "1014|" & Miguel}, UiJob9.Linhas(dg, 1, 2))
         Assert.True(CBool(dg.Rows(0).Cells(0).Value))
         Marca(dg, 1006, 1014)
-        UiJob9.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
+        Ambiente.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
         Application.DoEvents()
 
         Assert.StartsWith("2/2 - Escola Secundária do Vale", f.lblCandAtual.Text)
@@ -60,22 +60,22 @@ Public Class IrmaosTests
         Assert.StartsWith("1/2", f.lblCandAtual.Text)
         Assert.Equal({"True|1014"}, UiJob9.Linhas(dg, 0, 1))
         Marca(dg)
-        UiJob9.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
+        Ambiente.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
         f.btAntes.PerformClick()
         Assert.Equal({"False|1014"}, UiJob9.Linhas(dg, 0, 1))
         Marca(dg, 1014)
-        UiJob9.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
+        Ambiente.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
         Assert.Equal({1014}, UiJob9.Linha(7, 110).ProcessosDosIrmaos)
     End Sub
 
     <Fact>
     Public Sub AnosDaRevisaoVoltamAMarcarAsCaixasDoEditorDaLinha()
         Dim f = AbreRevisao()
-        Dim dg = UiJob9.Ctl(Of SWF.DataGridView)(f, "DG")
-        UiJob9.Ctl(Of SWF.TextBox)(f, "txtProcesso").Text = "1006"
-        UiJob9.Ctl(Of SWF.Button)(f, "btAdd").PerformClick()
+        Dim dg = Ambiente.Ctl(Of SWF.DataGridView)(f, "DG")
+        Ambiente.Ctl(Of SWF.TextBox)(f, "txtProcesso").Text = "1006"
+        Ambiente.Ctl(Of SWF.Button)(f, "btAdd").PerformClick()
         Marca(dg, 1006, 1014)
-        UiJob9.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
+        Ambiente.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
         Application.DoEvents()
         Assert.Equal("5,11,", UiJob9.Linha(7, 110).AnosFreqIrmaos)
 
@@ -92,10 +92,10 @@ Public Class IrmaosTests
         If menu Is Nothing Then menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 14)
         Dim tab = menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
-        UiJob9.Clica(tab.dgMatriculas, tab.dgtEditar.Index, UiJob9.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
+        Ambiente.Clica(tab.dgMatriculas, tab.dgtEditar.Index, UiJob9.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
         Dim ficha = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
         Dim linha = ficha.dgEscolas.Rows.Cast(Of SWF.DataGridViewRow)().First(Function(r) CType(r.Tag, CandidaturaLinha).Id = 110)
-        UiJob9.Clica(ficha.dgEscolas, ficha.dgtImagem.Index, linha.Index)
+        Ambiente.Clica(ficha.dgEscolas, ficha.dgtImagem.Index, linha.Index)
         Return Ambiente.Aberto(Of JMunicipiosInserirEscolaCandidatura)()
     End Function
 
@@ -107,18 +107,18 @@ Public Class IrmaosTests
         Dim editor = AbreEditorDaLinha110(menu)
         editor.btPesquisa.PerformClick()
         Dim p = Ambiente.Aberto(Of JPesquisaIrmaos)()
-        Dim dg = UiJob9.Ctl(Of SWF.DataGridView)(p, "DG")
-        Assert.Equal("João Conceição Gonçalves", UiJob9.Ctl(Of SWF.TextBox)(p, "txtAluno").Text)
+        Dim dg = Ambiente.Ctl(Of SWF.DataGridView)(p, "DG")
+        Assert.Equal("João Conceição Gonçalves", Ambiente.Ctl(Of SWF.TextBox)(p, "txtAluno").Text)
         Assert.Contains("1014|" & Miguel & "|11º TGEI2", UiJob9.Linhas(dg, 1, 2, 3))
         Marca(dg, 1014)
-        UiJob9.Ctl(Of SWF.Button)(p, "btnAreaInfluencia").PerformClick()
+        Ambiente.Ctl(Of SWF.Button)(p, "btnAreaInfluencia").PerformClick()
         Application.DoEvents()
 
         Assert.False(p.Visible)
         Assert.Equal(Miguel, editor.txtNomeIrmao.Text)
         Assert.Equal({"ckb11"}, Marcadas(editor))
         ' saved with the line
-        UiJob9.Ctl(Of SWF.Button)(editor, "btnEnviar").PerformClick()
+        Ambiente.Ctl(Of SWF.Button)(editor, "btnEnviar").PerformClick()
         Application.DoEvents()
         Dim l = UiJob9.Linha(7, 110)
         Assert.Equal(Miguel, l.NomesIrmaos)
@@ -129,13 +129,13 @@ Public Class IrmaosTests
     <Fact>
     Public Sub ProcuraPorProcessoSoNaEscolaENavegaDentroDosLimites()
         Dim f = AbreRevisao()
-        Dim dg = UiJob9.Ctl(Of SWF.DataGridView)(f, "DG")
+        Dim dg = Ambiente.Ctl(Of SWF.DataGridView)(f, "DG")
         Dim antes = dg.Rows.Count
         EnsinoBasico.MyMsg.Mostradas.Clear()
         ' not a number; Inês (1003) was at another school of the group; nobody has 9999
         For Each processo In {"abc", "1003", "9999"}
-            UiJob9.Ctl(Of SWF.TextBox)(f, "txtProcesso").Text = processo
-            UiJob9.Ctl(Of SWF.Button)(f, "btAdd").PerformClick()
+            Ambiente.Ctl(Of SWF.TextBox)(f, "txtProcesso").Text = processo
+            Ambiente.Ctl(Of SWF.Button)(f, "btAdd").PerformClick()
         Next
         Assert.Equal({"Processo inválido.", "Processo inválido.", "Processo inválido."}, EnsinoBasico.MyMsg.Mostradas)
         Assert.Equal(antes, dg.Rows.Count)
@@ -166,18 +166,6 @@ End Class
 
 ''' <summary>Small UI steps the sibling and continuation tests share.</summary>
 Friend Module UiJob9
-    ''' <summary>Clicks a grid cell as the user does (raises CellClick).</summary>
-    Sub Clica(dg As SWF.DataGridView, coluna As Integer, linha As Integer)
-        GetType(SWF.DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic) _
-            .Invoke(dg, {New SWF.DataGridViewCellEventArgs(coluna, linha)})
-        Application.DoEvents()
-    End Sub
-
-    ''' <summary>A control of a form by its designer name (for the forms whose fields are private).</summary>
-    Function Ctl(Of T As SWF.Control)(f As SWF.Control, nome As String) As T
-        Return CType(f.Controls.Find(nome, True).First(), T)
-    End Function
-
     ''' <summary>Index of the first row with a cell holding this text.</summary>
     Function Fila(dg As SWF.DataGridView, texto As String) As Integer
         Return dg.Rows.Cast(Of SWF.DataGridViewRow)().First(Function(r) r.Cells.Cast(Of SWF.DataGridViewCell)().Any(Function(c) Equals(c.Value, texto))).Index

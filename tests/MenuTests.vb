@@ -156,9 +156,7 @@ Public Class MenuTests
         Dim menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 5)
         Dim cand = Candidatos(menu), dg = cand.dgMatriculas
-        dg.CurrentCell = dg.Rows(0).Cells(cand.dgtEditar.Index)
-        GetType(System.Windows.Forms.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance) _
-            .Invoke(dg, {New DataGridViewCellEventArgs(cand.dgtEditar.Index, 0)})
+        Ambiente.Clica(dg, cand.dgtEditar.Index, 0)
         Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)().Close()
         Application.DoEvents()
 
@@ -200,9 +198,7 @@ Public Class MenuTests
 
         Dim lista = Function(coluna As Integer, entrada As String) As String()
                         Dim zip = Ficheiro("colocados.zip")
-                        docs.DG.CurrentCell = docs.DG.Rows(1).Cells(coluna)
-                        GetType(System.Windows.Forms.DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance) _
-                            .Invoke(docs.DG, {New DataGridViewCellEventArgs(coluna, 1)})
+                        Ambiente.Clica(docs.DG, coluna, 1)
                         Using arquivo = ZipFile.OpenRead(zip), leitor As New StreamReader(arquivo.GetEntry(entrada).Open())
                             Return leitor.ReadToEnd().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
                         End Using

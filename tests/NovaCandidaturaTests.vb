@@ -28,11 +28,6 @@ Public Class NovaCandidaturaTests
         Return menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas).Single()
     End Function
 
-    Private Shared Sub Clica(g As DataGridView, col As DataGridViewColumn, row As Integer)
-        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(g, {New DataGridViewCellEventArgs(col.Index, row)})
-        Application.DoEvents()
-    End Sub
-
     Private Shared Function Mensagens() As String
         Application.DoEvents()
         Dim m = String.Join(" | ", EnsinoBasico.MyMsg.Mostradas)
@@ -91,11 +86,11 @@ Public Class NovaCandidaturaTests
             Opcao(f, 172431, 344002)
             Opcao(f, 172376, 343901)
             Assert.Equal("1:343902,2:344002,3:343901", Opcoes(f))
-            Clica(f.dgEscolas, f.dgtUp, 2)
-            Clica(f.dgEscolas, f.dgtDown, 0)
+            Ambiente.Clica(f.dgEscolas, f.dgtUp.Index, 2)
+            Ambiente.Clica(f.dgEscolas, f.dgtDown.Index, 0)
             Assert.Equal("1:343901,2:343902,3:344002", Opcoes(f))
-            Clica(f.dgEscolas, f.dgtApagar, 2)
-            Clica(f.dgEscolas, f.dgtEditar, 1)
+            Ambiente.Clica(f.dgEscolas, f.dgtApagar.Index, 2)
+            Ambiente.Clica(f.dgEscolas, f.dgtEditar.Index, 1)
             Dim a = Ambiente.Aberto(Of JAdicionarEscolaCandidatura)()
             Assert.Equal({172376, 343902, 521}, {CInt(a.cmbAgrupamento.SelectedValue), CInt(a.cmbEscola.SelectedValue), CInt(a.cmbCurso.SelectedValue)})
             Assert.True(CBool(a.dg.Rows(0).Cells(a.ckb.Index).Value))

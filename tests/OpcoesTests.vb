@@ -38,16 +38,6 @@ Public Class OpcoesTests
         Return New CandidaturasController().getCandidaturas(anoC).FirstOrDefault(Function(c) c.NomeAluno = nome)
     End Function
 
-    Private Shared Sub ClicaCelula(dg As DataGridView, coluna As Integer, linha As Integer)
-        GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.NonPublic Or BindingFlags.Instance) _
-            .Invoke(dg, {New DataGridViewCellEventArgs(coluna, linha)})
-        Application.DoEvents()
-    End Sub
-
-    Private Shared Function Linha(dg As DataGridView, coluna As Integer, texto As String) As Integer
-        Return dg.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(coluna).Value) = texto).Index
-    End Function
-
     ''' <summary>
     ''' Option 2: two complaints of the Vale group against our school are listed; the application is opened from the
     ''' first (its card loads though the application has no postal codes), that one is accepted (the área moves to the
@@ -70,16 +60,16 @@ Public Class OpcoesTests
         menu.cmbOpcoes.SelectedIndex = 2
         Dim form = Ambiente.Aberto(Of JReclamacao)()
         Assert.Equal(2, form.dg.Rows.Cast(Of DataGridViewRow).Count(Function(r) CStr(r.Cells(1).Value) = "Alice Reclamada Silva"))
-        Dim primeira = Linha(form.dg, 1, "Alice Reclamada Silva")
+        Dim primeira = Ambiente.Linha(form.dg, 1, "Alice Reclamada Silva")
         Assert.Equal("Agrupamento de Escolas do Vale" & vbNewLine & "Escola Secundária do Vale", form.dg.Rows(primeira).Cells(3).Value)
 
-        ClicaCelula(form.dg, form.colConsultar.Index, primeira)
+        Ambiente.Clica(form.dg, form.colConsultar.Index, primeira)
         Dim ficha = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
         Assert.Equal(alice.Id, ficha.candidatura.Id)
         ficha.Close()
 
-        ClicaCelula(form.dg, form.colAceitar.Index, Linha(form.dg, 1, "Alice Reclamada Silva"))
-        ClicaCelula(form.dg, form.colManter.Index, Linha(form.dg, 1, "Alice Reclamada Silva"))
+        Ambiente.Clica(form.dg, form.colAceitar.Index, Ambiente.Linha(form.dg, 1, "Alice Reclamada Silva"))
+        Ambiente.Clica(form.dg, form.colManter.Index, Ambiente.Linha(form.dg, 1, "Alice Reclamada Silva"))
         Assert.DoesNotContain(form.dg.Rows.Cast(Of DataGridViewRow), Function(r) CStr(r.Cells(1).Value) = "Alice Reclamada Silva")
         Assert.DoesNotContain(New ReclamacaoController().Reclamacoes, Function(r) r.Nome = "Alice Reclamada Silva")
 
@@ -106,7 +96,7 @@ Public Class OpcoesTests
         Dim form = Ambiente.Aberto(Of JReclamacao)()
         Assert.Equal(200, CInt(PeloVale(Method.GET, "/api/reclamacao/RemoveAreaInfluenciaEReclamacaoResidenciaEE", pedido).StatusCode))
 
-        ClicaCelula(form.dg, form.colAceitar.Index, Linha(form.dg, 1, "Bruno Retirado Sousa"))
+        Ambiente.Clica(form.dg, form.colAceitar.Index, Ambiente.Linha(form.dg, 1, "Bruno Retirado Sousa"))
         Assert.Contains("Bruno Retirado Sousa", Nomes(form.dg, 1))
         Dim bruno = DoAno(12, "Bruno Retirado Sousa")
         Assert.Equal({0, 1}, bruno.LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.SitInfluenciaMoradaResidenciaEncEduc))
