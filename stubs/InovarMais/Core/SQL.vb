@@ -10,6 +10,7 @@ Imports System.Runtime.CompilerServices
 Imports System.Text
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
+Imports InovarMais.Core.Extensions
 Imports InovarMais.Core.[Shared]
 
 Namespace InovarMais.Core
@@ -182,12 +183,7 @@ Namespace InovarMais.Core
 
             Public Overrides Function Invoke(args() As Object) As Object
                 If args Is Nothing OrElse args.Length = 0 OrElse args(0) Is Nothing OrElse TypeOf args(0) Is DBNull Then Return DBNull.Value
-                Dim texto = Convert.ToString(args(0), CultureInfo.InvariantCulture).Normalize(NormalizationForm.FormD)
-                Dim r As New StringBuilder(texto.Length)
-                For Each c In texto
-                    If CharUnicodeInfo.GetUnicodeCategory(c) <> UnicodeCategory.NonSpacingMark Then r.Append(c)
-                Next
-                Return r.ToString().Normalize(NormalizationForm.FormC).ToLowerInvariant()
+                Return Convert.ToString(args(0), CultureInfo.InvariantCulture).StripAccents().ToLowerInvariant()
             End Function
         End Class
 

@@ -1,8 +1,9 @@
 ' Stand-in for the maker's InovarServices library (GLOBAL_): general helpers - text case and comparison form, age,
 ' identity-document types, the Portuguese tax number (NIF) check and a tolerant conversion.
 Imports System.Globalization
-Imports System.Text
 Imports InovarMais.Core
+Imports InovarMais.Core.Extensions
+Imports InovarMais.Core.Extensions.Data
 Imports InovarMais.Core.[Shared]
 
 Namespace InovarServices.GLOBAL_
@@ -19,12 +20,7 @@ Namespace InovarServices.GLOBAL_
         ''' <summary>The text without accents, in capitals, with runs of white space made one space and the ends trimmed.</summary>
         Public Function NormComp(s As String) As String
             If s Is Nothing Then Return ""
-            Dim sb As New StringBuilder()
-            For Each c In s.Normalize(NormalizationForm.FormD)
-                If CharUnicodeInfo.GetUnicodeCategory(c) <> UnicodeCategory.NonSpacingMark Then sb.Append(c)
-            Next
-            Dim partes = sb.ToString().Normalize(NormalizationForm.FormC).ToUpperInvariant().Split(CType(Nothing, Char()), StringSplitOptions.RemoveEmptyEntries)
-            Return String.Join(" ", partes)
+            Return String.Join(" ", s.StripAccents().ToUpperInvariant().Split(CType(Nothing, Char()), StringSplitOptions.RemoveEmptyEntries))
         End Function
 
         ''' <summary>Age in completed years on the date referencia (the birthday counts from its own day).</summary>
@@ -63,14 +59,8 @@ Namespace InovarServices.GLOBAL_
 
         ''' <summary>v converted to T; ifCant when v is missing (Nothing, DBNull) or cannot be converted.</summary>
         Public Function TryGetValue(Of T)(v As Object, ifCant As T) As T
-            If v Is Nothing OrElse IsDBNull(v) Then Return ifCant
-            If TypeOf v Is T Then Return DirectCast(v, T)
-            Try
-                Dim destino = If(Nullable.GetUnderlyingType(GetType(T)), GetType(T))
-                Return DirectCast(Convert.ChangeType(v, destino, CultureInfo.InvariantCulture), T)
-            Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is FormatException OrElse TypeOf ex Is OverflowException
-                Return ifCant
-            End Try
+            Dim r As T
+            Return If(Conversao.Tenta(v, r), r, ifCant)
         End Function
 
     End Class
