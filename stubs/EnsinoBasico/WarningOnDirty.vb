@@ -129,17 +129,15 @@ Namespace EnsinoBasico
             Return Nothing
         End Function
 
-        ' CustomTemplate is a Visual WebGUI property (the skin of a control); read and written by name so
-        ' that any control type that has it works.
+        ' CustomTemplate is a Visual WebGUI property (the skin of a control), on the stand-in's controls that have it.
         Private Shared Function LeTemplate(c As Control) As String
-            Dim p = c.GetType().GetProperty("CustomTemplate")
-            If p Is Nothing OrElse Not p.CanRead Then Return Nothing
-            Return TryCast(p.GetValue(c, Nothing), String)
+            Dim t = TryCast(c, Gizmox.WebGUI.Forms.ICustomTemplate)
+            Return If(t Is Nothing, Nothing, t.CustomTemplate)
         End Function
 
         Private Shared Sub EscreveTemplate(c As Control, template As String)
-            Dim p = c.GetType().GetProperty("CustomTemplate")
-            If p IsNot Nothing AndAlso p.CanWrite AndAlso p.PropertyType Is GetType(String) Then p.SetValue(c, template, Nothing)
+            Dim t = TryCast(c, Gizmox.WebGUI.Forms.ICustomTemplate)
+            If t IsNot Nothing Then t.CustomTemplate = template
         End Sub
 
     End Class
