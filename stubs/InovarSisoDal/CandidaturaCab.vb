@@ -72,29 +72,36 @@ Namespace InovarSisoDal.CentralCandidaturas
             Return String.Join(", ", {morada, local}.Where(Function(s) Not String.IsNullOrWhiteSpace(s)).Select(Function(s) s.Trim()))
         End Function
 
-        ' Another preference (OrdemPreferencia <> ordem) already has the área de influência of that address.
+        ' Another preference (OrdemPreferencia <> ordem), in the agrupamento when one is given, already has the área de
+        ' influência of that address.
+        Private Function OutraPreferenciaComArea(ordem As Integer, codigoAgrupamento As Integer?, situacao As Func(Of CandidaturaLinha, Integer)) As Boolean
+            Return LinhasCandidatura.Any(Function(l) l.OrdemPreferencia <> ordem AndAlso
+                                             (codigoAgrupamento Is Nothing OrElse l.CodigoAgrupamento = codigoAgrupamento.Value) AndAlso
+                                             situacao(l) = 1)
+        End Function
+
         Public Function TenhoAreaDefinidaMoradaTrabalhoEENoutraPreferencia(ordem As Integer) As Boolean
-            Return LinhasCandidatura.Any(Function(l) l.OrdemPreferencia <> ordem AndAlso l.SitInfluenciaMoradaTrabalhoEncEduc = 1)
+            Return OutraPreferenciaComArea(ordem, Nothing, Function(l) l.SitInfluenciaMoradaTrabalhoEncEduc)
         End Function
 
         Public Function TenhoAreaDefinidaMoradaTrabalhoEENoutraPreferenciaNoAgrupamento(ordem As Integer, codigoAgrupamento As Integer) As Boolean
-            Return LinhasCandidatura.Any(Function(l) l.OrdemPreferencia <> ordem AndAlso l.CodigoAgrupamento = codigoAgrupamento AndAlso l.SitInfluenciaMoradaTrabalhoEncEduc = 1)
+            Return OutraPreferenciaComArea(ordem, codigoAgrupamento, Function(l) l.SitInfluenciaMoradaTrabalhoEncEduc)
         End Function
 
         Public Function TenhoAreaDefinidaMoradaResidenciaEENoutraPreferencia(ordem As Integer) As Boolean
-            Return LinhasCandidatura.Any(Function(l) l.OrdemPreferencia <> ordem AndAlso l.SitInfluenciaMoradaResidenciaEncEduc = 1)
+            Return OutraPreferenciaComArea(ordem, Nothing, Function(l) l.SitInfluenciaMoradaResidenciaEncEduc)
         End Function
 
         Public Function TenhoAreaDefinidaMoradaResidenciaEENoutraPreferenciaNoAgrupamento(ordem As Integer, codigoAgrupamento As Integer) As Boolean
-            Return LinhasCandidatura.Any(Function(l) l.OrdemPreferencia <> ordem AndAlso l.CodigoAgrupamento = codigoAgrupamento AndAlso l.SitInfluenciaMoradaResidenciaEncEduc = 1)
+            Return OutraPreferenciaComArea(ordem, codigoAgrupamento, Function(l) l.SitInfluenciaMoradaResidenciaEncEduc)
         End Function
 
         Public Function TenhoAreaDefinidaMoradaAlunoNoutraPreferencia(ordem As Integer) As Boolean
-            Return LinhasCandidatura.Any(Function(l) l.OrdemPreferencia <> ordem AndAlso l.SitInfluenciaMoradaAluno = 1)
+            Return OutraPreferenciaComArea(ordem, Nothing, Function(l) l.SitInfluenciaMoradaAluno)
         End Function
 
         Public Function TenhoAreaDefinidaMoradaAlunoNoutraPreferenciaNoAgrupamento(ordem As Integer, codigoAgrupamento As Integer) As Boolean
-            Return LinhasCandidatura.Any(Function(l) l.OrdemPreferencia <> ordem AndAlso l.CodigoAgrupamento = codigoAgrupamento AndAlso l.SitInfluenciaMoradaAluno = 1)
+            Return OutraPreferenciaComArea(ordem, codigoAgrupamento, Function(l) l.SitInfluenciaMoradaAluno)
         End Function
 
     End Class
