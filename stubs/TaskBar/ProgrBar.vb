@@ -53,13 +53,13 @@ Namespace TaskBar
                      End Sub)
         End Sub
 
-        ''' <summary>Moves the bar to value and shows the message; data, when not empty, is passed on by DataReceived.</summary>
+        ''' <summary>Moves the bar to value and shows the message; DataReceived is raised when data is not empty.</summary>
         Public Sub ReportProgress(value As Integer, data As String, message As String)
             NaJanela(Sub()
                          _barra.Value = Math.Max(_barra.Minimum, Math.Min(_barra.Maximum, value))
                          _mensagem.Text = message
-                         RaiseEvent ProgressBarValueChanged(Me, New MProgressValueEventArgs(value, message))
-                         If Not String.IsNullOrEmpty(data) Then RaiseEvent DataReceived(Me, New MDataReceivedEventArgs(data))
+                         RaiseEvent ProgressBarValueChanged(Me, New MProgressValueEventArgs())
+                         If Not String.IsNullOrEmpty(data) Then RaiseEvent DataReceived(Me, New MDataReceivedEventArgs())
                      End Sub)
         End Sub
 
@@ -93,28 +93,14 @@ Namespace TaskBar
 
     End Class
 
-    ''' <summary>Progress reported by the task: the bar's value and the message shown.</summary>
+    ''' <summary>Progress reported by the task (the program's handler reads nothing from it).</summary>
     Public Class MProgressValueEventArgs
         Inherits EventArgs
-
-        Public Sub New(value As Integer, message As String)
-            Me.Value = value
-            Me.Message = message
-        End Sub
-
-        Public ReadOnly Property Value As Integer
-        Public ReadOnly Property Message As String
     End Class
 
-    ''' <summary>Data passed on by the task.</summary>
+    ''' <summary>Data passed on by the task (the program's handler reads nothing from it).</summary>
     Public Class MDataReceivedEventArgs
         Inherits EventArgs
-
-        Public Sub New(data As String)
-            Me.Data = data
-        End Sub
-
-        Public ReadOnly Property Data As String
     End Class
 
 End Namespace
