@@ -223,6 +223,60 @@ Public Class FichaTests
     End Sub
 
     <Fact>
+    Public Sub AreaDeInfluenciaMudaDeEscolaNoAgrupamentoEReclamaDaDeOutroAgrupamento()
+        ' Leonor gets a third preference at another own school (343901); the pupil's área is at the own 343902 (line 116),
+        ' the guardian's residence área at the other group's 344002 (line 115).
+        Dim f = Abre(Candidatos(6, Sub(a)
+                                       Dim c = a.Candidatura(10)
+                                       c.LinhasCandidatura.Single(Function(l) l.Id = 116).SitInfluenciaMoradaAluno = 1
+                                       c.LinhasCandidatura.Single(Function(l) l.Id = 115).SitInfluenciaMoradaResidenciaEncEduc = 1
+                                       c.LinhasCandidatura.Add(New CandidaturaLinha With {.Id = 9301, .AnoCurricular = 6, .OrdemPreferencia = 3,
+                                           .CodigoEscola = 343901, .CodigoAgrupamento = 172376, .CodigoMunicipio = 1110, .CodigoCurso = 521, .AnoLetivo = 2021})
+                                   End Sub), "Leonor Matos Fonseca")
+        f.btnAreaInfluencia.PerformClick()
+        Dim d = Ambiente.Aberto(Of JEditarAreasInfluencia)()
+        ' Move: the central refuses a second área; the own group's other school gives it up and this one takes it.
+        Ambiente.Clica(d.dg, d.colRA.Index, 2)
+        Dim linhas = NaCentral(10).LinhasCandidatura
+        Assert.Equal({0, 1}, {linhas.Single(Function(l) l.Id = 116).SitInfluenciaMoradaAluno, linhas.Single(Function(l) l.Id = 9301).SitInfluenciaMoradaAluno})
+        Assert.Equal("Área de influência", d.dg.Rows(2).Cells(d.colRA.Index).Value)
+
+        ' Complaint: another group's school holds the área; the prompt answered Yes files the complaint against it.
+        Dim pergunta As String = Nothing
+        EnsinoBasico.MyMsg.Resposta = Function(p)
+                                          pergunta = p
+                                          Return True
+                                      End Function
+        Ambiente.Clica(d.dg, d.colREE.Index, 1)
+        Assert.True(Ambiente.Espera(Function() NaCentral(10).LinhasCandidatura.Single(Function(l) l.Id = 116).SitInfluenciaMoradaResidenciaEncEduc = 2))
+        Assert.Equal("Não é possivel atribuir-lhe área de influência. Deseja reclamar?", pergunta)
+        Assert.Equal(1, NaCentral(10).LinhasCandidatura.Single(Function(l) l.Id = 115).SitInfluenciaMoradaResidenciaEncEduc)
+        Dim r = Global.Central.Armazem.Carrega(Path.Combine(Ambiente.Pasta, "central.json")).Reclamacoes.Single(Function(x) x.IDCandidatura = 10)
+        Assert.Equal({343902, 172431, 344002, 1}, {r.CodigoEscolaReclama, r.CodigoAgrupamentoReclamado, r.CodigoEscolaReclamada, r.TipoMorada})
+        Assert.Equal(Global.Central.EstadoReclamacao.Pendente, r.Estado)
+    End Sub
+
+    <Fact>
+    Public Sub PreSelecaoMarcadaNaLinhaEDepoisRemovida()
+        ' Rafael's line is of a vocational course, where the editor enables pre-selection; made visible in the candidates tab.
+        Dim f = Abre(Candidatos(15, Sub(a) a.Candidatura(14).CandidaturaManual = True), "Rafael Gaspar Teixeira")
+        Ambiente.Clica(f.dgEscolas, f.dgtImagem.Index, 0)
+        Dim e = Ambiente.Aberto(Of JMunicipiosInserirEscolaCandidatura)()
+        Assert.True(e.ckbPreSelecionado.Enabled)
+        e.Activate()
+        e.ckbPreSelecionado.Focus()
+        Ambiente.Espera(Function() e.ckbPreSelecionado.Focused)
+        e.ckbPreSelecionado.Checked = True
+        Assert.True(Mostrou("Pré-seleção da linha de candidatura feita com sucesso."))
+        Assert.True(NaCentral(14).LinhasCandidatura.Single(Function(l) l.Id = 120).ColocadaPorForcaMaior)
+        Assert.Equal("Sim", f.dgEscolas.Rows(0).Cells(f.dgtPS.Index).Value)
+
+        e.ckbPreSelecionado.Checked = False
+        Assert.True(Mostrou("Remoção da pré-seleção da linha de candidatura feita com sucesso."))
+        Assert.False(NaCentral(14).LinhasCandidatura.Single(Function(l) l.Id = 120).ColocadaPorForcaMaior)
+    End Sub
+
+    <Fact>
     Public Sub EditaALinhaComIrmaosEncontradosPeloProcesso()
         Dim f = AbreFicha(6, "Leonor Matos Fonseca")
         Ambiente.Clica(f.dgEscolas, f.dgtImagem.Index, 1)
