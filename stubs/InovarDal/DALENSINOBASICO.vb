@@ -71,12 +71,6 @@ Namespace InovarDal.DALENSINOBASICO
             LoadByKey(keyID)
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
         Public Property Fk_EncarregadoEducacao As Integer
             Get
                 Return GetColumnValue(Of Integer)("FK_EncarregadoEducacao")
@@ -120,12 +114,6 @@ Namespace InovarDal.DALENSINOBASICO
         Public Sub New()
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
     End Class
 
     ''' <summary>An enrolment's assessment in a class (M_AvaliacaoMatriculaTurma).</summary>
@@ -157,12 +145,6 @@ Namespace InovarDal.DALENSINOBASICO
         Public Sub New()
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
     End Class
 
     ''' <summary>A course (C_Curso); Codigo_Interno is the course's code.</summary>
@@ -190,12 +172,6 @@ Namespace InovarDal.DALENSINOBASICO
         Public Sub New(keyID As Object)
             LoadByKey(keyID)
         End Sub
-
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
 
         Public Property Codigo_Interno As Integer
             Get
@@ -230,12 +206,6 @@ Namespace InovarDal.DALENSINOBASICO
         Public Sub New()
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
     End Class
 
     ''' <summary>A class's curricular offer (M_OfertaCurricular).</summary>
@@ -261,12 +231,6 @@ Namespace InovarDal.DALENSINOBASICO
         Public Sub New()
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
     End Class
 
     ''' <summary>A curricular matrix of a course (C_MatrizCurricular).</summary>
@@ -291,12 +255,6 @@ Namespace InovarDal.DALENSINOBASICO
         Public Sub New()
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
     End Class
 
     ''' <summary>A subject (C_Disciplina).</summary>
@@ -314,12 +272,6 @@ Namespace InovarDal.DALENSINOBASICO
 
         Public Sub New()
         End Sub
-
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
 
         Public Property Pk_Disciplina As Integer
             Get

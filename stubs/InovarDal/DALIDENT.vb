@@ -45,12 +45,6 @@ Namespace InovarDal.DALIDENT
             LoadByParam(columnName, columnValue)
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
         Public Property Pk_IdentAluno As Integer
             Get
                 Return GetColumnValue(Of Integer)("PK_IdentAluno")
@@ -135,12 +129,6 @@ Namespace InovarDal.DALIDENT
         Public Sub New()
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
     End Class
 
     ''' <summary>A school of the group (D_EscolasAgrupamento); CodigoEscolaMISI is its code in Escolas_MISI, as text.</summary>
@@ -165,12 +153,6 @@ Namespace InovarDal.DALIDENT
         Public Sub New(keyID As Object)
             LoadByKey(keyID)
         End Sub
-
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
 
         Public Property Pk_EscolaAgrupamento As Integer
             Get

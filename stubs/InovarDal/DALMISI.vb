@@ -40,12 +40,6 @@ Namespace InovarDal.DALMISI
             LoadByParam(columnName, columnValue)
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
         Public Property Pk_EscolaMISI As Integer
             Get
                 Return GetColumnValue(Of Integer)("PK_EscolaMISI")
@@ -137,12 +131,6 @@ Namespace InovarDal.DALMISI
             LoadByParam(columnName, columnValue)
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
         Public Property Codigo As String
             Get
                 Return GetColumnValue(Of String)("Codigo")
@@ -185,12 +173,6 @@ Namespace InovarDal.DALMISI
         Public Sub New(columnName As String, columnValue As Object)
             LoadByParam(columnName, columnValue)
         End Sub
-
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
 
         Public Property Pk_AgrupamentoMISI As Integer
             Get
@@ -253,12 +235,6 @@ Namespace InovarDal.DALMISI
             LoadByParam(columnName, columnValue)
         End Sub
 
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
-
         Public Property Concelho As String
             Get
                 Return GetColumnValue(Of String)("Concelho")
@@ -285,12 +261,6 @@ Namespace InovarDal.DALMISI
         Public Sub New(keyID As Object)
             LoadByKey(keyID)
         End Sub
-
-        Friend Overrides ReadOnly Property Tabela As TableSchema.Table
-            Get
-                Return Schema
-            End Get
-        End Property
 
         Public Property Codigo As String
             Get

@@ -21,8 +21,12 @@ Namespace SubSonic
         Private ReadOnly valores As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Private _isNew As Boolean = True
 
-        ''' <summary>The table this record type reads.</summary>
-        Friend MustOverride ReadOnly Property Tabela As TableSchema.Table
+        ''' <summary>The table this record type reads: the Shared Schema of the entity class.</summary>
+        Friend ReadOnly Property Tabela As TableSchema.Table
+            Get
+                Return CType(GetType(T).GetProperty("Schema").GetValue(Nothing), TableSchema.Table)
+            End Get
+        End Property
 
         ''' <summary>True until the record is loaded from the database.</summary>
         Public ReadOnly Property IsNew As Boolean
