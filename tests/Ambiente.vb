@@ -112,6 +112,13 @@ Public NotInheritable Class Ambiente
         Return CType(f.Controls.Find(nome, True).First(), T)
     End Function
 
+    ''' <summary>Where SendFile writes this file (the PastaFicheiros setting), with any earlier copy removed.</summary>
+    Public Shared Function Ficheiro(nome As String) As String
+        Dim caminho = Path.GetFullPath(Path.Combine(Configuration.ConfigurationManager.AppSettings("PastaFicheiros"), nome))
+        If File.Exists(caminho) Then File.Delete(caminho)
+        Return caminho
+    End Function
+
     Public Shared Sub FechaTudo()
         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
             f.Close()

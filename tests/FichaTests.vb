@@ -110,8 +110,7 @@ Public Class FichaTests
         Assert.Equal(File.ReadAllBytes(prova), anexo.Item2)
 
         ' Opened again, the link fetches the stored proof and hands it over.
-        Dim entregue = Path.Combine(Path.GetFullPath("ficheiros"), "rtp-rui.pdf")
-        File.Delete(entregue)
+        Dim entregue = Ambiente.Ficheiro("rtp-rui.pdf")
         f = Abre(cand, "Rui Pedro Antunes")
         Ambiente.Invoca(f.lblRTP, "OnLinkClicked", New SWF.LinkLabelLinkClickedEventArgs(f.lblRTP.Links(0)))
         Assert.Equal(File.ReadAllBytes(prova), File.ReadAllBytes(entregue))

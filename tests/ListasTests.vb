@@ -7,17 +7,12 @@ Imports System.IO
 ''' </summary>
 Public Class ListasTests
 
-    Private Shared Function Caminho(ficheiro As String) As String
-        Return Path.Combine(Path.GetFullPath(ConfigurationManager.AppSettings("PastaFicheiros")), ficheiro)
-    End Function
-
     ''' <summary>
     ''' Picks the option in cmbOpcoes, runs antes (the option's own dialog), clicks "Imprimir" in PrePrint, pumps until
     ''' SendFile has written the file and returns its lines split into fields (the stand-in writes CSV).
     ''' </summary>
     Private Shared Function Imprime(menu As MenuCM, opcao As Integer, ficheiro As String, Optional antes As Action = Nothing) As List(Of String())
-        Dim c = Caminho(ficheiro)
-        If File.Exists(c) Then File.Delete(c)
+        Dim c = Ambiente.Ficheiro(ficheiro)
         menu.cmbOpcoes.SelectedIndex = opcao
         Application.DoEvents()
         If antes IsNot Nothing Then antes()

@@ -27,12 +27,6 @@ Public Class MenuTests
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(menu.txtFiltro, {New KeyEventArgs(Keys.Enter)})
     End Sub
 
-    Private Shared Function Ficheiro(nome As String) As String
-        Dim caminho = Path.GetFullPath(Path.Combine(Configuration.ConfigurationManager.AppSettings("PastaFicheiros"), nome))
-        If File.Exists(caminho) Then File.Delete(caminho)
-        Return caminho
-    End Function
-
     <Fact>
     Public Sub EscolherOAnoPreencheOsTresSeparadoresEOZeroLimpa()
         Dim menu = Ambiente.AbreMenu()
@@ -174,7 +168,7 @@ Public Class MenuTests
     Public Sub ExportarCandidaturasEAlunosQueSaemParaExcel()
         Dim menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 9)
-        Dim candidaturas = Ficheiro("Candidaturas.xls"), saem = Ficheiro("AlunosQueSaem.xls")
+        Dim candidaturas = Ambiente.Ficheiro("Candidaturas.xls"), saem = Ambiente.Ficheiro("AlunosQueSaem.xls")
 
         Candidatos(menu).btExcel.PerformClick()
         menu.TabControl1.SelectedTab = menu.tabAlunoSaida
@@ -197,7 +191,7 @@ Public Class MenuTests
         Assert.Equal({"Ensino Pré-Escolar", "1.º Ano, Ensino Básico"}, Coluna(docs.DG, 0))
 
         Dim lista = Function(coluna As Integer, entrada As String) As String()
-                        Dim zip = Ficheiro("colocados.zip")
+                        Dim zip = Ambiente.Ficheiro("colocados.zip")
                         Ambiente.Clica(docs.DG, coluna, 1)
                         Using arquivo = ZipFile.OpenRead(zip), leitor As New StreamReader(arquivo.GetEntry(entrada).Open())
                             Return leitor.ReadToEnd().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
