@@ -24,7 +24,7 @@ Partial Class Form1
         'Form1
         '
         Me.FormBorderStyle = Gizmox.WebGUI.Forms.FormBorderStyle.Sizable
-        Me.Size = New System.Drawing.Size(957, 550)
+        Me.Size = New System.Drawing.Size(1000, 550)
         Me.Text = "Form1"
         Me.ResumeLayout(false)
 

@@ -22,7 +22,7 @@ Public Class Form1
         menu = New MenuCM
         ' Docking at the top makes the menu span the full width of the form.
         menu.Dock = Gizmox.WebGUI.Forms.DockStyle.Top
-        menu.PopulateForm(1, 1110, 2021, 172376, False, "asdasd")
+        menu.PopulateForm(1, 1110, 2020, 172376, True, "asdasd")
         Me.Controls.Add(menu)
 
     End Sub

@@ -71,7 +71,7 @@ Public Class MenuCM
         ' The child controls are built only once. Later refreshes reuse them and only re-attach
         ' them to their tabs.
         If Me.ctrlCandidatos Is Nothing Then
-            ctrlCandidatos = New MunicipiosCentralMatriculas With {.Dock = DockStyle.Bottom}
+            ctrlCandidatos = New MunicipiosCentralMatriculas With {.Dock = DockStyle.Fill}
             ' preencheOfertas is handed over as the callback that fills the offer combo with the
             ' list loaded by ctrlCandidatos.
             Me.ctrlCandidatos.Populate _
@@ -79,13 +79,13 @@ Public Class MenuCM
         End If
 
         If Me.ctrlQueSaem Is Nothing Then
-            ctrlQueSaem = New MenuAlunosQueSaem With {.Dock = DockStyle.Bottom}
+            ctrlQueSaem = New MenuAlunosQueSaem With {.Dock = DockStyle.Fill}
             ctrlQueSaem.Populate(cmbAno.SelectedValue)
         End If
 
 
         If Me.ctrlQueContinuam Is Nothing Then
-            ctrlQueContinuam = New MenuAlunosQueContinuam With {.Dock = DockStyle.Bottom}
+            ctrlQueContinuam = New MenuAlunosQueContinuam With {.Dock = DockStyle.Fill}
             ctrlQueContinuam.Populate(cmbAno.SelectedValue)
         End If
 

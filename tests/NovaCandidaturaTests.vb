@@ -3,8 +3,8 @@ Imports InovarSisoDal.CentralCandidaturas
 
 ''' <summary>
 ''' The manual application (MenuCM "Candidatura manual" → JAddCandidatura) and the course change in secondary
-''' (candidates tab → JCandidaturasMudancaCurso). Both buttons show only in an Inovar session, so the menu is built
-''' as a host builds it, with the school's current year (2020: the central's 2021 applications are for the next year).
+''' (candidates tab → JCandidaturasMudancaCurso). Both buttons show only in an Inovar session, the one Form1 opens, with
+''' the school's current year (2020: the central's 2021 applications are for the next year).
 ''' </summary>
 Public Class NovaCandidaturaTests
 
@@ -12,14 +12,7 @@ Public Class NovaCandidaturaTests
         Function() Global.Central.Armazem.Carrega(IO.Path.Combine(Ambiente.Pasta, "central.json"))
 
     Private Shared Function MenuInovar() As MenuCM
-        Ambiente.AbreMenu()
-        Ambiente.FechaTudo()
-        Dim host As New Gizmox.WebGUI.Forms.Form With {.Width = 1200, .Height = 800}
-        Dim menu As New MenuCM With {.Dock = Gizmox.WebGUI.Forms.DockStyle.Top}
-        menu.PopulateForm(1, 1110, 2020, 172376, True, "secretaria")
-        host.Controls.Add(menu)
-        host.Show()
-        Application.DoEvents()
+        Dim menu = Ambiente.AbreMenu()
         EnsinoBasico.MyMsg.Mostradas.Clear()
         Return menu
     End Function
@@ -69,6 +62,7 @@ Public Class NovaCandidaturaTests
         Try
             Dim menu = MenuInovar()
             Ambiente.EscolheAno(menu, 6)
+            Assert.True(menu.btnNovasCandidaturas.Visible)
             menu.btnNovasCandidaturas.PerformClick()
             Dim f = Ambiente.Aberto(Of JAddCandidatura)()
             Assert.EndsWith("PARA 2021/2022", f.Text)
@@ -119,11 +113,6 @@ Public Class NovaCandidaturaTests
     <Fact>
     Public Sub CandidaturaManualRecusaCamposEmFaltaNifInvalidoEOpcaoSemEscola()
         Try
-            ' Outside an Inovar session (Form1, a group other than 1105158) neither button shows.
-            Dim m0 = Ambiente.AbreMenu()
-            Assert.False(m0.btnNovasCandidaturas.Visible)
-            Assert.False(Candidatos(m0).btnNovasCandidaturas.Visible)
-
             Dim menu = MenuInovar()
             Ambiente.EscolheAno(menu, 6)
             Dim antes = Loja().Candidaturas.Count
@@ -158,6 +147,7 @@ Public Class NovaCandidaturaTests
         Try
             Dim menu = MenuInovar()
             Ambiente.EscolheAno(menu, 15)
+            Assert.True(Candidatos(menu).btnNovasCandidaturas.Visible)
             Candidatos(menu).btnNovasCandidaturas.PerformClick()
             Dim f = Ambiente.Aberto(Of JCandidaturasMudancaCurso)()
             f.txtProcesso.Text = "1010"

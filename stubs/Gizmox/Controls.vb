@@ -89,15 +89,40 @@ Namespace Gizmox.WebGUI.Forms
         Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
     End Class
 
+    ''' <summary>
+    ''' A Visual WebGUI panel without a colour of its own is transparent: the controls under it show through, while it
+    ''' still takes the clicks over its area. Here it paints the sibling controls it lies over, and again when they change.
+    ''' </summary>
     Public Class Panel
         Inherits SWF.Panel
 
         Public Property BorderColor As BorderColor
         Public Property BorderWidth As BorderWidth
+        Private ReadOnly _vistos As New HashSet(Of SWF.Control)
 
         Protected Overrides Sub OnPaint(e As SWF.PaintEventArgs)
             MyBase.OnPaint(e)
             Bordas.Pinta(e.Graphics, ClientRectangle, BorderColor, BorderWidth)
+        End Sub
+
+        Protected Overrides Sub OnPaintBackground(e As SWF.PaintEventArgs)
+            MyBase.OnPaintBackground(e)
+            If Parent Is Nothing OrElse BackColor <> Parent.BackColor Then Return
+            For i = Parent.Controls.Count - 1 To Parent.Controls.GetChildIndex(Me) + 1 Step -1
+                Dim c = Parent.Controls(i)
+                If c.Visible AndAlso c.Bounds.IntersectsWith(Bounds) Then PintaPorBaixo(e.Graphics, c, c.Left - Left, c.Top - Top)
+            Next
+        End Sub
+
+        Private Sub PintaPorBaixo(g As Drawing.Graphics, c As SWF.Control, x As Integer, y As Integer)
+            If _vistos.Add(c) Then AddHandler c.Invalidated, Sub() Invalidate()
+            Using imagem As New Drawing.Bitmap(c.Width, c.Height)
+                c.DrawToBitmap(imagem, New Drawing.Rectangle(0, 0, c.Width, c.Height))
+                g.DrawImage(imagem, x, y)
+            End Using
+            For i = c.Controls.Count - 1 To 0 Step -1
+                If c.Controls(i).Visible Then PintaPorBaixo(g, c.Controls(i), x + c.Controls(i).Left, y + c.Controls(i).Top)
+            Next
         End Sub
     End Class
 

@@ -1,4 +1,4 @@
-' Stand-in for the Visual WebGUI framework (Gizmox.WebGUI.Forms): Form.
+' Stand-in for the Visual WebGUI framework (Gizmox.WebGUI.Forms): Form (its Size is the content area, as in Visual WebGUI).
 ' Visual WebGUI's ShowDialog does not block: the code after it runs at once (the files configure
 ' dialogs after ShowDialog and dispose them in Using blocks while they are open). This Form keeps
 ' that: ShowDialog shows the form over the active form and returns at once, and disposing a dialog
@@ -15,6 +15,16 @@ Namespace Gizmox.WebGUI.Forms
         Private _dialogo As Boolean
 
         Public Property CustomTemplate As String = "" Implements ICustomTemplate.CustomTemplate
+
+        ''' <summary>A Visual WebGUI form's Size is the room its content is laid out in (the window's frame comes outside it).</summary>
+        Public Shadows Property Size As Drawing.Size
+            Get
+                Return ClientSize
+            End Get
+            Set(value As Drawing.Size)
+                ClientSize = value
+            End Set
+        End Property
 
         ''' <summary>Shows the form as a dialog of the active form and returns at once.</summary>
         Public Shadows Function ShowDialog() As SWF.DialogResult

@@ -69,7 +69,7 @@ INSERT INTO C_Curso (PK_Curso, Codigo_Interno, NomeCurso) VALUES
 INSERT INTO C_MatrizCurricular (PK_MatrizCurricular, FK_Curso) VALUES
   (1, 1), (2, 2), (3, 3), (4, 4), (5, 5), (6, 6), (7, 7);
 
--- Classes of 2020 (last year) and 2021 (this year). FK_Escola: 1 EB/ES Teste, 2 EB n.º 1 Teste, 3 JI Teste.
+-- Classes of 2020 (the year in progress, the session's) and 2021 (the central's year). FK_Escola: 1 EB/ES Teste, 2 EB n.º 1 Teste, 3 JI Teste.
 INSERT INTO M_Turma (PK_Turma, FK_Escola, AnoLectivo, FK_Ano, Designacao) VALUES
   (101, 3, 2020, 4, 'A'),
   (102, 2, 2020, 8, 'A'),
