@@ -109,7 +109,7 @@ Public Class AlunosQueContinuamController
     ''' With exactly two space-separated parts, returns the second, cut to 8 characters for CC or
     ''' BI; otherwise returns the first part, e.g. "BI 123456789" gives "12345678".
     ''' </summary>
-    Private Function GetId(nid As String) As String
+    Public Shared Function GetId(nid As String) As String
         Dim adata = nid.Split(New Char() {" "c})
         If (adata.Length = 2 AndAlso (nid.StartsWith("CC") Or nid.StartsWith("BI"))) Then
             Return adata(1).Substring(0, Math.Min(8, adata(1).Length))

@@ -61,6 +61,7 @@ Public Class AlunosQueSaemController
         , "substring(isnull(" & DALIDENT.IdentAluno.Columns.OutroDocIdent & ", ''), 1, 8) OutroDocIdent" _
         , "isnull(" & DALIDENT.IdentAluno.Columns.OutroDocIdent & ", '') OutroDocIdentX" _
         , DALIDENT.IdentAluno.Columns.NumeroProcesso _
+        , DALIDENT.IdentAluno.Columns.NFiscal _
         , DALIDENT.IdentAluno.Columns.Nome) _
         .From(DALIDENT.IdentAluno.Schema) _
         .Where(DALIDENT.IdentAluno.Columns.Pk_IdentAluno).In(lIdsAlunos) _
@@ -142,12 +143,13 @@ Public Class AlunosQueSaemController
 
             ' The rows were filtered to ids taken from lIds, so a match is found.
             Dim ident = lIds.Find(Function(x) x.Pk_IdentAluno = rand)
-            ' There is one item per matching row of dtAll. cabecalhoCentral can be Nothing
-            ' when the student matched only by process number.
+            ' There is one item per matching row of dtAll. A student matched only by process number
+            ' gets the "CI" application with that process.
             lRetorno.Add(New AlunoQueSai With {.processo = ident.NumeroProcesso,
                                                .nif = CStr(ident.NFiscal),
                                                .nome = ident.Nome,
-                                            .cabecalhoCentral = lVMCand.FirstOrDefault(Function(x) CheckId(x.NumeroDeIdentificacao, ident.OutroDocIdentX, ident.OutroDocIdent)),
+                                            .cabecalhoCentral = If(lVMCand.FirstOrDefault(Function(x) CheckId(x.NumeroDeIdentificacao, ident.OutroDocIdentX, ident.OutroDocIdent)),
+                                                                   lVMCand.FirstOrDefault(Function(x) x.NumeroDeIdentificacao.ToUpper.StartsWith("CI") And x.Processo = ident.NumeroProcesso)),
                                             .turma = NomeAnoEscolarService.GetNomeAnoAbreviadoTurma(idAnoTurma) & " " & design,
                                             .escola = dicEscolas.Try(fkesc, "")})
 
@@ -157,14 +159,15 @@ Public Class AlunosQueSaemController
         Return lRetorno
     End Function
     ''' <summary>
-    ''' Drops a leading prefix before comparing. "CC 12345678" is compared as "12345678", and a
-    ''' value without a space is compared whole.
+    ''' Drops a leading prefix before comparing, and CC or BI numbers are cut to their first 8
+    ''' characters: "CC 123456789ZZ1" is compared as "12345678". A value without a space is compared whole.
     ''' </summary>
     Private Function CheckId(doPortal As String, outroDoc As String, outroDoc8 As String) As Boolean
         Dim lSplit = doPortal.Split(" "c)
         Dim ss = doPortal
         If lSplit.Length > 1 Then
             ss = lSplit(1)
+            If doPortal.StartsWith("CC") OrElse doPortal.StartsWith("BI") Then ss = Left(ss, 8)
         End If
 
         If ss <> outroDoc AndAlso ss <> outroDoc8 Then Return False

@@ -36,10 +36,10 @@ Public Class JGerarCandidaturasRepetentes
         Dim ListaAlunosQueSaem = AlunosQueSaemCtrl.GetAlunosQueSaem(Me.idAno)
 
 
-        lIDsComCandidatura = (From x In lCandidaturas Select x.NumeroDeIdentificacao).Distinct().ToList()
+        lIDsComCandidatura = (From x In lCandidaturas Select AlunosQueContinuamController.GetId(x.NumeroDeIdentificacao)).Distinct().ToList()
         ' Students already leaving are treated like those with an application and are also hidden;
         ' repeats across the two lists only matter to Contains, so they are harmless.
-        lIDsComCandidatura.AddRange((From x In ListaAlunosQueSaem Where x.cabecalhoCentral IsNot Nothing Select x.cabecalhoCentral.NumeroDeIdentificacao).Distinct().ToList())
+        lIDsComCandidatura.AddRange((From x In ListaAlunosQueSaem Where x.cabecalhoCentral IsNot Nothing Select AlunosQueContinuamController.GetId(x.cabecalhoCentral.NumeroDeIdentificacao)).Distinct().ToList())
 
         PreencheDG()
 
@@ -57,7 +57,7 @@ Public Class JGerarCandidaturasRepetentes
         ' CriaCandidaturas sends to the current one.
         For Each aluno In CentralCandidaturasService.DaCandidaturasAlunosReprovados(SharedFunctions.GetAnoLetivoCentral() - 1, SharedFunctions.GetCodAgrupamento(), Me.idAno).OrderBy(Function(x) x.NomeAluno)
 
-            If lIDsComCandidatura.Contains(aluno.NumeroDeIdentificacao) Then
+            If lIDsComCandidatura.Contains(AlunosQueContinuamController.GetId(aluno.NumeroDeIdentificacao)) Then
                 Continue For
             End If
 

@@ -61,8 +61,7 @@ Public Class MenuAlunosQueSaem : Inherits InovarMais.Core.Web.UserControlBase
         If cand.nif IsNot Nothing Then ret.AddRange(cand.nif.StripAccents().ToUpper.Split(CChar(" ")))
         If cand.escola IsNot Nothing Then ret.AddRange(cand.escola.StripAccents().ToUpper.Split(CChar(" ")))
         If cand.turma IsNot Nothing Then ret.AddRange(cand.turma.StripAccents().ToUpper.Split(CChar(" ")))
-        ' An empty ID number is left out so it never becomes a searchable token; a student matched
-        ' only by process number has no central application here.
+        ' An empty ID number is left out so it never becomes a searchable token.
         If cand.cabecalhoCentral IsNot Nothing AndAlso Not String.IsNullOrEmpty(cand.cabecalhoCentral.NumeroDeIdentificacao) Then ret.AddRange(cand.cabecalhoCentral.NumeroDeIdentificacao.ToUpper.Split(CChar(" ")))
         Return ret
     End Function

@@ -88,7 +88,7 @@ Public Class MenuTests
     End Sub
 
     <Fact>
-    Public Sub QuemSaiSemAplicacaoDaCentralTambemSePesquisa()
+    Public Sub QuemSaiComIdProvisorioSePesquisaEAbreSoDeLeitura()
         Dim menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 6)
         ' Leonor applied under a provisional id ("CI 1"): she is found by her process number.
@@ -97,6 +97,24 @@ Public Class MenuTests
         Assert.Equal({"Leonor Matos Fonseca"}, Coluna(QueSaem(menu).DG, 0))
         ' The other tabs hide the process of a provisional id.
         Assert.Equal(0, Candidatos(menu).dgMatriculas.Rows.Count)
+        ' A double click opens that application read-only.
+        Ambiente.Clica(QueSaem(menu).DG, 0, 0, duplo:=True)
+        Dim f = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
+        Assert.Equal("Leonor Matos Fonseca", f.txtNomeAluno.Text)
+        Assert.False(f.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub QuemSaiComCartaoDeCidadaoDoPortalTambemSeLista()
+        Dim menu = Ambiente.AbreMenu()
+        ' Inês's first preference moves to the Vale group: the central counts her ("CC 310000032ZZ3") among those
+        ' leaving, and her school has "31000003 2 ZZ3".
+        Ambiente.AlteraCentral(Sub(a)
+                                   a.Candidatura(3).LinhasCandidatura(0).CodigoEscola = 344002
+                                   a.Candidatura(3).LinhasCandidatura(0).CodigoAgrupamento = 172431
+                               End Sub)
+        Ambiente.EscolheAno(menu, 9)
+        Assert.Equal({"Inês Conceição Gonçalves", "Rui Pedro Antunes"}, Coluna(QueSaem(menu).DG, 0))
     End Sub
 
     <Fact>
@@ -180,6 +198,7 @@ Public Class MenuTests
         Dim fora = MiniExcelLibs.MiniExcel.Query(saem, useHeaderRow:=True, excelType:=MiniExcelLibs.ExcelType.XLSX).Cast(Of IDictionary(Of String, Object))().ToList()
         Assert.Equal({"Rui Pedro Antunes"}, fora.Select(Function(l) CStr(l("Nome"))))
         Assert.Equal("1004", CStr(fora(0)("Processo")))
+        Assert.Equal("271000004", CStr(fora(0)("N.º ID")))
     End Sub
 
     <Fact>

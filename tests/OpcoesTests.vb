@@ -114,6 +114,14 @@ Public Class OpcoesTests
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Picks the year in the menu, closes the complaints that open by themselves and takes option 8.</summary>
+    Private Shared Function Opcao8(menu As MenuCM, idAno As Integer) As JGerarCandidaturasRepetentes
+        Ambiente.EscolheAno(menu, idAno)
+        FechaReclamacoes()
+        menu.cmbOpcoes.SelectedIndex = 8
+        Return Ambiente.Aberto(Of JGerarCandidaturasRepetentes)()
+    End Function
+
     Private Shared Function Celula(dg As DataGridView, linha As String, coluna As Integer) As DataGridViewCell
         Return dg.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = linha).Cells(coluna)
     End Function
@@ -227,11 +235,8 @@ Public Class OpcoesTests
     <Fact>
     Public Sub CriaCandidaturasDeContinuacao()
         Dim menu = Ambiente.AbreMenu()
-        Ambiente.EscolheAno(menu, 5)
-        FechaReclamacoes()
         EnsinoBasico.MyMsg.Mostradas.Clear()
-        menu.cmbOpcoes.SelectedIndex = 8
-        Dim form = Ambiente.Aberto(Of JGerarCandidaturasRepetentes)()
+        Dim form = Opcao8(menu, 5)
         Assert.Equal({"Gonçalo Lemos Barros"}, Nomes(form.DG, 0))
         Assert.Equal({"1017", "CC 31000017", "Sim", "1.º Ano, Ensino Básico"}, Enumerable.Range(1, 4).Select(Function(i) CStr(form.DG.Rows(0).Cells(i).Value)))
         form.txtFiltro.Text = "ninguem"
@@ -253,26 +258,27 @@ Public Class OpcoesTests
         Ambiente.FechaTudo()
     End Sub
 
+    ''' <summary>Option 8 for the 5.º ano: Diogo did not pass, but his portal application ("CC 310000054ZZ5", his school's "CC 31000005") exists.</summary>
+    <Fact>
+    Public Sub CandidaturasDeContinuacaoSemQuemJaTemCandidatura()
+        Assert.DoesNotContain("Diogo Ferreira Lopes", Nomes(Opcao8(Ambiente.AbreMenu(), 9).DG, 0))
+        Ambiente.FechaTudo()
+    End Sub
+
     ''' <summary>
-    ''' Option 8 for the 2.º ano, which Leonor leaves under a provisional id (found by her process number, with no
-    ''' central application read): the window opens, with nobody to list. For the 10.º ano, whose sending window is
-    ''' closed: the central's refusal is reported.
+    ''' Option 8 for the 2.º ano, which Leonor leaves under a provisional id (found by her process number): the window
+    ''' opens, with nobody to list. For the 10.º ano, whose sending window is closed, with Catarina's application taken
+    ''' away: the central's refusal is reported.
     ''' </summary>
     <Fact>
     Public Sub CandidaturasDeContinuacaoComQuemSaiOuACentralFechada()
-        Dim menu = Ambiente.AbreMenu()
-        Ambiente.EscolheAno(menu, 6)
-        FechaReclamacoes()
-        menu.cmbOpcoes.SelectedIndex = 8
-        Assert.Equal(0, Ambiente.Aberto(Of JGerarCandidaturasRepetentes)().DG.Rows.Count)
+        Assert.Equal(0, Opcao8(Ambiente.AbreMenu(), 6).DG.Rows.Count)
         Ambiente.FechaTudo()
 
-        menu = Ambiente.AbreMenu()
-        Ambiente.EscolheAno(menu, 14)
-        FechaReclamacoes()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.AlteraCentral(Sub(a) a.Candidaturas.Remove(a.Candidatura(9)))
         EnsinoBasico.MyMsg.Mostradas.Clear()
-        menu.cmbOpcoes.SelectedIndex = 8
-        Dim form = Ambiente.Aberto(Of JGerarCandidaturasRepetentes)()
+        Dim form = Opcao8(menu, 14)
         Assert.Equal({"Catarina Luís Vieira"}, Nomes(form.DG, 0))
         form.ckbAll.Checked = True
         form.btnGuardar.PerformClick()
