@@ -494,7 +494,10 @@ Partial Class JMunicipiosFichaDeCandidatura
 
     Private Sub pnlAnotacao_Click(sender As Object, e As EventArgs) Handles pnlAnotacao.Click
         Dim anotacao As New ctrlAnotacao With {.Location = New Point(pnlAnotacao.Right - 447, pnlAnotacao.Bottom)}
-        anotacao.Populate(candidatura.Id, candidatura.Anotacoes, AddressOf UpdateAnotacao)
+        anotacao.Populate(candidatura.Id, candidatura.Anotacoes, Sub(texto)
+                                                                     UpdateAnotacao(texto)
+                                                                     RaiseEvent AtualizaCandidatura(candidatura)
+                                                                 End Sub)
         Me.Controls.Add(anotacao)
         anotacao.BringToFront()
     End Sub

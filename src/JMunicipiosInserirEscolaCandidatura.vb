@@ -82,26 +82,24 @@ Public Class JMunicipiosInserirEscolaCandidatura
         ckbELI.Checked = candidatura.IntegraUnidadeELI
 
 
-        If candidatura.AnosFreqIrmaos IsNot Nothing Then
-            ' The stored list ends with a comma, e.g. "1,3,Pre," splits to {"1","3","Pre",""}; the
-            ' empty item matches no box, so ckb1, ckb3 and ckbPre get checked.
-            Dim x As List(Of String) = candidatura.AnosFreqIrmaos.Split(",").ToList
-            For Each obj In FlowLayoutPanel1.Controls
+        ' The stored list ends with a comma, e.g. "1,3,Pre," splits to {"1","3","Pre",""}; the
+        ' empty item matches no box, so ckb1, ckb3 and ckbPre get checked.
+        Dim anos As List(Of String) = If(candidatura.AnosFreqIrmaos, "").Split(",").ToList
+        For Each obj In FlowLayoutPanel1.Controls
 
-                Dim chk As CheckBox = TryCast(obj, CheckBox)
-                If chk Is Nothing Then Continue For
-                ' "ckbPre" gives "Pre" and "ckb10" gives "10", the same tokens used in the stored
-                ' list.
-                Dim itemName = chk.Name.Replace("ckb", "")
+            Dim chk As CheckBox = TryCast(obj, CheckBox)
+            If chk Is Nothing Then Continue For
+            ' "ckbPre" gives "Pre" and "ckb10" gives "10", the same tokens used in the stored
+            ' list.
+            Dim itemName = chk.Name.Replace("ckb", "")
 
-                ' EnviaDados joins the tags of checked boxes, so each tag keeps its trailing
-                ' comma: checking 2 and Pre sends "Pre,2," in panel order.
-                chk.Tag = itemName & ","
-                If Not String.IsNullOrEmpty(candidatura.AnosFreqIrmaos) Then
-                    chk.Checked = x.Any(Function(cel) cel = itemName)
-                End If
-            Next
-        End If
+            ' EnviaDados joins the tags of checked boxes, so each tag keeps its trailing
+            ' comma: checking 2 and Pre sends "Pre,2," in panel order.
+            chk.Tag = itemName & ","
+            If Not String.IsNullOrEmpty(candidatura.AnosFreqIrmaos) Then
+                chk.Checked = anos.Any(Function(cel) cel = itemName)
+            End If
+        Next
 
         ckbPreSelecionado.Checked = candidatura.ColocadaPorForcaMaior
         ckbIPSS.Enabled = True
@@ -238,6 +236,10 @@ Public Class JMunicipiosInserirEscolaCandidatura
         candidatura.FrequentouIpssDaArea = ckbIPSS.Checked
 
         candidatura.DisciplinasDeOpcaoSuportadas = ckbCobreAsOfertas.Checked
+        candidatura.CodigoEscola = escola.Cod_Escola
+        candidatura.NomeEscola = escola.Nome
+        candidatura.CodigoAgrupamento = cmbAgrupamento.SelectedValue
+        candidatura.IntegraUnidadeELI = ckbELI.Checked
 
         ' Keyed by the applicant's identification number, so a later send overwrites the earlier
         ' message for the same applicant.

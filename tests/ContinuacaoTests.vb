@@ -4,10 +4,9 @@ Imports System.Drawing
 
 ''' <summary>
 ''' Continuation applications (tab "Alunos de continuação", edit cell → JExclusaoDaSeriacao) and the merge with a portal
-''' application (JPesquisaCandidaturaPortal). Each test puts its own continuation application on the central: Gonçalo
+''' application (JPesquisaCandidaturaPortal). Most tests put their own continuation application on the central: Gonçalo
 ''' Lemos Barros (1017, 1st year "Retido" at 343902, so in the continuation list of the 1st year) for the 1st year at
-''' 343902, and takes it away at the end, leaving the seed as it was. The seed's portal numbers ("M2021…") are not
-''' numbers, which the portal search refuses, so the merge tests put a portal application of their own.
+''' 343902, and take it away at the end, leaving the seed as it was; one merges the seed's own applications.
 ''' </summary>
 Public Class ContinuacaoTests
     Private Const Nome = "Gonçalo Lemos Barros", Ident = "CC 310000176ZY8"
@@ -185,12 +184,30 @@ Public Class ContinuacaoTests
     End Sub
 
     <Fact>
+    Public Sub FundeComUmaCandidaturaDoPortalDaSemente()
+        menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 14)
+        Dim tab = menu.tabAlunosContinuacao.Controls.OfType(Of MenuAlunosQueContinuam)().Single()
+        Ambiente.Clica(tab.DG, tab.dgtEditar.Index, UiJob9.Fila(tab.DG, "Catarina Luís Vieira"))
+        Ambiente.Aberto(Of JExclusaoDaSeriacao)().btFundir.PerformClick()
+        Dim p = Ambiente.Aberto(Of JPesquisaCandidaturaPortal)()
+        ' João's portal number.
+        p.txtNumCand.Text = "20210007"
+        p.btnFiltro.PerformClick()
+        Assert.Equal("João Conceição Gonçalves", p.lblNome.Text)
+        p.btnGuardar.PerformClick()
+        Application.DoEvents()
+        Assert.True(New CandidaturasController().getCandidaturaByID(9).ExcluidaDaSeriacao)
+        Ambiente.FechaTudo()
+    End Sub
+
+    <Fact>
     Public Sub PesquisaDoPortalRecusaNumerosInvalidosEOutroAno()
         Dim f = Abre(Separador())
         EnviaDoPortal("20219018", 6)
         f.btFundir.PerformClick()
         Dim p = Ambiente.Aberto(Of JPesquisaCandidaturaPortal)()
-        ' a seed portal number (not a number), a number the central does not know, an application for the 2nd year
+        ' a portal number that is not a number, a number the central does not know, an application for the 2nd year
         For Each numero In {"M20210001", "99999999", "20219018"}
             p.txtNumCand.Text = numero
             p.btnFiltro.PerformClick()

@@ -298,6 +298,37 @@ Public Class FichaTests
     End Sub
 
     <Fact>
+    Public Sub MarcaAnosDeIrmaosNumaLinhaSemAnosGuardados()
+        ' Leonor's own-group line (option 2) has no sibling years stored.
+        Dim f = AbreFicha(6, "Leonor Matos Fonseca")
+        Ambiente.Clica(f.dgEscolas, f.dgtImagem.Index, 1)
+        Dim e = Ambiente.Aberto(Of JMunicipiosInserirEscolaCandidatura)()
+        e.ckbPre.Checked = True
+        e.ckb3.Checked = True
+        Ambiente.Ctl(Of SWF.Button)(e, "btnEnviar").PerformClick()
+        Assert.Contains("atualizada com sucesso", Ambiente.Aberto(Of EnsinoBasico.JErrosProgressBar)().Erro)
+        Assert.Equal("Pre,3,", NaCentral(10).LinhasCandidatura.Single(Function(x) x.Id = 116).AnosFreqIrmaos)
+    End Sub
+
+    <Fact>
+    Public Sub MudaAEscolaDaLinhaEGuardaOutraVezDaMesmaFicha()
+        ' Leonor's own-group line moved to another school of the group, then saved again from the same card.
+        Dim f = AbreFicha(6, "Leonor Matos Fonseca")
+        For Each vez In {1, 2}
+            Ambiente.Clica(f.dgEscolas, f.dgtImagem.Index, 1)
+            Dim e = Ambiente.Aberto(Of JMunicipiosInserirEscolaCandidatura)()
+            e.cmbEscola.SelectedValue = 343901
+            Ambiente.Ctl(Of SWF.Button)(e, "btnEnviar").PerformClick()
+            Dim r = Ambiente.Aberto(Of EnsinoBasico.JErrosProgressBar)()
+            Assert.Contains("atualizada com sucesso", r.Erro)
+            r.Close()
+            e.Close()
+            Assert.Equal("EB e Secundária Teste", f.dgEscolas.Rows(1).Cells(f.dgtEscola.Index).Value)
+        Next
+        Assert.Equal(343901, NaCentral(10).LinhasCandidatura.Single(Function(x) x.Id = 116).CodigoEscola)
+    End Sub
+
+    <Fact>
     Public Sub SinalizaNaoColocadoNumaLinhaDeAgrupamentoForaDaLista()
         Dim f = AbreFicha(9, "Rui Pedro Antunes")
         ' Row 0: the first preference, of group 999001, which is not in SharedFunctions.ListaAgrupamentos.
@@ -333,7 +364,7 @@ Public Class FichaTests
     Public Sub AcrescentaOpcaoParaOCursoQueORepetenteFrequenta()
         ' The seed's Catarina (repeats the 10.º ano) made visible in the candidates tab, with the sending window open.
         Dim f = Abre(Candidatos(14, Sub(a)
-                                        a.Candidatura(9).IdMatriculaDoPortal = "M20210009"
+                                        a.Candidatura(9).IdMatriculaDoPortal = "20210009"
                                         a.Janelas.Single(Function(j) j.AnoCurricular = 14).EnvioAberto = True
                                     End Sub), "Catarina Luís Vieira")
         Assert.True(f.btCondicionalSecundario.Visible)
@@ -354,7 +385,7 @@ Public Class FichaTests
                                            p.SetValue(c, p.GetValue(a.Candidatura(1)))
                                        Next
                                        c.Id = 9101 : c.NumeroDeIdentificacao = "CC 399999990ZZ9" : c.NomeAluno = "Vasco Condicional Teste"
-                                       c.DataNascimento = New Date(2015, 11, 20) : c.IdMatriculaDoPortal = "M20219101"
+                                       c.DataNascimento = New Date(2015, 11, 20) : c.IdMatriculaDoPortal = "20219101"
                                        c.LinhasCandidatura = New List(Of CandidaturaLinha) From {New CandidaturaLinha With {
                                            .Id = 9201, .AnoCurricular = 5, .OrdemPreferencia = 1, .CodigoEscola = 343902,
                                            .CodigoAgrupamento = 172376, .CodigoMunicipio = 1110, .CodigoCurso = 521, .CursoProfissional = True}}

@@ -93,6 +93,24 @@ Public Class ImportacaoTests
         Ambiente.FechaTudo()
     End Sub
 
+    ''' <summary>A file that is not an .xlsx: the read error is the result the window shows.</summary>
+    <Fact>
+    Public Sub ImportarUmFicheiroQueNaoEXlsxMostraOErro()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, Ano7)
+        Dim texto = Path.Combine(Ambiente.Pasta, "candidaturas.txt")
+        File.WriteAllText(texto, "isto não é uma folha de cálculo")
+        Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Function() texto
+        menu.cmbOpcoes.SelectedIndex = 1
+        Dim form = Ambiente.Aberto(Of frmImportarCandidaturasPortalEscolas)()
+        Ambiente.Invoca(form.lnkXml, "OnLinkClicked", New LinkLabelLinkClickedEventArgs(New LinkLabel.Link(0, 1)))
+        Gizmox.WebGUI.Forms.OpenFileDialog.Escolher = Nothing
+
+        Dim resultado = Ambiente.Aberto(Of EnsinoBasico.JErrosProgressBar)()
+        Assert.StartsWith("System.NotSupportedException", resultado.Erro)
+        Ambiente.FechaTudo()
+    End Sub
+
     ''' <summary>
     ''' A second import compares the hashes: unchanged rows are not sent again, but their escalão letter is;
     ''' a changed row is sent again; a row annulled on the portal deletes its application.

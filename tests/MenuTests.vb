@@ -146,6 +146,24 @@ Public Class MenuTests
     End Sub
 
     <Fact>
+    Public Sub OFiltroDeAnotacoesVeAAnotacaoEscritaNaFicha()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 14)
+        Dim cand = Candidatos(menu), dg = cand.dgMatriculas
+        Ambiente.Clica(dg, cand.dgtEditar.Index, Ambiente.Linha(dg, cand.dgtNome.Index, "Sofia Ribeiro Costa"))
+        Dim f = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
+        Ambiente.Invoca(f.pnlAnotacao, "OnClick", EventArgs.Empty)
+        Dim c = f.Controls.OfType(Of ctrlAnotacao)().Single()
+        c.txtAnotacao.Text = "Confirmar morada com o EE"
+        c.btnGuardar.PerformClick()
+        f.Close()
+        Application.DoEvents()
+
+        cand.cmbFiltros.SelectedValue = 5
+        Assert.Equal({"Sofia Ribeiro Costa"}, Coluna(dg, 1))
+    End Sub
+
+    <Fact>
     Public Sub OsFiltrosVeemTodasAsLinhasDepoisDeAbrirUmaFicha()
         Dim menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 5)
@@ -176,7 +194,7 @@ Public Class MenuTests
 
         Dim linhas = MiniExcelLibs.MiniExcel.Query(candidaturas, useHeaderRow:=True, excelType:=MiniExcelLibs.ExcelType.XLSX).Cast(Of IDictionary(Of String, Object))().ToList()
         Assert.Equal({"Diogo Ferreira Lopes", "Rui Pedro Antunes"}, linhas.Select(Function(l) CStr(l("Nome"))))
-        Assert.Equal("M20210004", linhas(1)("ID portal"))
+        Assert.Equal("20210004", linhas(1)("ID portal"))
         Dim fora = MiniExcelLibs.MiniExcel.Query(saem, useHeaderRow:=True, excelType:=MiniExcelLibs.ExcelType.XLSX).Cast(Of IDictionary(Of String, Object))().ToList()
         Assert.Equal({"Rui Pedro Antunes"}, fora.Select(Function(l) CStr(l("Nome"))))
         Assert.Equal("1004", CStr(fora(0)("Processo")))

@@ -1,6 +1,5 @@
 ' Stand-in for the maker's TaskBar library: ProgrBar, a small progress window that runs a long task in the
-' background and reports its progress and its end to the form that started it.
-Imports System.Diagnostics
+' background and reports its progress and its end to the form that started it, and its failure by an exception.
 Imports System.Threading
 Imports System.Threading.Tasks
 Imports System.Windows.Forms
@@ -8,9 +7,10 @@ Imports System.Windows.Forms
 Namespace TaskBar
 
     ''' <summary>
-    ''' Create it on the form's (UI) thread. RunTask shows the window and runs the work on a pool thread;
-    ''' ReportProgress may be called from the work. ProgressBarValueChanged, DataReceived and Terminou are
-    ''' raised on the thread that created the ProgrBar (through its Windows Forms synchronization context),
+    ''' Create it on the form's (UI) thread. RunTask shows the window and runs the work on a pool thread,
+    ''' waiting for it; an exception of the work is thrown on to RunTask's caller. ReportProgress may be called
+    ''' from the work. ProgressBarValueChanged, DataReceived and Terminou are raised on the thread that created
+    ''' the ProgrBar (through its Windows Forms synchronization context, so after RunTask has returned or thrown),
     ''' so their handlers may touch the form; without such a context they are raised on the worker thread.
     ''' Terminou is raised once the work ends, whether it ended well or with an exception.
     ''' </summary>
@@ -63,15 +63,16 @@ Namespace TaskBar
                      End Sub)
         End Sub
 
-        ''' <summary>Shows the window and runs the work in the background; closes the window and raises Terminou when it ends.</summary>
+        ''' <summary>
+        ''' Shows the window and runs the work in the background, returning when it ends; an exception of the work
+        ''' is thrown on to the caller. Closes the window and raises Terminou when the work ends.
+        ''' </summary>
         Public Sub RunTask(work As Action)
             If work Is Nothing Then Throw New ArgumentNullException(NameOf(work))
             If _contexto IsNot Nothing Then _janela.Show(Form.ActiveForm)
             Task.Run(Sub()
                          Try
                              work()
-                         Catch ex As Exception
-                             Trace.WriteLine("ProgrBar " & _janela.Name & ": " & ex.ToString())
                          Finally
                              NaJanela(Sub()
                                           _janela.Close()
@@ -79,7 +80,7 @@ Namespace TaskBar
                                           RaiseEvent Terminou(Me, EventArgs.Empty)
                                       End Sub)
                          End Try
-                     End Sub)
+                     End Sub).GetAwaiter().GetResult()
         End Sub
 
         ''' <summary>Runs the action on the creating thread (posted when called from another thread).</summary>
