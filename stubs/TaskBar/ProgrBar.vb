@@ -10,9 +10,9 @@ Namespace TaskBar
     ''' Create it on the form's (UI) thread. RunTask shows the window and runs the work on a pool thread,
     ''' waiting for it; an exception of the work is thrown on to RunTask's caller. ReportProgress may be called
     ''' from the work. ProgressBarValueChanged, DataReceived and Terminou are raised on the thread that created
-    ''' the ProgrBar (through its Windows Forms synchronization context, so after RunTask has returned or thrown),
-    ''' so their handlers may touch the form; without such a context they are raised on the worker thread.
-    ''' Terminou is raised once the work ends, whether it ended well or with an exception.
+    ''' the ProgrBar (through its Windows Forms synchronization context; Terminou after RunTask has returned or
+    ''' thrown), so their handlers may touch the form; without such a context the first two are raised on the
+    ''' worker thread. Terminou is raised once the work ends, whether it ended well or with an exception.
     ''' </summary>
     Public Class ProgrBar
 
@@ -64,23 +64,25 @@ Namespace TaskBar
         End Sub
 
         ''' <summary>
-        ''' Shows the window and runs the work in the background, returning when it ends; an exception of the work
-        ''' is thrown on to the caller. Closes the window and raises Terminou when the work ends.
+        ''' Shows the window and runs the work in the background, returning when it ends (the window goes on showing
+        ''' progress meanwhile); an exception of the work is thrown on to the caller. Closes the window and raises
+        ''' Terminou when the work ends, after the caller has had the return or the exception.
         ''' </summary>
         Public Sub RunTask(work As Action)
             If work Is Nothing Then Throw New ArgumentNullException(NameOf(work))
             If _contexto IsNot Nothing Then _janela.Show(Form.ActiveForm)
-            Task.Run(Sub()
-                         Try
-                             work()
-                         Finally
-                             NaJanela(Sub()
-                                          _janela.Close()
-                                          _janela.Dispose()
-                                          RaiseEvent Terminou(Me, EventArgs.Empty)
-                                      End Sub)
-                         End Try
-                     End Sub).GetAwaiter().GetResult()
+            Dim tarefa = Task.Run(work)
+            While Not tarefa.IsCompleted
+                Application.DoEvents()
+                Thread.Sleep(10)
+            End While
+            Dim fim As SendOrPostCallback = Sub(estado)
+                                                _janela.Close()
+                                                _janela.Dispose()
+                                                RaiseEvent Terminou(Me, EventArgs.Empty)
+                                            End Sub
+            If _contexto Is Nothing Then fim(Nothing) Else _contexto.Post(fim, Nothing)
+            tarefa.GetAwaiter().GetResult()
         End Sub
 
         ''' <summary>Runs the action on the creating thread (posted when called from another thread).</summary>
