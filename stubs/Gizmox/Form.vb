@@ -26,6 +26,21 @@ Namespace Gizmox.WebGUI.Forms
             End Set
         End Property
 
+        Private _ativa As Boolean = True
+
+        ''' <summary>A disabled Visual WebGUI form keeps its frame, so it can still be closed: its controls are disabled instead.</summary>
+        Public Shadows Property Enabled As Boolean
+            Get
+                Return _ativa
+            End Get
+            Set(value As Boolean)
+                _ativa = value
+                For Each c As SWF.Control In Controls
+                    c.Enabled = value
+                Next
+            End Set
+        End Property
+
         ''' <summary>Shows the form as a dialog of the active form and returns at once.</summary>
         Public Shadows Function ShowDialog() As SWF.DialogResult
             Dim dono = FormAtivo()
