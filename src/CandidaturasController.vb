@@ -203,9 +203,8 @@ Public Class CandidaturasController
 
             Dim NifSinis As String = ""
             Dim Splitted = candidatura.NumeroDeIdentificacao.Split(New [Char]() {" "c})
-            ' Here exactly two tokens are required, while the key lists above accept two or more.
-            ' A number with three tokens finds no rows and is hidden like an unmatched one.
-            If Splitted.Length = 2 Then
+            ' As in the key lists above, numbers of two or more tokens are looked up by the second.
+            If Splitted.Length >= 2 Then
 
                 If candidatura.NumeroDeIdentificacao.StartsWith("CC") OrElse candidatura.NumeroDeIdentificacao.StartsWith("BI") Then
                     Dim valor As String = Splitted(1).Substring(0, Math.Min(Splitted(1).Length, 8))

@@ -454,6 +454,8 @@ Public Class CentralCandidaturasService
             canCab.CodAnoAnterior = nivel
             ' Any outcome other than these three texts counts as repeating.
             canCab.Repetente = Not averbamento.IsIn({"Progride", "Aprovado", "Transita"})
+            ' A pupil who passed the 12.º ano has no next year to apply for.
+            If codAno = 16 AndAlso Not canCab.Repetente Then Continue For
 
             ' Keeps a single first-preference line on the header.
             canCab.LinhasCandidatura.RemoveAll(Function(L) L.OrdemPreferencia = 1)

@@ -74,10 +74,10 @@ Public Class JAddCandidatura
         End If
 
         If e.ColumnIndex = dgtApagar.Index Then
-            ' Removing a line does not renumber the rest, so gaps remain until a row is moved. For
-            ' example, deleting 2 from 1, 2, 3 leaves 1, 3.
+            ' Removing a line renumbers the rest. For example, deleting 2 from 1, 2, 3 leaves 1, 2.
             lEscolas.Remove(myLinha)
             dgEscolas.Rows.Remove(dgEscolas.Rows(e.RowIndex))
+            RebuildOrdem()
             Exit Sub
         End If
 

@@ -129,6 +129,7 @@ Public Class JEditarAreasInfluencia
                        "Deseja continuar com a marcação?",
                        Sub()
                            TentaMarcarAreaInfluenciaResidenciaTrabalhoEE()
+                           PopulateGrid()
                        End Sub)
             End If
         End If
@@ -183,6 +184,7 @@ Public Class JEditarAreasInfluencia
                        "Deseja continuar com a marcação?",
                        Sub()
                            TentaMarcarAreaInfluenciaResidenciaMoradaEE()
+                           PopulateGrid()
                        End Sub)
             End If
         End If
@@ -232,6 +234,7 @@ Public Class JEditarAreasInfluencia
                        "Deseja continuar com a marcação?",
                        Sub()
                            TentaMarcarAreaInfluenciaResidenciaAluno()
+                           PopulateGrid()
                        End Sub)
             End If
         End If

@@ -82,7 +82,7 @@ Public Class JGerarCandidaturasRepetentes
             ' The watermark text counts as no filter.
             If Not String.IsNullOrEmpty(txtFiltro.Text) AndAlso txtFiltro.Text.Trim() <> marcaAguaPesquisa Then
                 ' Tokens are uppercased, accent-stripped and space-split; a row stays if any token
-                ' equals a whole name word, the file number, the tax ID or the year label, so
+                ' equals a whole word of the name, the ID number or the year label, or the file number, so
                 ' "SILVA 123" keeps every Silva plus file 123.
                 Dim filtroValues = Extensions.StringExt.StripAccents(txtFiltro.Text.ToUpper()).Split(" "c).ToList()
                 filtroValues.RemoveAll(Function(x) x.Trim() = "")
@@ -91,8 +91,8 @@ Public Class JGerarCandidaturasRepetentes
                 'filtragem tem que ser feita por tres colunas - nome+apelido, processo e NIF E TURMA
                 campos.AddRange(Extensions.StringExt.StripAccents(aluno.NomeAluno).ToUpper().Split(" "c))
                 campos.Add(aluno.Processo.ToString())
-                campos.Add(aluno.NumeroDeIdentificacao.ToUpper())
-                campos.Add(strAnoCandidatura.ToUpper())
+                campos.AddRange(aluno.NumeroDeIdentificacao.ToUpper().Split(" "c))
+                campos.AddRange(Extensions.StringExt.StripAccents(strAnoCandidatura).ToUpper().Split(" "c))
                 If Not campos.Intersect(filtroValues).Any() Then
                     Continue For
                 End If

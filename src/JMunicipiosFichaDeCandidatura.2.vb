@@ -30,12 +30,12 @@ Partial Public Class JMunicipiosFichaDeCandidatura
 
         Dim anoInicioString = SharedFunctions.GetAnoLetivoCentral()
         ' The title shows the year before the central year. For example, a value of 2024 gives
-        ' "2023/2024" in the labels and adds " PARA 2024/2025" to the form title.
+        ' "2023/2024" in the labels and "FICHA DE CANDIDATURA PARA 2024/2025" as the form title.
         Dim anoLectivoNomeAnterior = (anoInicioString - 1).ToString & "/" & anoInicioString.ToString
         'Actualizar titulos
         Label8.Text = "Agrupamento em " & anoLectivoNomeAnterior
         Label9.Text = "Escola em " & anoLectivoNomeAnterior
-        Me.Text = Me.Text & " PARA " & anoInicioString.ToString & "/" & (anoInicioString + 1).ToString
+        Me.Text = "FICHA DE CANDIDATURA PARA " & anoInicioString.ToString & "/" & (anoInicioString + 1).ToString
 
         dirtyWarning.SetControlsToHandlerWhenDirty(GroupBox3)
         ' Toggling the validated box does not mark the form as dirty.
@@ -99,9 +99,8 @@ Partial Public Class JMunicipiosFichaDeCandidatura
             'não há escolas, nada a fazer 
             Return
         End If
-        ' The text is appended, not assigned, and takes the year description from the first line
-        ' in list order.
-        grpOpcoes.Text &= " " & String.Format("({0})", candidatura.LinhasCandidatura.FirstOrDefault().AnoDescricao)
+        ' The text takes the year description from the first line in list order.
+        grpOpcoes.Text = "Opções " & String.Format("({0})", candidatura.LinhasCandidatura.FirstOrDefault().AnoDescricao)
 
         Dim AnosCurriculares = CentralCandidaturasService.AnosCurriculares()
 

@@ -84,7 +84,7 @@ Partial Class JPesquisaIrmaos
         '
         Me.Label1.Controls.Add(Me.Label7)
         Me.Label1.CustomTemplate = "TemporarioLegendas"
-        Me.Label1.Dock = Gizmox.WebGUI.Forms.DockStyle.Bottom
+        Me.Label1.Dock = Gizmox.WebGUI.Forms.DockStyle.Top
         Me.Label1.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.Label1.Location = New System.Drawing.Point(0, 0)
         Me.Label1.Name = "Label1"
@@ -116,7 +116,7 @@ Partial Class JPesquisaIrmaos
         '
         Me.Label3.Controls.Add(Me.Label2)
         Me.Label3.CustomTemplate = "TemporarioLegendas"
-        Me.Label3.Dock = Gizmox.WebGUI.Forms.DockStyle.Bottom
+        Me.Label3.Dock = Gizmox.WebGUI.Forms.DockStyle.Top
         Me.Label3.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.Label3.Location = New System.Drawing.Point(0, 20)
         Me.Label3.Name = "Label3"
@@ -391,7 +391,7 @@ Partial Class JPesquisaIrmaos
         '
         Me.Label16.Controls.Add(Me.Label15)
         Me.Label16.CustomTemplate = "TemporarioLegendas"
-        Me.Label16.Dock = Gizmox.WebGUI.Forms.DockStyle.Bottom
+        Me.Label16.Dock = Gizmox.WebGUI.Forms.DockStyle.Top
         Me.Label16.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.Label16.Location = New System.Drawing.Point(0, 40)
         Me.Label16.Name = "Label16"
@@ -423,7 +423,7 @@ Partial Class JPesquisaIrmaos
         '
         Me.Label18.Controls.Add(Me.Label17)
         Me.Label18.CustomTemplate = "TemporarioLegendas"
-        Me.Label18.Dock = Gizmox.WebGUI.Forms.DockStyle.Bottom
+        Me.Label18.Dock = Gizmox.WebGUI.Forms.DockStyle.Top
         Me.Label18.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.Label18.Location = New System.Drawing.Point(0, 60)
         Me.Label18.Name = "Label18"

@@ -246,7 +246,7 @@ Public Class MunicipiosCentralMatriculas
                     dgMatriculas.Rows.Remove(newRow)
                 End If
             Case 2
-                If Not _candidatura.NeeCei Then
+                If Not _candidatura.NEEDeclarado Then
                     dgMatriculas.Rows.Remove(newRow)
                 End If
             Case 3

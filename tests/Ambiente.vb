@@ -119,6 +119,16 @@ Public NotInheritable Class Ambiente
         Return caminho
     End Function
 
+    ''' <summary>Runs statements on one of the school databases (ident, misi, basico, profissional).</summary>
+    Public Shared Sub Executa(base As String, comandos As String)
+        Using cn As New SqliteConnection("Data Source=" & Path.Combine(Pasta, base & ".db"))
+            cn.Open()
+            Using cmd As New SqliteCommand(comandos, cn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
     Public Shared Sub FechaTudo()
         For Each f In Application.OpenForms.Cast(Of Form)().ToList()
             f.Close()

@@ -219,6 +219,11 @@ Public Class FichaTests
         Assert.True(Ambiente.Espera(Function() pergunta IsNot Nothing))
         Assert.Contains("'4730-120' não foi detetado", pergunta)
         Assert.Equal(0, NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 106).SitInfluenciaMoradaTrabalhoEncEduc)
+        ' answered Yes: marked, and the dialog shows it
+        EnsinoBasico.MyMsg.Resposta = Function(p) True
+        Ambiente.Clica(a.dg, a.colEEE.Index, 1)
+        Assert.True(Ambiente.Espera(Function() NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 106).SitInfluenciaMoradaTrabalhoEncEduc = 1))
+        Assert.True(Ambiente.Espera(Function() CStr(a.dg.Rows(1).Cells(a.colEEE.Index).Value) = "Área de influência"))
     End Sub
 
     <Fact>
@@ -259,6 +264,8 @@ Public Class FichaTests
     Public Sub PreSelecaoMarcadaNaLinhaEDepoisRemovida()
         ' Rafael's line is of a vocational course, where the editor enables pre-selection; made visible in the candidates tab.
         Dim f = Abre(Candidatos(15, Sub(a) a.Candidatura(14).CandidaturaManual = True), "Rafael Gaspar Teixeira")
+        ' pre-selection is possible on his line, so the card shows the PS column (a regular card does not: Leonor's)
+        Assert.True(f.dgtPS.Visible)
         Ambiente.Clica(f.dgEscolas, f.dgtImagem.Index, 0)
         Dim e = Ambiente.Aberto(Of JMunicipiosInserirEscolaCandidatura)()
         Assert.True(e.ckbPreSelecionado.Enabled)
@@ -295,6 +302,8 @@ Public Class FichaTests
         Assert.Equal("4,", l.AnosFreqIrmaos)
         Assert.Equal({1003}, l.ProcessosDosIrmaos)
         Assert.Equal("Sim", f.dgEscolas.Rows.Cast(Of SWF.DataGridViewRow)().Single(Function(x) CStr(x.Cells(f.dgtOpcao.Index).Value) = "2").Cells(f.dgtIrmaos.Index).Value)
+        Assert.Equal("Opções (2.º Ano, Ensino Básico)", f.grpOpcoes.Text)
+        Assert.False(f.dgtPS.Visible)
     End Sub
 
     <Fact>
@@ -397,5 +406,6 @@ Public Class FichaTests
         Assert.Equal({1, 480, 343903}, {nova.AnoCurricular, nova.CodigoCurso, nova.CodigoEscola})
         Assert.Equal(2, f.dgEscolas.Rows.Count)
         Assert.Equal("JI Teste", f.dgEscolas.Rows(1).Cells(f.dgtEscola.Index).Value)
+        Assert.Equal("FICHA DE CANDIDATURA PARA 2021/2022", f.Text)
     End Sub
 End Class

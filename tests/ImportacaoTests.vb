@@ -62,6 +62,8 @@ Public Class ImportacaoTests
         Dim portal = separador.dgMatriculas.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value)).ToList()
         Assert.Contains("P2021100", portal)
         Assert.Contains("P2021101", portal)
+        ' Diogo's CC number is written with its spaces ("31000005 4 ZZ5"), as his school's record writes it: his process shows
+        Assert.Equal("1005", separador.dgMatriculas.Rows(portal.IndexOf("P2021101")).Cells(separador.dgProcesso.Index).Value)
         Assert.StartsWith("Última importação a " & Today.ToString("dd-MM-yyyy"), separador.lblAviso.Text)
 
         ' a pupil the school does not know: the sheet's previous school and escalão

@@ -109,6 +109,12 @@ Public Class IrmaosTests
         Dim p = Ambiente.Aberto(Of JPesquisaIrmaos)()
         Dim dg = Ambiente.Ctl(Of SWF.DataGridView)(p, "DG")
         Assert.Equal("João Conceição Gonçalves", Ambiente.Ctl(Of SWF.TextBox)(p, "txtAluno").Text)
+        ' each caption stands beside its box
+        Dim legendas = Ambiente.Ctl(Of SWF.Panel)(p, "Panel1")
+        For Each par In {"Aluno txtAluno", "EE txtEE", "Pai txtPai", "Mãe txtMae"}.Select(Function(x) x.Split(" "c))
+            Dim legenda = legendas.Controls.Cast(Of SWF.Control)().Single(Function(c) c.Text = par(0))
+            Assert.InRange(Ambiente.Ctl(Of SWF.TextBox)(p, par(1)).Top - legendas.Top, legenda.Top, legenda.Bottom)
+        Next
         Assert.Contains("1014|" & Miguel & "|11º TGEI2", UiJob9.Linhas(dg, 1, 2, 3))
         Marca(dg, 1014)
         Ambiente.Ctl(Of SWF.Button)(p, "btnAreaInfluencia").PerformClick()

@@ -163,22 +163,41 @@ Public Class MenuTests
         Assert.Equal(3, filtro(0).Length)
     End Sub
 
-    <Fact>
-    Public Sub OFiltroDeAnotacoesVeAAnotacaoEscritaNaFicha()
-        Dim menu = Ambiente.AbreMenu()
-        Ambiente.EscolheAno(menu, 14)
-        Dim cand = Candidatos(menu), dg = cand.dgMatriculas
-        Ambiente.Clica(dg, cand.dgtEditar.Index, Ambiente.Linha(dg, cand.dgtNome.Index, "Sofia Ribeiro Costa"))
+    ''' <summary>Opens the pupil's card from the candidates tab and saves an annotation in it.</summary>
+    Private Shared Function Anota(cand As MunicipiosCentralMatriculas, nome As String) As JMunicipiosFichaDeCandidatura
+        Ambiente.Clica(cand.dgMatriculas, cand.dgtEditar.Index, Ambiente.Linha(cand.dgMatriculas, cand.dgtNome.Index, nome))
         Dim f = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
         Ambiente.Invoca(f.pnlAnotacao, "OnClick", EventArgs.Empty)
         Dim c = f.Controls.OfType(Of ctrlAnotacao)().Single()
         c.txtAnotacao.Text = "Confirmar morada com o EE"
         c.btnGuardar.PerformClick()
-        f.Close()
+        Application.DoEvents()
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub OFiltroDeAnotacoesVeAAnotacaoEscritaNaFicha()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.EscolheAno(menu, 14)
+        Dim cand = Candidatos(menu)
+        Anota(cand, "Sofia Ribeiro Costa").Close()
         Application.DoEvents()
 
         cand.cmbFiltros.SelectedValue = 5
-        Assert.Equal({"Sofia Ribeiro Costa"}, Coluna(dg, 1))
+        Assert.Equal({"Sofia Ribeiro Costa"}, Coluna(cand.dgMatriculas, 1))
+    End Sub
+
+    ''' <summary>Filter 2 lists who declared NEE (Ana, without a CEI) and keeps her once her card is saved.</summary>
+    <Fact>
+    Public Sub OFiltroNEEMantemQuemDeclarouDepoisDeGravadaAFicha()
+        Dim menu = Ambiente.AbreMenu()
+        Ambiente.AlteraCentral(Sub(a) a.Candidatura(11).NEEDeclarado = True)
+        Ambiente.EscolheAno(menu, 14)
+        Dim cand = Candidatos(menu)
+        cand.cmbFiltros.SelectedValue = 2
+        Assert.Equal({"Ana Rita Correia", "Sofia Ribeiro Costa"}, Coluna(cand.dgMatriculas, 1))
+        Anota(cand, "Ana Rita Correia").Close()
+        Assert.Equal({"Ana Rita Correia", "Sofia Ribeiro Costa"}, Coluna(cand.dgMatriculas, 1))
     End Sub
 
     <Fact>

@@ -83,15 +83,16 @@ Public Class NovaCandidaturaTests
             Ambiente.Clica(f.dgEscolas, f.dgtUp.Index, 2)
             Ambiente.Clica(f.dgEscolas, f.dgtDown.Index, 0)
             Assert.Equal("1:343901,2:343902,3:344002", Opcoes(f))
-            Ambiente.Clica(f.dgEscolas, f.dgtApagar.Index, 2)
-            Ambiente.Clica(f.dgEscolas, f.dgtEditar.Index, 1)
+            Ambiente.Clica(f.dgEscolas, f.dgtApagar.Index, 0)
+            Assert.Equal("1:343902,2:344002", Opcoes(f))
+            Ambiente.Clica(f.dgEscolas, f.dgtEditar.Index, 0)
             Dim a = Ambiente.Aberto(Of JAdicionarEscolaCandidatura)()
             Assert.Equal({172376, 343902, 521}, {CInt(a.cmbAgrupamento.SelectedValue), CInt(a.cmbEscola.SelectedValue), CInt(a.cmbCurso.SelectedValue)})
             Assert.True(CBool(a.dg.Rows(0).Cells(a.ckb.Index).Value))
             a.cmbEscola.SelectedValue = 343903
             a.btnGuardar.PerformClick()
             Ambiente.Espera(Function() a.IsDisposed)
-            Assert.Equal("1:343901,2:343903", Opcoes(f))
+            Assert.Equal("1:343903,2:344002", Opcoes(f))
 
             f.btnGuardar.PerformClick()
             Assert.True(Ambiente.Espera(Function() f.IsDisposed))
@@ -103,7 +104,7 @@ Public Class NovaCandidaturaTests
             Dim c = New CandidaturasController().getCandidaturas(6).Single(Function(x) x.NomeAluno = "Lara Manual Teste")
             Assert.True(c.CandidaturaManual)
             Assert.Equal({"271000090", "2021", "6", "Rosa Manual Teste"}, {c.NumeroDeIdentificacao, CStr(c.AnoLetivo), CStr(c.CodAnoAnterior), c.NomeEncEduc})
-            Assert.Equal("1:343901:521:Educação Moral e Religiosa,2:343903:521:Educação Moral e Religiosa",
+            Assert.Equal("1:343903:521:Educação Moral e Religiosa,2:344002:521:Educação Moral e Religiosa",
                          String.Join(",", c.LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.OrdemPreferencia & ":" & l.CodigoEscola & ":" & l.CodigoCurso & ":" & String.Join("+", l.DisciplinasDesejadas))))
         Finally
             Ambiente.FechaTudo()

@@ -229,7 +229,7 @@ Public Class OpcoesTests
 
     ''' <summary>
     ''' Option 8 for the 1.º ano: last year's pupils of that year who did not pass are listed (Gonçalo; Leonor
-    ''' passed), filtered, all ticked and their continuation applications created; the tabs reload and say how
+    ''' passed), filtered by name and by ID number, all ticked and their continuation applications created; the tabs reload and say how
     ''' many were sent.
     ''' </summary>
     <Fact>
@@ -242,6 +242,9 @@ Public Class OpcoesTests
         form.txtFiltro.Text = "ninguem"
         form.btnFiltro.PerformClick()
         Assert.Equal(0, form.DG.Rows.Count)
+        form.txtFiltro.Text = "31000017"
+        form.btnFiltro.PerformClick()
+        Assert.Equal(1, form.DG.Rows.Count)
         form.txtFiltro.Text = "barros"
         form.btnFiltro.PerformClick()
         Assert.Equal(1, form.DG.Rows.Count)
@@ -263,6 +266,23 @@ Public Class OpcoesTests
     Public Sub CandidaturasDeContinuacaoSemQuemJaTemCandidatura()
         Assert.DoesNotContain("Diogo Ferreira Lopes", Nomes(Opcao8(Ambiente.AbreMenu(), 9).DG, 0))
         Ambiente.FechaTudo()
+    End Sub
+
+    ''' <summary>Option 8 for the 12.º ano: Pedro passed it and has no next year; a made-up pupil who failed it is listed.</summary>
+    <Fact>
+    Public Sub CandidaturasDeContinuacaoDo12AnoSoDeQuemReprovou()
+        Ambiente.Garantir()
+        Ambiente.Executa("ident", "INSERT INTO I_IdentAluno (PK_IdentAluno, NumeroProcesso, Nome, Residencia, Id_Codigo_Postal, Nascimento, Id_TipoDocIdent, OutroDocIdent, NFiscal) " &
+                         "VALUES (18, 1018, 'Tiago Reprovado Teste', 'Rua Direita, 2', 1, '2003-05-05 00:00:00', 5, '31000018 7 ZY9', 271000018)")
+        Ambiente.Executa("basico", "INSERT INTO M_Matricula (PK_Matricula, FK_Aluno, FK_Turma, FK_Nivel, CEI, ReduzTurma, FK_EncarregadoEducacao, TransitaExtenso, FK_SituacaoDaMatricula, EscalaoAbonoFamilia, EscalaoAse, DataMatricula) " &
+                         "VALUES (18, 18, 106, 16, 0, 0, 9, 'Não Concluiu', 1, 0, '', '2020-07-08 00:00:00'); INSERT INTO M_AvaliacaoMatriculaTurma VALUES (5, 18, 106, 2)")
+        Try
+            Assert.Equal({"Tiago Reprovado Teste"}, Nomes(Opcao8(Ambiente.AbreMenu(), 16).DG, 0))
+        Finally
+            Ambiente.Executa("basico", "DELETE FROM M_AvaliacaoMatriculaTurma WHERE PK_AvaliacaoMatriculaTurma = 5; DELETE FROM M_Matricula WHERE PK_Matricula = 18")
+            Ambiente.Executa("ident", "DELETE FROM I_IdentAluno WHERE PK_IdentAluno = 18")
+            Ambiente.FechaTudo()
+        End Try
     End Sub
 
     ''' <summary>

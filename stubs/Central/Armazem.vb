@@ -106,7 +106,8 @@ Public Class Armazem
                 If curso IsNot Nothing Then l.NomeCurso = curso.Item2
             End If
             If l.DisciplinasDesejadas Is Nothing Then l.DisciplinasDesejadas = New List(Of String)
-            l.PodeSerSelecionado = l.CursoProfissional OrElse Not (l.CodigoCurso = 480 OrElse l.CodigoCurso = 521 OrElse (l.CodigoCurso >= 276 AndAlso l.CodigoCurso <= 281))
+            ' Lines of the regular courses can be selected in the normal ranking; vocational lines are pre-selected instead.
+            l.PodeSerSelecionado = Not l.CursoProfissional AndAlso (l.CodigoCurso = 480 OrElse l.CodigoCurso = 521 OrElse (l.CodigoCurso >= 276 AndAlso l.CodigoCurso <= 281))
         Next
         ' The program looks up the line of the first submission (ImportadoDoPortal) on every application it opens.
         If c.LinhasCandidatura.Any AndAlso Not c.LinhasCandidatura.Any(Function(l) l.ImportadoDoPortal) Then
