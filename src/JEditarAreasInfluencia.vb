@@ -80,6 +80,8 @@ Public Class JEditarAreasInfluencia
     End Sub
     Private Sub dg_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles dg.CellClick
         indexSelecionado = -1
+        ' Header clicks report row index -1.
+        If e.RowIndex < 0 Then Return
 
         Dim escola = CType(dg.Rows(e.RowIndex).Tag, CandidaturaLinha)
         ' The edit permission is checked before anything else, so no situation changes while the

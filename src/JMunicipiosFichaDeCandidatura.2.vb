@@ -48,6 +48,12 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         If candidatura Is Nothing Then
             candidatura = New CandidaturaCab()
         End If
+        ' Only recomputed when there are lines, from the highest curricular year among them, and
+        ' before the fill below reads it. With no lines, CentralPermiteEdicao keeps whatever value
+        ' the caller set, False by default.
+        If candidatura.LinhasCandidatura.Any Then
+            CentralPermiteEdicao = SharedFunctions.CentralPermiteEdicao(candidatura.LinhasCandidatura.Max(Function(l) l.AnoCurricular))
+        End If
         grpOpcoes.Enabled = False
 
         preencheTipoIdent(cmbDocIdenEE)
@@ -62,12 +68,6 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         GereCondicional()
         grpOpcoes.Enabled = True
         btnAreaInfluencia.Enabled = True
-
-        ' Only recomputed when there are lines, from the highest curricular year among them. With
-        ' no lines, CentralPermiteEdicao keeps whatever value the caller set, False by default.
-        If candidatura.LinhasCandidatura.Any Then
-            CentralPermiteEdicao = SharedFunctions.CentralPermiteEdicao(candidatura.LinhasCandidatura.Max(Function(l) l.AnoCurricular))
-        End If
 
         btnGuardar.Enabled = CentralPermiteEdicao
         ' With editing allowed, the tooltip is empty.

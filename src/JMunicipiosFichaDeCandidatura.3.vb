@@ -17,8 +17,8 @@ Partial Class JMunicipiosFichaDeCandidatura
         EditaCamposExtra = False
 
         Dim agrupamentoCurrentUser As Integer = GetCodAgrupamento()
-        Dim agrupamentoDeEnvioDaCandidatura = candidatura.LinhasCandidatura.Find(Function(x) x.ImportadoDoPortal).CodigoAgrupamento
-        ' The originating line is the unplaced line with the lowest Id.
+        Dim agrupamentoDeEnvioDaCandidatura = candidatura.LinhasCandidatura.Find(Function(x) x.ImportadoDoPortal)?.CodigoAgrupamento
+        ' The originating line is the unplaced line with the lowest Id (none when every line is placed).
         Dim linhaOriginador = candidatura.LinhasCandidatura.OrderBy(Function(x) x.Id).FirstOrDefault(Function(x) Not x.Colocada)
 
         '## 1. a nova candidatura é aceite pela central e validada pelo agrupamento -> a escola destino não pode editar nada
@@ -38,7 +38,7 @@ Partial Class JMunicipiosFichaDeCandidatura
             EditaCamposExtra = True
 
             '3 destinada ao agrupameto a que pertence é para colocar a mesma edição mas com a bolinha se for de outro ano, claro que não a editam mas enviam para validação 
-        ElseIf linhaOriginador.CodigoAgrupamento = agrupamentoCurrentUser Then
+        ElseIf linhaOriginador?.CodigoAgrupamento = agrupamentoCurrentUser Then
             EditaCamposExtra = True
 
 
@@ -97,6 +97,8 @@ Partial Class JMunicipiosFichaDeCandidatura
 
     End Sub
     Private Sub dgEscolas_CellClick(ByVal sender As Object, ByVal e As Gizmox.WebGUI.Forms.DataGridViewCellEventArgs) Handles dgEscolas.CellClick
+        ' Header clicks report row index -1.
+        If e.RowIndex < 0 Then Return
         Dim linha As CandidaturaLinha = dgEscolas.Rows(e.RowIndex).Tag
         If linha Is Nothing Then
             Return
@@ -212,12 +214,11 @@ Partial Class JMunicipiosFichaDeCandidatura
             candidatura.MoaradaTrabalhoEncEduc = Me.txtMoradaEmpregoEE.Text
         End If
 
-        Using JEditarAreasInfluencia As New JEditarAreasInfluencia
-            JEditarAreasInfluencia.PopulateForm(candidatura)
-            AddHandler JEditarAreasInfluencia.AtualizaAreas, AddressOf AtualizaAreas
-            JEditarAreasInfluencia.CentralPermiteEdicao = CentralPermiteEdicao
-            JEditarAreasInfluencia.ShowDialog()
-        End Using
+        Dim JEditarAreasInfluencia As New JEditarAreasInfluencia
+        JEditarAreasInfluencia.PopulateForm(candidatura)
+        AddHandler JEditarAreasInfluencia.AtualizaAreas, AddressOf AtualizaAreas
+        JEditarAreasInfluencia.CentralPermiteEdicao = CentralPermiteEdicao
+        JEditarAreasInfluencia.ShowDialog()
 
     End Sub
 
@@ -345,8 +346,8 @@ Partial Class JMunicipiosFichaDeCandidatura
         EnviaEstado()
     End Sub
     ''' <summary>
-    ''' Line flags change only after the central accepts. On failure the box is unticked with its
-    ''' handler detached, so nothing is resent.
+    ''' Line flags change only after the central accepts. On failure the box goes back to its
+    ''' previous state with its handler detached, so nothing is resent.
     ''' </summary>
     Private Sub EnviaEstado()
         Dim cc As New CandidaturasController
@@ -360,7 +361,7 @@ Partial Class JMunicipiosFichaDeCandidatura
         Else
             MyMsg.W("Não foi possível comunicar com a central do município")
             RemoveHandler ckbValidada.CheckedChanged, AddressOf ckbValidada_CheckedChanged
-            Me.ckbValidada.Checked = False
+            Me.ckbValidada.Checked = Not Me.ckbValidada.Checked
             AddHandler ckbValidada.CheckedChanged, AddressOf ckbValidada_CheckedChanged
         End If
     End Sub

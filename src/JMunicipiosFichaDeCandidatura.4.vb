@@ -67,8 +67,10 @@ Partial Public Class JMunicipiosFichaDeCandidatura
                     Dim ja_preenchida_cursoAtual = candidatura.LinhasCandidatura.Any(Function(x) x.CodigoCurso = cursoAtual AndAlso x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento)
 
                     ' Offered only while the course is absent from this agrupamento's rows, so
-                    ' after a resubmission and reload the button hides itself.
+                    ' after a resubmission and reload the button hides itself. The click adds the
+                    ' converted course it keeps in Tag.
                     btCondicionalSecundario.Visible = Not ja_preenchida_cursoAtual
+                    btCondicionalSecundario.Tag = cursoAtual
 
                 End If
             End If
@@ -76,7 +78,7 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         End If
     End Sub
     Private Sub btCondicionalSecundario_Click(sender As Object, e As System.EventArgs) Handles btCondicionalSecundario.Click
-        Dim cursoAtual = CurriculoHelper.GetUltimoCursoDoAluno(candidatura.Processo)
+        Dim cursoAtual As Integer = btCondicionalSecundario.Tag
         ' The first row of the session's agrupamento is the template; course, disciplines and
         ' order are overwritten below.
         Dim linha_4 = candidatura.LinhasCandidatura.FirstOrDefault(Function(x) x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento).DeepClone

@@ -20,15 +20,18 @@ Public Class JSinalizarNaoColocado
 
     Private Sub btnGuardar_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
 
-        myValue.ConfirmadoComoNaoColocado = ckbNaoColocado.Checked
-
         ' The checkbox state is sent as True or False in the path, next to the line's Id.
         Dim url As String = GetUrlCentral() & "/" & String.Format("/api/candidaturas/UpdateNaoColocacao/{0}/{1}", myValue.Id, ckbNaoColocado.Checked)
         Dim client As RestClient = New RestClient(url)
         Dim req As RestRequest = New RestRequest(Method.GET)
         AddCentralHeaders(req)
 
-        client.Execute(req)
+        ' The line keeps its flag, and the pop-up stays open, until the central accepts.
+        If client.Execute(req).StatusCode <> Net.HttpStatusCode.OK Then
+            EnsinoBasico.MyMsg.W("Não foi possível comunicar com a central do município")
+            Return
+        End If
+        myValue.ConfirmadoComoNaoColocado = ckbNaoColocado.Checked
 
         Me.Close()
         Me.Dispose()

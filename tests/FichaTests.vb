@@ -70,12 +70,12 @@ Public Class FichaTests
         Assert.False(f.btnGuardar.Enabled)
         Assert.Equal("Central de matriculas não está disponível para receber modificações na candidatura", f.ToolTip1.GetToolTip(f.btnGuardar))
 
-        ' Continuation tab: the edit cell of an application imported from the portal opens the card.
-        Dim cont = Menu(14).tabAlunosContinuacao.Controls.OfType(Of MenuAlunosQueContinuam)().Single()
+        ' Continuation tab: the edit cell of an application imported from the portal opens the card (every line placed: locked).
+        Dim cont = Menu(14, Sub(a) a.Candidatura(7).LinhasCandidatura.ForEach(Sub(l) l.Colocada = True)).tabAlunosContinuacao.Controls.OfType(Of MenuAlunosQueContinuam)().Single()
         Ambiente.Clica(cont.DG, cont.dgtEditar.Index, Ambiente.Linha(cont.DG, cont.dgtNome.Index, "João Conceição Gonçalves"))
         f = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
         Assert.Equal("João Conceição Gonçalves", f.txtNomeAluno.Text)
-        Assert.False(f.btnGuardar.Enabled)
+        Assert.False(f.btnGuardar.Enabled OrElse f.ckbCEI.Enabled)
 
         ' Leaving tab, 5.º ano (open window): a double click opens it read-only.
         Dim sai = Menu(9).tabAlunoSaida.Controls.OfType(Of MenuAlunosQueSaem)().Single()
@@ -83,6 +83,14 @@ Public Class FichaTests
         f = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
         Assert.Equal("Rui Pedro Antunes", f.txtNomeAluno.Text)
         Assert.False(f.Enabled)
+
+        ' Complaints list (it passes no editing flag): Beatriz's, sent by the own group, opens editable in the open 1.º ano.
+        Menu(5, Sub(a) a.Reclamacoes.Single().IDCandidatura = 1)
+        Dim rec = Ambiente.Aberto(Of JReclamacao)()
+        Ambiente.Clica(rec.dg, rec.colConsultar.Index, 0)
+        f = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
+        Assert.Equal("Beatriz Sousa Martins", f.txtNomeAluno.Text)
+        Assert.True(f.ckbCEI.Enabled)
     End Sub
 
     <Fact>
@@ -348,6 +356,15 @@ Public Class FichaTests
         Assert.True(Ambiente.Espera(Function() s.IsDisposed))
         Assert.True(NaCentral(4).LinhasCandidatura.Single(Function(l) l.Id = 105).ConfirmadoComoNaoColocado)
         Assert.Equal(2, f.dgEscolas.Rows.Count)
+
+        ' The central refuses a line it no longer has: the user is told, the card's line keeps its flag, the dialog stays.
+        Ambiente.AlteraCentral(Sub(a) a.Candidatura(4).LinhasCandidatura.RemoveAll(Function(l) l.Id = 105))
+        Ambiente.Clica(f.dgEscolas, f.dgtImagem.Index, 0)
+        s = Ambiente.Aberto(Of JSinalizarNaoColocado)()
+        s.ckbNaoColocado.Checked = False
+        s.btnGuardar.PerformClick()
+        Assert.True(Mostrou("Não foi possível comunicar com a central do município"))
+        Assert.True(CType(f.dgEscolas.Rows(0).Tag, CandidaturaLinha).ConfirmadoComoNaoColocado AndAlso s.Visible)
     End Sub
 
     <Fact>
@@ -371,16 +388,22 @@ Public Class FichaTests
 
     <Fact>
     Public Sub AcrescentaOpcaoParaOCursoQueORepetenteFrequenta()
-        ' The seed's Catarina (repeats the 10.º ano) made visible in the candidates tab, with the sending window open.
-        Dim f = Abre(Candidatos(14, Sub(a)
-                                        a.Candidatura(9).IdMatriculaDoPortal = "20210009"
-                                        a.Janelas.Single(Function(j) j.AnoCurricular = 14).EnvioAberto = True
-                                    End Sub), "Catarina Luís Vieira")
-        Assert.True(f.btCondicionalSecundario.Visible)
-        f.btCondicionalSecundario.PerformClick()
-        Assert.Equal({280, 278}, NaCentral(9).LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.CodigoCurso))
-        Assert.Equal(2, f.dgEscolas.Rows.Count)
-        Assert.False(f.btCondicionalSecundario.Visible)
+        ' The seed's Catarina (repeats the 10.º ano) made visible in the candidates tab, with the sending window open; her
+        ' last course carries the older code 635, which the central knows as 278.
+        Ambiente.Executa("basico", "UPDATE C_Curso SET Codigo_Interno = 635 WHERE Codigo_Interno = 278")
+        Try
+            Dim f = Abre(Candidatos(14, Sub(a)
+                                            a.Candidatura(9).IdMatriculaDoPortal = "20210009"
+                                            a.Janelas.Single(Function(j) j.AnoCurricular = 14).EnvioAberto = True
+                                        End Sub), "Catarina Luís Vieira")
+            Assert.True(f.btCondicionalSecundario.Visible)
+            f.btCondicionalSecundario.PerformClick()
+            Assert.Equal({280, 278}, NaCentral(9).LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.CodigoCurso))
+            Assert.Equal(2, f.dgEscolas.Rows.Count)
+            Assert.False(f.btCondicionalSecundario.Visible)
+        Finally
+            Ambiente.Executa("basico", "UPDATE C_Curso SET Codigo_Interno = 278 WHERE Codigo_Interno = 635")
+        End Try
     End Sub
 
     <Fact>
