@@ -46,6 +46,7 @@ Public Class MenuAlunosQueSaem : Inherits InovarMais.Core.Web.UserControlBase
 
     Public Sub CmbAno_SelectedValueChanged(ByVal idAno As Integer)
         _idAno = idAno
+        centralPermiteEdicao = SharedFunctions.CentralPermiteEdicao(idAno)
         lblAviso.Text = New CandidaturasController().getLastImportDate(idAno)
         CarregaEPreenche()
     End Sub

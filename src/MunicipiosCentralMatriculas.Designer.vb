@@ -68,7 +68,7 @@ Partial Class MunicipiosCentralMatriculas
         Me.dgMatriculas.Name = "dgMatriculas"
         Me.dgMatriculas.ReadOnly = True
         Me.dgMatriculas.RowTemplate.DefaultCellStyle.FormatProvider = New System.Globalization.CultureInfo("pt-PT")
-        Me.dgMatriculas.SelectionMode = Gizmox.WebGUI.Forms.DataGridViewSelectionMode.FullColumnSelect
+        Me.dgMatriculas.SelectionMode = Gizmox.WebGUI.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgMatriculas.Size = New System.Drawing.Size(982, 452)
         Me.dgMatriculas.TabIndex = 1
         Me.dgMatriculas.UseInternalPaging = False

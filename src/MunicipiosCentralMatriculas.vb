@@ -197,7 +197,7 @@ Public Class MunicipiosCentralMatriculas
 
         Dim anosDaCandOriginal = (From c In _candidatura.LinhasCandidatura Select c.AnoCurricular).ToArray
         lCandidaturas.RemoveAll(Function(c) c.OriginalObject.NumeroDeIdentificacao = _candidatura.NumeroDeIdentificacao AndAlso
-                                    (c.OriginalObject.LinhasCandidatura.Select(Function(x) x.AnoCurricular.isIn(anosDaCandOriginal)).Any))
+                                    (c.OriginalObject.LinhasCandidatura.Any(Function(x) x.AnoCurricular.isIn(anosDaCandOriginal))))
 
         PreencheGrelha()
     End Sub
@@ -206,17 +206,17 @@ Public Class MunicipiosCentralMatriculas
 
         Dim anosDaCandOriginal = (From c In _candidatura.LinhasCandidatura Select c.AnoCurricular).ToArray
         lCandidaturas.RemoveAll(Function(c) c.OriginalObject.NumeroDeIdentificacao = _candidatura.NumeroDeIdentificacao AndAlso
-                                    (c.OriginalObject.LinhasCandidatura.Select(Function(x) x.AnoCurricular.isIn(anosDaCandOriginal)).Any))
+                                    (c.OriginalObject.LinhasCandidatura.Any(Function(x) x.AnoCurricular.isIn(anosDaCandOriginal))))
 
 
         Dim newRow As DataGridViewRow
-        ' First throws if no line has preference 1 and a school code above 0.
-        Dim linha As CandidaturaLinha = _candidatura.LinhasCandidatura.First(Function(l) l.OrdemPreferencia = 1 AndAlso
-                                                                 l.CodigoEscola > 0) 'assume que se for editado 1 ano, já nao tem mais não validados nos outros
+        ' The row is rebuilt as PreencheGrelhaAno builds it, from the first line of the current
+        ' grouping. First throws if the application has none.
+        Dim linha As CandidaturaLinha = _candidatura.LinhasCandidatura.First(Function(l) l.CodigoAgrupamento = GetCodAgrupamento) 'assume que se for editado 1 ano, já nao tem mais não validados nos outros
         Dim row As New DGRowObject With {.NomeAluno = _candidatura.NomeAluno,
             .Processo = _candidatura.Processo,
             .NumeroIdentificacao = _candidatura.NumeroDeIdentificacao,
-            .NomeEscola = linha.NomeEscola,
+            .NomeEscola = linha.OrdemPreferencia & "ª Opção - " & linha.NomeEscola.ReduzNomeEscolaMunicipio(SharedFunctions.GetNomeMunicipio),
             .NomeCurso = linha.NomeCurso,
             .AnoDescricao = linha.AnoDescricao,
             .Disciplinas = linha.Disciplinas,

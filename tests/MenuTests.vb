@@ -121,12 +121,14 @@ Public Class MenuTests
     Public Sub FiltrarPorOferta()
         Dim menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 9)
+        ' Rui's row, rebuilt once his card is saved, keeps this group's line (his 2nd option), as the grid shows it.
+        Anota(Candidatos(menu), "Rui Pedro Antunes").Close()
 
         Dim ofertas = Enumerable.Range(0, menu.cmbOfertas.Items.Count).Select(Function(i) menu.cmbOfertas.GetItemText(menu.cmbOfertas.Items(i))).ToArray()
         Assert.Equal({"<Todas as ofertas>", "EB e Secundária Teste - 2.º Ciclo"}, ofertas)
 
         menu.cmbOfertas.SelectedIndex = 1
-        Assert.Equal(2, Candidatos(menu).dgMatriculas.Rows.Count)
+        Assert.Equal({"1ª Opção - EB e Secundária Teste", "2ª Opção - EB e Secundária Teste"}, Coluna(Candidatos(menu).dgMatriculas, 4))
         ' Rui's first preference is elsewhere.
         Assert.Equal({"Diogo Ferreira Lopes", "Inês Conceição Gonçalves"}, Coluna(QueContinuam(menu).DG, 0))
 
