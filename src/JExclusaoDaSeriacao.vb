@@ -49,7 +49,7 @@ Public Class JExclusaoDaSeriacao
     End Sub
 
     Private Sub btnGuardar_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
-        If ckbExcluirDaSeriacao.Checked AndAlso cmbMotivoDaExclusao.SelectedIndex = 0 Then
+        If ckbExcluirDaSeriacao.Checked AndAlso cmbMotivoDaExclusao.Visible AndAlso cmbMotivoDaExclusao.SelectedIndex = 0 Then
             MyMsg.W("Tem de selecionar uma justificação para excluir a candidatura." & vbCrLf & "Candidaturas excluídas não serão colocadas pela central.")
             Return
         End If
@@ -170,10 +170,10 @@ Public Class JExclusaoDaSeriacao
         Else
             MyMsg.W("Não foi possível comunicar com a central do município")
 
-            ' The box is reset with the handler detached so the failed mark is not sent again,
-            ' this time as unmarked.
+            ' The box goes back to what the central holds, with the handler detached so the
+            ' failed change is not sent again the other way.
             RemoveHandler ckbValidada.CheckedChanged, AddressOf ckbValidada_CheckedChanged
-            ckbValidada.Checked = False
+            ckbValidada.Checked = Not ckbValidada.Checked
             AddHandler ckbValidada.CheckedChanged, AddressOf ckbValidada_CheckedChanged
         End If
     End Sub

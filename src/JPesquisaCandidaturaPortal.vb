@@ -31,6 +31,9 @@ Public Class JPesquisaCandidaturaPortal
 
 
     Private Sub btnFiltro_Click(sender As Object, e As EventArgs) Handles btnFiltro.Click
+        ' A failed lookup leaves nothing of an earlier one to save.
+        btnGuardar.Enabled = False
+        lblNome.Text = ""
 
         ' Empty or non-numeric input is rejected here, so only a numeric value reaches the request
         ' URL.
@@ -42,7 +45,7 @@ Public Class JPesquisaCandidaturaPortal
         End If
 
 
-        Dim client As New RestClient(GetUrlCentral() & "/" & "/api/candidaturas/GetCandidaturaByIdPortal/{0}".FormatWith(txtNumCand.Text))
+        Dim client As New RestClient(GetUrlCentral() & "/api/candidaturas/GetCandidaturaByIdPortal/{0}".FormatWith(txtNumCand.Text))
 
         Dim request As New RestRequest(Method.GET)
         request.AddCentralHeaders()

@@ -230,7 +230,7 @@ Public Class MenuAlunosQueContinuam
         ' Stored for every click because the dialog callbacks below locate the grid row through
         ' this index.
         rowIndexClick = e.RowIndex
-        If e.ColumnIndex = dgtEditar.Index Then
+        If e.ColumnIndex = dgtEditar.Index AndAlso e.RowIndex >= 0 Then
 
             Dim rowObj As DGRowObject = DirectCast(DirectCast(DG.Rows(e.RowIndex), DataGridViewBand).Tag, DGRowObject)
             If rowObj.ImportadaDoPortal Then
@@ -241,13 +241,14 @@ Public Class MenuAlunosQueContinuam
                     frm.ShowDialog()
                 End Using
             Else
-                Dim temp As New JExclusaoDaSeriacao
-                temp.Populate(rowObj.OriginalObject, centralPermiteEdicao)
-                AddHandler temp.AtualizaInformacao, AddressOf AtualizaExclusao
-                AddHandler temp.AtualizaCandidatura, AddressOf AtualizaCandidatura
-                AddHandler temp.RemoveCandidaturaAluno, AddressOf RemoveCandidatura
+                Using temp As New JExclusaoDaSeriacao
+                    temp.Populate(rowObj.OriginalObject, centralPermiteEdicao)
+                    AddHandler temp.AtualizaInformacao, AddressOf AtualizaExclusao
+                    AddHandler temp.AtualizaCandidatura, AddressOf AtualizaCandidatura
+                    AddHandler temp.RemoveCandidaturaAluno, AddressOf RemoveCandidatura
 
-                temp.ShowDialog()
+                    temp.ShowDialog()
+                End Using
             End If
 
         End If
@@ -279,7 +280,7 @@ Public Class MenuAlunosQueContinuam
             Function(l)
                 Return l.OrdemPreferencia = 1 AndAlso l.CodigoEscola > 0
             End Function)
-        Dim dgo As New DGRowObject With {.NomeAluno = _candidatura.NomeAluno, .Processo = _candidatura.Processo, .NumeroIdentificacao = _candidatura.NumeroDeIdentificacao, .NomeEscola = jt.NomeEscola, .NomeCurso = jt.NomeCurso, .AnoDescricao = jt.AnoDescricao, .Disciplinas = jt.Disciplinas(), .ImportadaDoPortal = _candidatura.ImportadaDoPortal, .OriginalObject = _candidatura}
+        Dim dgo As New DGRowObject With {.NomeAluno = _candidatura.NomeAluno, .Processo = If(_candidatura.Processo <> 0, CInt(_candidatura.Processo).ToString(), ""), .NumeroIdentificacao = _candidatura.NumeroDeIdentificacao, .NomeEscola = jt.NomeEscola, .NomeCurso = jt.NomeCurso, .AnoDescricao = jt.AnoDescricao, .Disciplinas = jt.Disciplinas(), .ImportadaDoPortal = _candidatura.ImportadaDoPortal, .OriginalObject = _candidatura}
         If SharedFunctions.ProcessoOculto(_candidatura.NumeroDeIdentificacao) Then dgo.Processo = ""
         lCandidaturas.Add(dgo)
 
@@ -287,6 +288,9 @@ Public Class MenuAlunosQueContinuam
            x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento AndAlso x.Validada)
 
         Dim r As DataGridViewRow = DG.Rows(rowIndexClick)
+        ' The row shows and holds the rebuilt entry, as PreencheGrelha draws it.
+        r.SetValues(dgo.NomeAluno, dgo.Processo, dgo.NumeroIdentificacao, UiExtensions.ReduzNomeEscolaMunicipio(dgo.NomeEscola, SharedFunctions.GetNomeMunicipio()), UiExtensions.ReduzNomeCursoMunicipio(dgo.NomeCurso), dgo.Disciplinas, dgo.ImportadaDoPortal)
+        DirectCast(r, DataGridViewBand).Tag = dgo
         ' Starts from white because the row keeps its previous colour. Pink is applied last so it
         ' wins over the validated colour.
         r.DefaultCellStyle.BackColor = Color.White

@@ -124,19 +124,24 @@ Public Class ContinuacaoTests
 
     <Fact>
     Public Sub MarcaVerificadaEAvisaQuandoACentralNaoAceita()
+        ' the school's record of Gonçalo has no process number: his process cell stays empty, also once marked
+        Ambiente.Garantir()
+        Ambiente.Executa("ident", "UPDATE I_IdentAluno SET NumeroProcesso = 0 WHERE PK_IdentAluno = 17")
         Dim tab = Separador()
+        Ambiente.Executa("ident", "UPDATE I_IdentAluno SET NumeroProcesso = 1017 WHERE PK_IdentAluno = 17")
         Dim f = Abre(tab)
         f.ckbValidada.Checked = True
         Application.DoEvents()
         Assert.True(Central(tab).LinhasCandidatura.All(Function(l) l.Validada))
         Assert.Equal(Color.MediumAquamarine, Cor(tab))
+        menu.btnLimpar.PerformClick()
+        Assert.Equal("", tab.DG.Rows(UiJob9.Fila(tab.DG, Nome)).Cells(1).Value)
 
-        ' meanwhile the application left the central: the mark is refused and the box goes back
+        ' meanwhile the application left the central: the unmarking is refused and the box goes back
         CentralCandidaturasService.ApagaCandidaturaDeContinuacao(Ident, 2021, 172376, 1110, 5, "")
         f.ckbValidada.Checked = False
-        f.ckbValidada.Checked = True
-        Assert.False(f.ckbValidada.Checked)
-        Assert.Equal({"Não foi possível comunicar com a central do município", "Não foi possível comunicar com a central do município"}, EnsinoBasico.MyMsg.Mostradas)
+        Assert.True(f.ckbValidada.Checked)
+        Assert.Equal({"Não foi possível comunicar com a central do município"}, EnsinoBasico.MyMsg.Mostradas)
         Limpa()
     End Sub
 
@@ -158,6 +163,13 @@ Public Class ContinuacaoTests
         f = Abre(tab)
         Assert.True(f.lblAvisoAdiamento.Visible)
         Assert.False(f.btnAdiarIngresso.Visible OrElse f.cmbMotivoDaExclusao.Visible)
+        ' excluded while the notice shows: saved with the stored justification
+        f.ckbExcluirDaSeriacao.Checked = True
+        f.btnGuardar.PerformClick()
+        Application.DoEvents()
+        Assert.False(f.Visible)
+        Assert.True(Central(tab).ExcluidaDaSeriacao)
+        Assert.Equal("Adiamento de ingresso aceite.", Central(tab).JustificacaoDaExclusao)
         Limpa()
     End Sub
 
