@@ -41,7 +41,7 @@ Public Class CandidaturasMudancaCursoController
         End If
 
 
-        Dim matricula As InovarServices.DTOMatriculaTurma = (New MatriculasNovoLayoutService).DaMatriculaETurma(aluno.Pk_IdentAluno, SessionHelper.AnoLetivo)
+        Dim matricula As InovarServices.DTOMatriculaTurma = (New MatriculasNovoLayoutService).DaMatriculaETurma(aluno.Pk_IdentAluno, AnoLetivo)
 
         If matricula Is Nothing Then
             Return New ResultadoOperacao(False, "Aluno sem matrícula no ano letivo " + AnoLetivo.ToString + "/" + (AnoLetivo + 1).ToString)
@@ -73,6 +73,7 @@ Public Class CandidaturasMudancaCursoController
 
         ' The application is for the year after the loaded school year.
         Candidatura.AnoLetivo = AnoLetivo + 1
+        Candidatura.CodigoMunicipio = CodigoMunicipio
         Dim codigoEscola = CInt(New DALIDENT.EscolasAgrupamento(matricula.Fk_Escola).CodigoEscolaMISI)
         Dim codigoAgrupamento = New DALMISI.Escolas_Misi(DALMISI.Escolas_Misi.Columns.Cod_Escola, codigoEscola).Agrup_Id
 
@@ -97,7 +98,7 @@ Public Class CandidaturasMudancaCursoController
         Candidatura.NomeEncEduc = encedu.Nome
         Candidatura.DocumentoIDEncEduc = encedu.Nif
 
-        Dim dadosExtraEEnc = MatriculasDadosExtra_Service.GetRegistoDadosEE(aluno.Pk_IdentAluno, SessionHelper.AnoLetivo)
+        Dim dadosExtraEEnc = MatriculasDadosExtra_Service.GetRegistoDadosEE(aluno.Pk_IdentAluno, AnoLetivo)
         Dim codigoPostalTrabalho = DaCodigoPostal(dadosExtraEEnc.CodPostalTrabalho)
         If Not String.IsNullOrWhiteSpace(codigoPostalTrabalho) Then Candidatura.CodigoPostalTrabalhoEncEduc = codigoPostalTrabalho
         ' Locality is the text left after removing the code, so "4000-123 Porto" gives "Porto".
