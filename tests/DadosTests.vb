@@ -10,6 +10,8 @@ Public Class DadosTests
         Assert.Equal(280, CurriculoHelper.GetUltimoCursoDoAluno(1009))
         ' Miguel has enrolments only in the vocational database.
         Assert.Equal(0, CurriculoHelper.GetUltimoCursoDoAluno(1014))
+        ' No pupil has this process number.
+        Assert.Equal(0, CurriculoHelper.GetUltimoCursoDoAluno(9999))
     End Sub
 
     <Fact>
