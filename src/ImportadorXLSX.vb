@@ -898,8 +898,8 @@ Public Class ImportadorXLSX
                         If escolaPrivada Is Nothing Then escolaPrivada = escolasPrivadas.Find(Function(x) x.Designacao.ToLower.StripAccents = estabEnsAnterior.ToLower.StripAccents)
                         If escolaPrivada Is Nothing Then escolaPrivada = New EscolasPrivado_Misi
                         If escolaPrivada.IsNew = False Then
-                            dadosMatricula.codigoAgrupamentoAnterior = Convert.ToInt32(escolaPrivada.Codigo)
-                            dadosMatricula.codigoEscolaAnterior = Convert.ToInt32(escolaPrivada.Codigo)
+                            dadosMatricula.codigoAgrupamentoAnterior = EnsinoBasico.Utils.CInteger(escolaPrivada.Codigo)
+                            dadosMatricula.codigoEscolaAnterior = EnsinoBasico.Utils.CInteger(escolaPrivada.Codigo)
                         Else
                             dadosMatricula.codigoAgrupamentoAnterior = pkAgrAnterior
                             dadosMatricula.codigoEscolaAnterior = pkEscAnterior

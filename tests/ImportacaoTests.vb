@@ -155,6 +155,23 @@ Public Class ImportacaoTests
         Assert.Null(DoPortal("E2021101"))
     End Sub
 
+    ''' <summary>A previous private school found by name whose code is not a number does not stop the import.</summary>
+    <Fact>
+    Public Sub EscolaPrivadaAnteriorComCodigoNaoNumerico()
+        Ambiente.Garantir()
+        Ambiente.Executa("misi", "INSERT INTO EscolasPrivado_MISI (PK_EscolaPrivadoMISI, Codigo, Designacao) VALUES (90, 'CL-01', 'Colégio das Letras')")
+        Try
+            Dim folha = Variante(Sub(dt)
+                                     Linha(dt, "P2021100")("Nome Escola Sit Anterior") = "Colégio das Letras"
+                                     Linha(dt, "P2021100")("Codigo Escola Misi Sit Anterior") = ""
+                                 End Sub)
+            Assert.Equal("Candidaturas enviadas com sucesso : 2", Importa(folha))
+            Assert.Equal({0, 0}, {DoPortal("P2021100").CodigoEscolaAnoAnterior, DoPortal("P2021100").CodigoAgrupamentoAnoAnterior})
+        Finally
+            Ambiente.Executa("misi", "DELETE FROM EscolasPrivado_MISI WHERE PK_EscolaPrivadoMISI = 90")
+        End Try
+    End Sub
+
     ''' <summary>The import does not open without a year, nor while the central does not take new applications.</summary>
     <Fact>
     Public Sub ImportarSemAnoOuComACentralFechada()
