@@ -18,6 +18,7 @@ Public Class JAddCandidatura
         Utilizador = SessionHelper.Username
         myIdAno = idAno
         Me.Text &= " PARA " & SharedFunctions.GetAnoLetivoCentral() & "/" & SharedFunctions.GetAnoLetivoCentral() + 1
+        dirtyWarning.SetControlsToHandlerWhenDirty(Me)
         dirtyWarning.SetWarningCostumeTemplate("AlertGravarGrande")
         ' Warnings stay off while the combos are filled, and the edit flag is cleared afterwards,
         ' so loading data alone does not count as unsaved changes.
@@ -60,7 +61,8 @@ Public Class JAddCandidatura
     End Sub
 
     Private Sub dgEscolas_CellClick(sender As Object, e As Gizmox.WebGUI.Forms.DataGridViewCellEventArgs) Handles dgEscolas.CellClick
-        ' Rows without a CandidaturaLinha in Tag ignore clicks.
+        ' Header clicks (row -1) and rows without a CandidaturaLinha in Tag ignore clicks.
+        If e.RowIndex < 0 Then Exit Sub
         Dim myLinha As CandidaturaLinha = dgEscolas.Rows(e.RowIndex).Tag
         If myLinha Is Nothing Then Exit Sub
 
@@ -138,7 +140,8 @@ Public Class JAddCandidatura
 
     Private Sub AtualizaDados(ByVal linha As CandidaturaLinha)
 
-        dirtyWarning.IsInEditMode = False
+        ' The grid is not watched, so a new line marks the form as unsaved here.
+        dirtyWarning.IsInEditMode = True
 
         linha.OrdemPreferencia = 1
 
@@ -291,7 +294,14 @@ Public Class JAddCandidatura
 
         ' The ranking is sent through each line's OrdemPreferencia.
         myCandidatura.LinhasCandidatura = lEscolas
-        CentralCandidaturasService.EnviaCandidaturasV2(SharedFunctions.GetCodMunicipio(), SharedFunctions.GetCodAgrupamento(), {myCandidatura}.ToList(), SharedFunctions.GetAnoLetivoCentral(), SessionHelper.Username, Nothing)
+        Dim resultado = CentralCandidaturasService.EnviaCandidaturasV2(SharedFunctions.GetCodMunicipio(), SharedFunctions.GetCodAgrupamento(), {myCandidatura}.ToList(), SharedFunctions.GetAnoLetivoCentral(), SessionHelper.Username, Nothing)
+        ' A refusal keeps the form open with the central's answer.
+        If resultado.Values.Any(Function(x) Not x.ToLower.Contains("sucesso") AndAlso Not x.ToLower.Contains("gravadas")) Then
+            EnsinoBasico.MyMsg.W(String.Join(vbNewLine, resultado.Values))
+            Exit Sub
+        End If
+        ' Saved: cleared so that closing does not ask about unsaved data.
+        dirtyWarning.IsInEditMode = False
         Me.Close()
         Me.Dispose()
         ' Raised after the form is closed and disposed, so listeners must not use its controls.

@@ -118,7 +118,8 @@ Public Class JAdicionarEscolaCandidatura
         If _linhaEdicao IsNot Nothing Then
             cmbCurso.SelectedValue = _linhaEdicao.CodigoCurso
         Else
-            cmbCurso.SelectedValue = nCursos.FirstOrDefault(Function(x) x.Item1 <> 0).Item1
+            ' A year with no courses keeps the placeholder.
+            cmbCurso.SelectedValue = If(nCursos.FirstOrDefault(Function(x) x.Item1 <> 0)?.Item1, 0)
         End If
 
 

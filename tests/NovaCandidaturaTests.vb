@@ -94,9 +94,25 @@ Public Class NovaCandidaturaTests
             Ambiente.Espera(Function() a.IsDisposed)
             Assert.Equal("1:343903,2:344002", Opcoes(f))
 
+            ' With options entered, closing asks first (No keeps the form); once saved, it closes without asking.
+            Dim perguntas As New List(Of String)
+            EnsinoBasico.MyMsg.Resposta = Function(m)
+                                              perguntas.Add(m)
+                                              Return Not m.StartsWith("Os dados não foram guardados")
+                                          End Function
+            f.Close()
+            Application.DoEvents()
+            Assert.False(f.IsDisposed)
+            ' Refused by the central (its window closed meanwhile): the form stays, with the answer.
+            Ambiente.AlteraCentral(Sub(x) x.Janelas.Add(New Global.Central.Janela With {.AnoLetivo = 2021, .AnoCurricular = 6}))
+            f.btnGuardar.PerformClick()
+            Assert.Contains("envio de candidaturas está fechado", Mensagens())
+            Assert.False(f.IsDisposed)
+            Ambiente.AlteraCentral(Sub(x) x.Janelas.RemoveAll(Function(j) j.AnoCurricular = 6))
             f.btnGuardar.PerformClick()
             Assert.True(Ambiente.Espera(Function() f.IsDisposed))
             Assert.Equal("", Mensagens())
+            Assert.Single(perguntas, Function(m) m.StartsWith("Os dados não foram guardados"))
             ' The tab reloaded: the new application is listed with its first option.
             Dim linha = Candidatos(menu).dgMatriculas.Rows.Cast(Of DataGridViewRow).Single(Function(r) CStr(r.Cells(Candidatos(menu).dgtNome.Index).Value) = "Lara Manual Teste")
             Assert.StartsWith("1ª Opção", CStr(linha.Cells(Candidatos(menu).dgtEscola.Index).Value))
@@ -107,6 +123,7 @@ Public Class NovaCandidaturaTests
             Assert.Equal("1:343903:521:Educação Moral e Religiosa,2:344002:521:Educação Moral e Religiosa",
                          String.Join(",", c.LinhasCandidatura.OrderBy(Function(l) l.OrdemPreferencia).Select(Function(l) l.OrdemPreferencia & ":" & l.CodigoEscola & ":" & l.CodigoCurso & ":" & String.Join("+", l.DisciplinasDesejadas))))
         Finally
+            EnsinoBasico.MyMsg.Resposta = Function(m) True
             Ambiente.FechaTudo()
         End Try
     End Sub
@@ -136,9 +153,19 @@ Public Class NovaCandidaturaTests
             a.btnGuardar.PerformClick()
             Assert.Equal("Não selecionou uma escola." & vbNewLine, Mensagens())
             Assert.False(a.IsDisposed)
+            ' The "<Ano curricular>" row has no courses: the course stays unchosen.
+            a.cmbAno.SelectedValue = 0
+            a.btnGuardar.PerformClick()
+            Assert.Equal("Não selecionou um ano curricular." & vbNewLine & "Não selecionou uma escola." & vbNewLine & "Não selecionou um curso." & vbNewLine, Mensagens())
             Assert.Equal(0, f.dgEscolas.Rows.Count)
             Assert.Equal(antes, Loja().Candidaturas.Count)
+            ' What was typed is not dropped by closing: the question comes first (answered No here).
+            EnsinoBasico.MyMsg.Resposta = Function(q) Not q.StartsWith("Os dados não foram guardados")
+            f.Close()
+            Application.DoEvents()
+            Assert.False(f.IsDisposed)
         Finally
+            EnsinoBasico.MyMsg.Resposta = Function(m) True
             Ambiente.FechaTudo()
         End Try
     End Sub
@@ -208,6 +235,12 @@ Public Class NovaCandidaturaTests
                 Assert.Equal(caso.Item2, Mensagens())
                 Assert.Equal("", f.txtNome.Text)
             Next
+
+            ' The year given is the one loaded (the session's is 2020), and the application keeps the municipality.
+            Dim c As New CandidaturasMudancaCursoController()
+            Assert.Equal("Aluno sem matrícula no ano letivo 2021/2022", c.LoadProcesso(1010, 2021, 1110, "teste").Mensagem)
+            Assert.True(c.LoadProcesso(1008, 2021, 1110, "teste").Sucesso)
+            Assert.Equal({"1110", "Hospital Central, Piso 2"}, {CStr(c.Candidatura.CodigoMunicipio), c.Candidatura.MoaradaTrabalhoEncEduc})
         Finally
             Ambiente.FechaTudo()
         End Try
