@@ -94,6 +94,12 @@ Public Class JIrmaosGeral
             If i Is Nothing Then
                 MyMsg.W("Processo inválido.")
             Else
+                ' A student already listed is ticked in that row rather than added a second time.
+                Dim listado = DG.Rows.Cast(Of Gizmox.WebGUI.Forms.DataGridViewRow).FirstOrDefault(Function(r) CType(r.Tag, PesquisaIrmaosService.Irmao).Processo = i.Processo)
+                If listado IsNot Nothing Then
+                    listado.Cells(dgtSelect.Index).Value = True
+                    Exit Sub
+                End If
 
                 Dim ttt As String = "EE: " & i.EE & vbCrLf & "Pai: " & i.Pai & vbCrLf & "Mãe: " & i.Mae
 

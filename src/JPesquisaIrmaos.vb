@@ -87,6 +87,13 @@ Public Class JPesquisaIrmaos
             Return
         End If
 
+        ' A student already listed is ticked in that row rather than added a second time.
+        Dim listado = DG.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) DirectCast(r.Tag, PesquisaIrmaosService.Irmao).Processo = Junior.Processo)
+        If listado IsNot Nothing Then
+            listado.Cells(dgtSelect.Index).Value = True
+            Return
+        End If
+
 
         Dim tooltip = $"EE: {Junior.EE}" & vbNewLine & $"Pai: {Junior.Pai}" & vbNewLine & $"Mãe: {Junior.Mae}"
 

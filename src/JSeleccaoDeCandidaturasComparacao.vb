@@ -107,7 +107,7 @@ Public Class JSeleccaoDeCandidaturasComparacao
     ''' </summary>
     Function PodeContinuar() As Boolean
         If _idAno < 0 Then Return False
-        If cmbEscolas.SelectedIndex < 0 Then Return False
+        If cmbEscolas.SelectedIndex <= 0 Then Return False
 
         Dim Sel = 0
         For Each row As DataGridViewRow In dgCandidaturas.Rows
@@ -150,6 +150,8 @@ Public Class JSeleccaoDeCandidaturasComparacao
     End Sub
 
     Private Sub cmbEscolas_SelectedValueChanged(sender As Object, e As EventArgs) Handles cmbEscolas.SelectedValueChanged
+        ' The rows listed belong to the school left behind.
+        dgCandidaturas.Rows.Clear()
         If cmbEscolas.SelectedIndex <= 0 Then Exit Sub
 
         Dim idEscola = cmbEscolas.SelectedValue

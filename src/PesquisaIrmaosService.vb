@@ -78,7 +78,9 @@ Public Class PesquisaIrmaosService
             whereAlunoEE = String.Join(" or ", listaAlunoEE)
         End If
 
-        Dim dtAluno = SQL.Q(BdItem.AreaAluno, sqlPai.FormatWith(whereAluno))
+        ' This query is skipped when no student surnames were given, as an empty "()" is not valid SQL.
+        Dim dtAluno As New DataTable
+        If Not String.IsNullOrEmpty(whereAluno) Then dtAluno = SQL.Q(BdItem.AreaAluno, sqlPai.FormatWith(whereAluno))
         ' This query is skipped when no guardian surnames were given.
         If Not String.IsNullOrEmpty(whereEE) Then
             Dim dtEE = SQL.Q(BdItem.AreaAluno, sqlPai.FormatWith(whereEE))
@@ -123,7 +125,7 @@ Public Class PesquisaIrmaosService
             End If
 
             ' Vocational rows are appended to the regular results before duplicates are dropped.
-            dtAluno.Merge(SQL.Q(BdItem.Profissional, sqlPai.FormatWith(whereAluno)))
+            If Not String.IsNullOrEmpty(whereAluno) Then dtAluno.Merge(SQL.Q(BdItem.Profissional, sqlPai.FormatWith(whereAluno)))
             If Not String.IsNullOrEmpty(whereEE) Then
                 Dim dtEE = SQL.Q(BdItem.Profissional, sqlPai.FormatWith(whereEE))
                 dtAluno.Merge(dtEE)
@@ -174,7 +176,7 @@ Public Class PesquisaIrmaosService
                 SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_EncarregadoEducacao ee on FK_EncarregadoEducacao = PK_EncarregadoEducacao where AnoLectivo = " & anoLetivo & " and FK_SituacaoDaMatricula in (1, 8, 6, 4) and M_Turma.FK_Escola in (" & String.Join(", ", listScolasAreaAluno) & ")  and numeroprocesso = " & processo
         Dim dtAluno = SQL.Q(BdItem.AreaAluno, sqlPai)
         If (SubSistema.TemProfissional(False)) Then
-            sqlPai = "select numeroprocesso, pai, mae, i.Nome, ee.nome NomeEE, PK_Matricula, PK_IdentAluno, FK_Ano, d.Designacao Ano, d.NomeAbreviadoParaTurma, M_Turma.Designacao Turma  from m_turma  join M_OfertaCurricular on PK_Turma = FK_Turma  join M_OfertaTurno on PK_OfertaCurricular = FK_OfertaCurricular  join M_LinhaMatricula on PK_OfertaTurno = FK_OfertaTurno  join M_Matricula on FK_Matricula = PK_Matricula join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.I_IdentAluno i on FK_Aluno = PK_IdentAluno join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_NomeAnoEscolar d on FK_Ano = PK_NomeAnoEscolar left join D_EncarregadoEducacao ee on EncarregadoEducacao = PK_EncarregadoEducacao where AnoLectivo = " & anoLetivo & " and FK_SituacaoMatricula in (1, 4) and M_Turma.FK_EscolaAgrupamento in (" & String.Join(", ", listScolasAreaAluno) & ")  and numeroprocesso = " & processo
+            sqlPai = "select numeroprocesso, pai, mae, i.Nome, ee.nome NomeEE, PK_Matricula, PK_IdentAluno, FK_Ano, d.Designacao Ano, d.NomeAbreviadoParaTurma, M_Turma.Designacao Turma  from m_turma  join M_OfertaCurricular on PK_Turma = FK_Turma  join M_OfertaTurno on PK_OfertaCurricular = FK_OfertaCurricular  join M_LinhaMatricula on PK_OfertaTurno = FK_OfertaTurno  join M_Matricula on FK_Matricula = PK_Matricula join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.I_IdentAluno i on FK_Aluno = PK_IdentAluno join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_NomeAnoEscolar d on FK_Ano = PK_NomeAnoEscolar left join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_EncarregadoEducacao ee on EncarregadoEducacao = PK_EncarregadoEducacao where AnoLectivo = " & anoLetivo & " and FK_SituacaoMatricula in (1, 4) and M_Turma.FK_EscolaAgrupamento in (" & String.Join(", ", listScolasAreaAluno) & ")  and numeroprocesso = " & processo
             dtAluno.Merge(SQL.Q(BdItem.Profissional, sqlPai))
         End If
 
@@ -210,7 +212,7 @@ Public Class PesquisaIrmaosService
                 SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_EncarregadoEducacao ee on FK_EncarregadoEducacao = PK_EncarregadoEducacao where AnoLectivo = " & anoLetivo & " and FK_SituacaoDaMatricula in (1, 8, 6, 4)  and pk_identaluno = " & fkAluno
         Dim dtAluno = SQL.Q(BdItem.AreaAluno, sqlPai)
         If (SubSistema.TemProfissional(False)) Then
-            sqlPai = "select numeroprocesso, pai, mae, i.Nome, ee.nome NomeEE, PK_Matricula, PK_IdentAluno, d.Designacao Ano, d.NomeAbreviadoParaTurma, M_Turma.Designacao Turma, d.Pk_NomeAnoEscolar   from m_turma  join M_OfertaCurricular on PK_Turma = FK_Turma  join M_OfertaTurno on PK_OfertaCurricular = FK_OfertaCurricular  join M_LinhaMatricula on PK_OfertaTurno = FK_OfertaTurno  join M_Matricula on FK_Matricula = PK_Matricula join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.I_IdentAluno i on FK_Aluno = PK_IdentAluno join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_NomeAnoEscolar d on FK_Ano = PK_NomeAnoEscolar left join D_EncarregadoEducacao ee on EncarregadoEducacao = PK_EncarregadoEducacao where AnoLectivo = " & anoLetivo & " and FK_SituacaoMatricula in (1, 4)  and pk_identaluno = " & fkAluno
+            sqlPai = "select numeroprocesso, pai, mae, i.Nome, ee.nome NomeEE, PK_Matricula, PK_IdentAluno, d.Designacao Ano, d.NomeAbreviadoParaTurma, M_Turma.Designacao Turma, d.Pk_NomeAnoEscolar   from m_turma  join M_OfertaCurricular on PK_Turma = FK_Turma  join M_OfertaTurno on PK_OfertaCurricular = FK_OfertaCurricular  join M_LinhaMatricula on PK_OfertaTurno = FK_OfertaTurno  join M_Matricula on FK_Matricula = PK_Matricula join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.I_IdentAluno i on FK_Aluno = PK_IdentAluno join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_NomeAnoEscolar d on FK_Ano = PK_NomeAnoEscolar left join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_EncarregadoEducacao ee on EncarregadoEducacao = PK_EncarregadoEducacao where AnoLectivo = " & anoLetivo & " and FK_SituacaoMatricula in (1, 4)  and pk_identaluno = " & fkAluno
             dtAluno.Merge(SQL.Q(BdItem.Profissional, sqlPai))
         End If
 

@@ -76,8 +76,8 @@ Public Class ReclamacaoController
         _req.AddHeader("AnoLetivo", SharedFunctions.GetAnoLetivoCentral())
         Dim _rsp = _client.Execute(_req)
 
-        ' Only a 400 counts as failure; any other status, including other errors, returns True.
-        If (_rsp.StatusCode = Net.HttpStatusCode.BadRequest) Then
+        ' Only a 200 counts as success; a refusal, a server error or no answer at all returns False.
+        If (_rsp.StatusCode <> Net.HttpStatusCode.OK) Then
             Return False
         End If
 

@@ -165,6 +165,8 @@ Public Class IrmaosTests
         Assert.Equal({1003}, achados(343902, PesquisaIrmaosService.GetListDoisApelidos("Ines Conceicao Goncalves"), nenhum))
         ' by the guardian's surnames ("Maria da Conceição Gonçalves"), without accents and in capitals: Tomás at 343903
         Assert.Equal({1002}, achados(343903, PesquisaIrmaosService.GetListDoisApelidos("Ze Ninguem"), PesquisaIrmaosService.GetListDoisApelidos("MARIA DA CONCEICAO GONCALVES")))
+        ' and by those alone, with no surname of the pupil
+        Assert.Equal({1002}, achados(343903, nenhum, PesquisaIrmaosService.GetListDoisApelidos("MARIA DA CONCEICAO GONCALVES")))
         ' at 343901: João from the regular database and Miguel from the vocational one
         Assert.Equal({1007, 1014}, achados(343901, {"conceicao", "goncalves"}.ToList(), nenhum))
     End Sub

@@ -81,8 +81,8 @@ Public Class OpcoesTests
     End Sub
 
     ''' <summary>
-    ''' A complaint the claimant withdrew after the list was read: the central refuses the decision, the row stays and
-    ''' the área stays with our school.
+    ''' A decision the central never received (it cannot be reached) keeps the row. A complaint the claimant withdrew
+    ''' after the list was read: the central refuses the decision, the row stays and the área stays with our school.
     ''' </summary>
     <Fact>
     Public Sub ReclamacaoRetiradaNaoSaiDaLista()
@@ -94,6 +94,10 @@ Public Class OpcoesTests
         PeloVale(Method.GET, "/api/areasinfluencia/SetReclamacaoResidenciaEE", pedido)
         menu.cmbOpcoes.SelectedIndex = 2
         Dim form = Ambiente.Aberto(Of JReclamacao)()
+        Ambiente.Central.Stop()
+        Ambiente.Clica(form.dg, form.colAceitar.Index, Ambiente.Linha(form.dg, 1, "Bruno Retirado Sousa"))
+        Ambiente.Central.Start()
+        Assert.Contains("Bruno Retirado Sousa", Nomes(form.dg, 1))
         Assert.Equal(200, CInt(PeloVale(Method.GET, "/api/reclamacao/RemoveAreaInfluenciaEReclamacaoResidenciaEE", pedido).StatusCode))
 
         Ambiente.Clica(form.dg, form.colAceitar.Index, Ambiente.Linha(form.dg, 1, "Bruno Retirado Sousa"))
@@ -127,7 +131,7 @@ Public Class OpcoesTests
     End Function
 
     ''' <summary>
-    ''' Option 6: the 9.º ano's offers, the applicants of one, both ticked and compared; the criteria matrix has
+    ''' Option 6: the 9.º ano's offers, the applicants of one (gone once another school is picked), both ticked and compared; the criteria matrix has
     ''' a column per pupil, its values coloured for and against.
     ''' </summary>
     <Fact>
@@ -136,7 +140,7 @@ Public Class OpcoesTests
         Dim eva = Opcao(1, 13, 343901, 172376, 277)
         eva.TemIrmaosNaEscola = True
         Assert.Contains("sucesso", Envia("Eva Comparada Eanes", "CC 39200001 1 ZZ1", eva))
-        Assert.Contains("sucesso", Envia("Filipe Comparado Faria", "CC 39200002 2 ZZ2", Opcao(2, 13, 343901, 172376, 277)))
+        Assert.Contains("sucesso", Envia("Filipe Comparado Faria", "CC 39200002 2 ZZ2", Opcao(1, 13, 343902, 172376, 277), Opcao(2, 13, 343901, 172376, 277)))
         Ambiente.EscolheAno(menu, 13)
         FechaReclamacoes()
         menu.cmbOpcoes.SelectedIndex = 6
@@ -146,6 +150,11 @@ Public Class OpcoesTests
         form.cmbCurso.SelectedValue = 277
         Assert.Equal({"Eva Comparada Eanes", "Filipe Comparado Faria"}, Nomes(form.dgCandidaturas, 0))
         Assert.Equal({"1.ª", "2.ª"}, Nomes(form.dgCandidaturas, 2))
+        ' another school (Filipe's first preference): the first school's rows go
+        form.cmbEscolas.SelectedValue = 343902
+        Assert.Equal(0, form.dgCandidaturas.Rows.Count)
+        form.cmbEscolas.SelectedValue = 343901
+        form.cmbCurso.SelectedValue = 277
         For Each r As DataGridViewRow In form.dgCandidaturas.Rows
             r.Cells(form.colSelCan.Index).Value = True
         Next
