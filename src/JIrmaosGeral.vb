@@ -57,6 +57,14 @@ Public Class JIrmaosGeral
         ' The applicant's own process number is removed so the student is never offered as their
         ' own sibling.
         l.RemoveAll(Function(x) x.Processo = currentCabCand.Processo)
+        ' Siblings recorded on the line that the surnames do not find (added by process number) are
+        ' listed too, so that saving again keeps them.
+        If currentCandEscola.ProcessosDosIrmaos IsNot Nothing Then
+            For Each proc In currentCandEscola.ProcessosDosIrmaos.Where(Function(p) Not l.Any(Function(x) x.Processo = p)).ToList
+                Dim recordado = PesquisaIrmaosService.GetStudent(proc, currentCabCand.AnoLetivo - 1, currentCandEscola.CodigoEscola)
+                If recordado IsNot Nothing Then l.Add(recordado)
+            Next
+        End If
 
         For Each irmao In l
 

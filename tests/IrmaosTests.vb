@@ -55,10 +55,11 @@ Public Class IrmaosTests
         Assert.Equal({1006, 1014}, l.ProcessosDosIrmaos)
         Assert.True(l.TemIrmaosNaEscola)
 
-        ' back to the line just applied: the search hit shows as saved, ticked; and unticked once applied so
+        ' back to the line just applied: the search hit and the sibling added by hand show as saved, ticked; and
+        ' unticked once applied so
         f.btAntes.PerformClick()
         Assert.StartsWith("1/2", f.lblCandAtual.Text)
-        Assert.Equal({"True|1014"}, UiJob9.Linhas(dg, 0, 1))
+        Assert.Equal({"True|1014", "True|1006"}, UiJob9.Linhas(dg, 0, 1))
         Marca(dg)
         Ambiente.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
         f.btAntes.PerformClick()
