@@ -55,10 +55,11 @@ Public Class IrmaosTests
         Assert.Equal({1006, 1014}, l.ProcessosDosIrmaos)
         Assert.True(l.TemIrmaosNaEscola)
 
-        ' back to the line just applied: the search hit shows as saved, ticked; and unticked once applied so
+        ' back to the line just applied: the search hit and the sibling added by hand show as saved, ticked; and
+        ' unticked once applied so
         f.btAntes.PerformClick()
         Assert.StartsWith("1/2", f.lblCandAtual.Text)
-        Assert.Equal({"True|1014"}, UiJob9.Linhas(dg, 0, 1))
+        Assert.Equal({"True|1014", "True|1006"}, UiJob9.Linhas(dg, 0, 1))
         Marca(dg)
         Ambiente.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
         f.btAntes.PerformClick()
@@ -165,6 +166,8 @@ Public Class IrmaosTests
         Assert.Equal({1003}, achados(343902, PesquisaIrmaosService.GetListDoisApelidos("Ines Conceicao Goncalves"), nenhum))
         ' by the guardian's surnames ("Maria da Conceição Gonçalves"), without accents and in capitals: Tomás at 343903
         Assert.Equal({1002}, achados(343903, PesquisaIrmaosService.GetListDoisApelidos("Ze Ninguem"), PesquisaIrmaosService.GetListDoisApelidos("MARIA DA CONCEICAO GONCALVES")))
+        ' and by those alone, with no surname of the pupil
+        Assert.Equal({1002}, achados(343903, nenhum, PesquisaIrmaosService.GetListDoisApelidos("MARIA DA CONCEICAO GONCALVES")))
         ' at 343901: João from the regular database and Miguel from the vocational one
         Assert.Equal({1007, 1014}, achados(343901, {"conceicao", "goncalves"}.ToList(), nenhum))
     End Sub
