@@ -325,13 +325,13 @@ Public Module UiExtensions
 
         ' If either value does not parse, Handled stays False and the grid keeps its own
         ' comparison for that pair.
-        If Not Integer.TryParse(e.CellValue1.ToString, cellvalue1) Then
+        If Not Integer.TryParse(Convert.ToString(e.CellValue1), cellvalue1) Then
             Return
         End If
 
         Dim cellvalue2 As Integer
 
-        If Not Integer.TryParse(e.CellValue2.ToString, cellvalue2) Then
+        If Not Integer.TryParse(Convert.ToString(e.CellValue2), cellvalue2) Then
             Return
         End If
 
@@ -359,11 +359,11 @@ Public Module UiExtensions
 
         ' Dates are parsed with the current culture. A pair that does not parse is left to the
         ' grid's own comparison.
-        If Not Date.TryParse(e.CellValue1.ToString, cellvalue1) Then Return
+        If Not Date.TryParse(Convert.ToString(e.CellValue1), cellvalue1) Then Return
 
         Dim cellvalue2 As Date
 
-        If Not Date.TryParse(e.CellValue2.ToString, cellvalue2) Then Return
+        If Not Date.TryParse(Convert.ToString(e.CellValue2), cellvalue2) Then Return
 
         e.SortResult = Date.Compare(cellvalue1, cellvalue2)
         e.Handled = True
@@ -681,11 +681,11 @@ Public Module UiExtensions
 
         ' The order of these replacements matters. A space followed by a line feed collapses to a
         ' single space first. CrLf is handled before the lone Cr and Lf, so a pair becomes one
-        ' chr(10) + chr(13) segment and is not split into two.
+        ' chr(13) + chr(10) segment and is not split into two.
         result = Replace(result, " " & ControlChars.Lf, " ")
-        result = Replace(result, ControlChars.CrLf, "' + chr(10) + chr(13) + '")
-        result = Replace(result, ControlChars.Cr, "' + chr(10) + '")
-        result = Replace(result, ControlChars.Lf, "' + chr(13) + '")
+        result = Replace(result, ControlChars.CrLf, "' + chr(13) + chr(10) + '")
+        result = Replace(result, ControlChars.Cr, "' + chr(13) + '")
+        result = Replace(result, ControlChars.Lf, "' + chr(10) + '")
 
         If Not ComPlicas Then Return result
 
@@ -763,7 +763,7 @@ Public Module UiExtensions
         ' Without internal paging there are no pages, so nothing is changed.
         If Not dg.UseInternalPaging Then Exit Sub
 
-        dg.CurrentPage = CInt(Math.Round(line / dg.ItemsPerPage + 1, 0, MidpointRounding.AwayFromZero))
+        dg.CurrentPage = line \ dg.ItemsPerPage + 1
         dg.Update()
 
     End Sub
@@ -834,9 +834,9 @@ Public Module UiExtensions
         Dim lastValue As Object = combo.Tag
         If lastValue Is Nothing OrElse canRepeatEvent Then lastValue = "-100"
 
-        ' The comparison uses Is, which is reference identity, not Equals. Tag is overwritten on
-        ' every call that gets this far.
-        Dim skip As Boolean = combo.SelectedValue Is lastValue
+        ' The comparison uses Equals, so the same value read again is skipped. Tag is overwritten
+        ' on every call that gets this far.
+        Dim skip As Boolean = combo.SelectedValue.Equals(lastValue)
         combo.Tag = combo.SelectedValue
 
         Return skip
@@ -1093,16 +1093,20 @@ Public Module UiExtensions
 
         ' The column's DataSource is read as a DataTable first and then as a DataView.
         Dim dt As DataTable = TryCast(cmb.DataSource, DataTable)
-        If dt Is Nothing Then dt = TryCast(cmb.DataSource, DataView).ToTable
+        If dt Is Nothing AndAlso TypeOf cmb.DataSource Is DataView Then dt = CType(cmb.DataSource, DataView).ToTable
         If dt Is Nothing Then Return ifnot
 
         Dim value As Object = row.Cells(cmb.Index).Value
+        If value Is Nothing OrElse IsDBNull(value) Then Return ifnot
 
         ' The filter is built as text from the cell value. For example, ValueMember "Id" with
-        ' value 7 gives "Id = 7", and a string column "Code" with value A1 gives "Code = 'A1'".
-        ' Only the first matching row is read.
+        ' value 7 gives "Id = 7", and a string column "Code" with value O'Neil gives
+        ' "Code = 'O''Neil'". Only the first matching row is read.
         Dim expression As String = "{0} = {1}"
-        If dt.Columns(cmb.ValueMember).DataType Is GetType(String) Then expression = "{0} = '{1}'"
+        If dt.Columns(cmb.ValueMember).DataType Is GetType(String) Then
+            expression = "{0} = '{1}'"
+            value = value.ToString.Replace("'", "''")
+        End If
 
         Dim result() As DataRow = dt.Select(expression.FormatWith(cmb.ValueMember, value))
 
@@ -1123,7 +1127,7 @@ Public Module UiExtensions
     <Extension()> Public Function GetDisplayValue(Of TValue, TDisplay)(ByVal cmb As ComboBox, ByVal value As TValue, ByVal ifCant As TDisplay) As TDisplay
 
         Dim dt As DataTable = TryCast(cmb.DataSource, DataTable)
-        If dt Is Nothing Then dt = TryCast(cmb.DataSource, DataView).ToTable
+        If dt Is Nothing AndAlso TypeOf cmb.DataSource Is DataView Then dt = CType(cmb.DataSource, DataView).ToTable
         If dt Is Nothing Then Return ifCant
 
         For Each row As DataRow In dt.Rows
@@ -1186,8 +1190,9 @@ Public Module UiExtensions
 
             Dim lstvalues As New List(Of Object)
 
-            ' Values are taken from every cell in column order.
+            ' Values are taken in column order from the cells of the columns kept above.
             For Each cell As DataGridViewCell In row.Cells
+                If Not hiddenColumnsToo AndAlso Not cell.OwningColumn.Visible Then Continue For
                 lstvalues.Add(cell.Value)
             Next
 
@@ -1818,7 +1823,7 @@ Public Module UiExtensions
         If dr.Count = 0 Then Return ifCant
         Dim row As DataRow = dr.First
 
-        If row(column) Is Nothing Then Return ifCant
+        If row.IsNull(column) Then Return ifCant
 
         Return CType(row(column), T)
 
@@ -1852,7 +1857,7 @@ Public Module UiExtensions
 
         ' For a value type T, Nothing returns its default, such as 0 for Integer.
         If dg.Rows.Count = 0 Then Return Nothing
-        If Not IsBetween(rowIndex, -1, dg.Rows.Count) Then Return Nothing
+        If Not IsBetween(rowIndex, -1, dg.Rows.Count - 1) Then Return Nothing
 
         Dim currentrow As DataGridViewRow = dg.CurrentRow
         ' A rowIndex of -1 means the current row.
@@ -2036,20 +2041,21 @@ Public Module UiExtensions
 
             Dim item As String = text.TryMid(lastIndex + 1, charsCountLimitForEachItem)
             ' idx counts from the start of the current window, not of the whole text. It is 0 when
-            ' the window holds no '!', '?' or '.'.
+            ' the window holds no '!', '?' or '.'. The window is cut there only when the rest of the
+            ' text still fits in the pieces left.
             Dim idx As Integer = (item.LastIndexOfAny(New Char() {"!"c, "?"c, "."c}) + 1)
 
-            If idx < (i + charsCountLimitForEachItem) AndAlso (list.Count + 1 < maxItensCount) Then
+            If idx > 0 AndAlso strLen - lastIndex - idx <= (maxItensCount - list.Count - 1) * charsCountLimitForEachItem AndAlso (list.Count + 1 < maxItensCount) Then
 
                 'Então consegui-se isolar mais uma palavra, vamos fazer com isso
                 list.Add(text.TryMid(lastIndex + 1, idx))
-                lastIndex = idx
+                lastIndex += idx
 
             Else
 
                 'Então não foi possivel
                 list.Add(item)
-                lastIndex = i + charsCountLimitForEachItem
+                lastIndex += charsCountLimitForEachItem
 
             End If
 
@@ -2275,11 +2281,10 @@ Public Module UiExtensions
             nomeCurso = nomeCurso.Replace("Ensino Secundário, ", "")
         End If
 
-        ' Every "Ensino " is removed once the name starts with it. "Ensino Recorrente do Ensino
-        ' Básico" becomes "Recorrente do Básico", and the suffix check below then no longer
-        ' matches.
+        ' Only the leading "Ensino " is removed. "Ensino Recorrente do Ensino Básico" becomes
+        ' "Recorrente do Ensino Básico", and the suffix check below then gives "Recorrente".
         If nomeCurso.StartsWith("Ensino ") Then
-            nomeCurso = nomeCurso.Replace("Ensino ", "")
+            nomeCurso = nomeCurso.Substring("Ensino ".Length)
         End If
 
         If nomeCurso.EndsWith(" do Ensino Básico") Then

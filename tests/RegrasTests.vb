@@ -90,6 +90,71 @@ Public Class RegrasTests
         Assert.Equal("EB n.º 1 Teste, Outro", UiExtensions.ReduzNomeEscolaMunicipio("Escola Básica n.º 1 Teste, Outro", "Municipio Teste"))
         Assert.Equal("Ciências e Tecnologias", UiExtensions.ReduzNomeCursoMunicipio("Ensino Secundário, Ciências e Tecnologias"))
         Assert.Equal("1.º Ciclo", UiExtensions.ReduzNomeCursoMunicipio("1.º Ciclo do Ensino Básico"))
-        Assert.Equal("Recorrente do Básico", UiExtensions.ReduzNomeCursoMunicipio("Ensino Recorrente do Ensino Básico"))
+        Assert.Equal("Recorrente", UiExtensions.ReduzNomeCursoMunicipio("Ensino Recorrente do Ensino Básico"))
+    End Sub
+
+    ''' <summary>
+    ''' The grid helpers (UiExtensions): an empty cell leaves the sort to the grid, line 15 of 10 a page is on page 2, a
+    ''' hidden column stays out of the table row by row, and a row index past the end has no tag.
+    ''' </summary>
+    <Fact>
+    Public Sub GrelhasOrdenamPaginamEPassamATabela()
+        Dim dg As New Gizmox.WebGUI.Forms.DataGridView With {.AllowUserToAddRows = False, .UseInternalPaging = True, .ItemsPerPage = 10}
+        dg.Columns.Add(New Gizmox.WebGUI.Forms.DataGridViewTextBoxColumn With {.Name = "Id", .Visible = False})
+        dg.Columns.Add(New Gizmox.WebGUI.Forms.DataGridViewTextBoxColumn With {.Name = "Nome"})
+        dg.Rows.Add(7, "Ana")
+        Dim porInteiro As New DataGridViewSortCompareEventArgs(dg.Columns(0), Nothing, 3, 0, 1)
+        UiExtensions.SortCompareInt(dg, porInteiro)
+        Dim porData As New DataGridViewSortCompareEventArgs(dg.Columns(0), "01-02-2020", Nothing, 0, 1)
+        UiExtensions.SortCompareDate(dg, porData)
+        Assert.False(porInteiro.Handled OrElse porData.Handled)
+
+        dg.SetPage(15)
+        Assert.Equal(2, dg.CurrentPage)
+        Assert.Equal({"Ana"}, dg.ToDataTable(False).Rows(0).ItemArray)
+        Assert.Null(dg.CurrentTag(Of String)(1))
+    End Sub
+
+    ''' <summary>
+    ''' The combo helpers (UiExtensions): the same number chosen again is skipped, a grid's combo value with an apostrophe
+    ''' finds its row, and a combo bound to a list gives the fallback.
+    ''' </summary>
+    <Fact>
+    Public Sub CombosRepetemEProcuramValores()
+        Dim dt As New DataTable
+        dt.Columns.Add("Key", GetType(Integer))
+        dt.Rows.Add(5)
+        Dim cmb As New Gizmox.WebGUI.Forms.ComboBox With {.BindingContext = New BindingContext(), .DataSource = dt, .ValueMember = "Key"}
+        Assert.False(cmb.SkipSelectedValueChanged(Of Integer)())
+        Assert.True(cmb.SkipSelectedValueChanged(Of Integer)())
+
+        Dim nomes As New DataTable
+        nomes.Columns.Add("Key", GetType(String)) : nomes.Columns.Add("Value", GetType(String))
+        nomes.Rows.Add("O'Neil", "Irlanda")
+        Dim lista = New Dictionary(Of String, String) From {{"O'Neil", "Irlanda"}}.ToList()
+        Dim dg As New Gizmox.WebGUI.Forms.DataGridView With {.AllowUserToAddRows = False}
+        Dim porTabela As New DataGridViewComboBoxColumn With {.DataSource = nomes, .ValueMember = "Key", .DisplayMember = "Value"}
+        Dim porLista As New DataGridViewComboBoxColumn With {.DataSource = lista, .ValueMember = "Key", .DisplayMember = "Value"}
+        dg.Columns.AddRange(porTabela, porLista)
+        dg.Rows.Add("O'Neil", "O'Neil")
+        Assert.Equal("Irlanda", UiExtensions.GetSelectedItem(dg.Rows(0), porTabela, "Value", "?"))
+        Assert.Equal("?", UiExtensions.GetSelectedItem(dg.Rows(0), porLista, "Value", "?"))
+        Dim cmbLista As New Gizmox.WebGUI.Forms.ComboBox With {.BindingContext = New BindingContext(), .DataSource = lista, .ValueMember = "Key", .DisplayMember = "Value"}
+        Assert.Equal("?", cmbLista.GetDisplayValue("O'Neil", "?"))
+    End Sub
+
+    ''' <summary>
+    ''' The text and value helpers (UiExtensions): a long text splits into pieces that join back whole, cutting after a
+    ''' full stop where the rest still fits; line breaks become CR = chr(13) and LF = chr(10); a database null in the
+    ''' first row gives the fallback.
+    ''' </summary>
+    <Fact>
+    Public Sub TextosPartidosEValoresConvertidos()
+        Assert.Equal({"abcde", "fg.", " hijk"}, "abcdefg. hijk".MidToList(5))
+        Assert.Equal("'a' + chr(13) + chr(10) + 'b' + chr(10) + 'c'", ("a" & vbCrLf & "b" & vbLf & "c").ToCrystal())
+        Dim dt As New DataTable
+        dt.Columns.Add("N", GetType(Integer))
+        dt.Rows.Add(DBNull.Value)
+        Assert.Equal(-1, dt.Select().TryFirstCell("N", -1))
     End Sub
 End Class
