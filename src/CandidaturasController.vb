@@ -100,8 +100,10 @@ Public Class CandidaturasController
         request.AddCentralHeaders()
 
         ' The body may be a JSON string in quotes. Once the quotes are stripped, an empty value
-        ' means no import has been done.
-        Dim result As String = client.Execute(request).Content
+        ' means no import has been done. A failed request is reported as such.
+        Dim resposta = client.Execute(request)
+        If Not resposta.IsSuccessful Then Return "Não foi possível obter a data da última importação"
+        Dim result As String = resposta.Content
         If String.IsNullOrEmpty(result) Then Return "Importação não realizada"
         If String.IsNullOrEmpty(result.Replace("""", "")) Then Return "Importação não realizada"
         Return "Última importação a " & result.Replace("""", "")
@@ -225,11 +227,10 @@ Public Class CandidaturasController
             End If
 
             ' An applicant with a single first-year line at last year's school is validated
-            ' automatically, on the central service and locally. Lines that are already validated
-            ' are not sent again.
+            ' automatically on the central service, and locally once the central accepts it. Lines
+            ' that are already validated are not sent again.
             If candidatura.LinhasCandidatura.Count = 1 AndAlso candidatura.LinhasCandidatura.FirstOrDefault.AnoCurricular = 1 AndAlso candidatura.CodigoEscolaAnoAnterior = candidatura.LinhasCandidatura.FirstOrDefault.CodigoEscola AndAlso Not candidatura.LinhasCandidatura.FirstOrDefault.Validada Then
-                MarcaCandidatura(candidatura.Id, True)
-                candidatura.LinhasCandidatura.ForEach(Sub(x) x.Validada = True)
+                If MarcaCandidatura(candidatura.Id, True) Then candidatura.LinhasCandidatura.ForEach(Sub(x) x.Validada = True)
             End If
 
             ' The process number from last year's record is copied even when the application is
@@ -675,7 +676,7 @@ Public Class CandidaturasController
     End Function
 
     Public Shared Sub UpdateAbono(idPortal As String, abono As Integer)
-        Dim url As String = $"{GetUrlCentral()}/" & String.Format("/api/candidaturas/UpdateEscalao/{0}/{1}", idPortal, abono)
+        Dim url As String = $"{GetUrlCentral()}" & String.Format("/api/candidaturas/UpdateEscalao/{0}/{1}", idPortal, abono)
 
         Dim client As New RestClient(url)
         Dim request = New RestRequest(Method.GET)
