@@ -241,14 +241,13 @@ Public Class MenuAlunosQueContinuam
                     frm.ShowDialog()
                 End Using
             Else
-                Using temp As New JExclusaoDaSeriacao
-                    temp.Populate(rowObj.OriginalObject, centralPermiteEdicao)
-                    AddHandler temp.AtualizaInformacao, AddressOf AtualizaExclusao
-                    AddHandler temp.AtualizaCandidatura, AddressOf AtualizaCandidatura
-                    AddHandler temp.RemoveCandidaturaAluno, AddressOf RemoveCandidatura
+                Dim temp As New JExclusaoDaSeriacao
+                temp.Populate(rowObj.OriginalObject, centralPermiteEdicao)
+                AddHandler temp.AtualizaInformacao, AddressOf AtualizaExclusao
+                AddHandler temp.AtualizaCandidatura, AddressOf AtualizaCandidatura
+                AddHandler temp.RemoveCandidaturaAluno, AddressOf RemoveCandidatura
 
-                    temp.ShowDialog()
-                End Using
+                temp.ShowDialog()
             End If
 
         End If
