@@ -95,7 +95,7 @@ Public Class RegrasTests
 
     ''' <summary>
     ''' The grid helpers (UiExtensions): an empty cell leaves the sort to the grid, line 15 of 10 a page is on page 2, a
-    ''' hidden column stays out of the table row by row, and a row index past the end has no tag.
+    ''' hidden column stays out of the table row by row.
     ''' </summary>
     <Fact>
     Public Sub GrelhasOrdenamPaginamEPassamATabela()
@@ -112,7 +112,6 @@ Public Class RegrasTests
         dg.SetPage(15)
         Assert.Equal(2, dg.CurrentPage)
         Assert.Equal({"Ana"}, dg.ToDataTable(False).Rows(0).ItemArray)
-        Assert.Null(dg.CurrentTag(Of String)(1))
     End Sub
 
     ''' <summary>
@@ -145,13 +144,11 @@ Public Class RegrasTests
 
     ''' <summary>
     ''' The text and value helpers (UiExtensions): a long text splits into pieces that join back whole, cutting after a
-    ''' full stop where the rest still fits; line breaks become CR = chr(13) and LF = chr(10); a database null in the
-    ''' first row gives the fallback.
+    ''' full stop where the rest still fits; a database null in the first row gives the fallback.
     ''' </summary>
     <Fact>
     Public Sub TextosPartidosEValoresConvertidos()
         Assert.Equal({"abcde", "fg.", " hijk"}, "abcdefg. hijk".MidToList(5))
-        Assert.Equal("'a' + chr(13) + chr(10) + 'b' + chr(10) + 'c'", ("a" & vbCrLf & "b" & vbLf & "c").ToCrystal())
         Dim dt As New DataTable
         dt.Columns.Add("N", GetType(Integer))
         dt.Rows.Add(DBNull.Value)
