@@ -1093,7 +1093,7 @@ Public Module UiExtensions
 
         ' The column's DataSource is read as a DataTable first and then as a DataView.
         Dim dt As DataTable = TryCast(cmb.DataSource, DataTable)
-        If dt Is Nothing AndAlso TypeOf cmb.DataSource Is DataView Then dt = CType(cmb.DataSource, DataView).ToTable
+        If dt Is Nothing Then dt = TryCast(cmb.DataSource, DataView)?.ToTable
         If dt Is Nothing Then Return ifnot
 
         Dim value As Object = row.Cells(cmb.Index).Value
@@ -1127,7 +1127,7 @@ Public Module UiExtensions
     <Extension()> Public Function GetDisplayValue(Of TValue, TDisplay)(ByVal cmb As ComboBox, ByVal value As TValue, ByVal ifCant As TDisplay) As TDisplay
 
         Dim dt As DataTable = TryCast(cmb.DataSource, DataTable)
-        If dt Is Nothing AndAlso TypeOf cmb.DataSource Is DataView Then dt = CType(cmb.DataSource, DataView).ToTable
+        If dt Is Nothing Then dt = TryCast(cmb.DataSource, DataView)?.ToTable
         If dt Is Nothing Then Return ifCant
 
         For Each row As DataRow In dt.Rows
