@@ -72,16 +72,16 @@ Public Class CentralCandidaturasService
     Public Shared Function DaAgrupamentos(codConcelho As Integer) As List(Of Agrupamentos_Misi)
         Dim qAgr As DataTable
         Dim qAgrPriv As DataTable
-        Dim ltrDah As New List(Of Agrupamentos_Misi)
+        Dim lAgrupamentos As New List(Of Agrupamentos_Misi)
 
         Dim agr As New Agrupamentos_Misi()
         agr.Cod_Agrupamento = 0
         agr.Nome_Agrupamento = "<Agrupamentos do município>"
         agr.Concelho = codConcelho.ToString()
 
-        ltrDah.Add(agr)
+        lAgrupamentos.Add(agr)
 
-        ltrDah.AddRange((New Agrupamentos_MisiCollection()).Where(Agrupamentos_Misi.Columns.Concelho, codConcelho).Load.ToList())
+        lAgrupamentos.AddRange((New Agrupamentos_MisiCollection()).Where(Agrupamentos_Misi.Columns.Concelho, codConcelho).Load.ToList())
 
         Dim rt As DataRow
         ' In SQL Server, SUBSTRING starting at 0 with length 5 returns the first four characters,
@@ -95,7 +95,7 @@ Public Class CentralCandidaturasService
             ag.Cod_Agrupamento = rt.Try(Escolas_Misi.Columns.Cod_Escola, 0)
             ag.Nome_Agrupamento = rt.Try(Escolas_Misi.Columns.Nome, "")
             ag.Concelho = codConcelho.ToString()
-            ltrDah.Add(ag)
+            lAgrupamentos.Add(ag)
         Next
 
         ' Private school codes carry the municipality code in their first four characters.
@@ -109,11 +109,11 @@ Public Class CentralCandidaturasService
             ag.Nome_Agrupamento = rt.Try(EscolasPrivado_Misi.Columns.Designacao, "")
             ag.Concelho = codConcelho.ToString()
             ag.Pk_AgrupamentoMISI = -1
-            ltrDah.Add(ag)
+            lAgrupamentos.Add(ag)
         Next
 
 
-        Return ltrDah.OrderBy(Function(x) x.Nome_Agrupamento).ToList()
+        Return lAgrupamentos.OrderBy(Function(x) x.Nome_Agrupamento).ToList()
 
     End Function
 
@@ -125,9 +125,9 @@ Public Class CentralCandidaturasService
     Public Shared Function DaAgrupamentosForaDoConcelho(codConcelho As Integer) As List(Of Agrupamentos_Misi)
         Dim qAgr As DataTable
         Dim qAgrPriv As DataTable
-        Dim ltrDah As New List(Of Agrupamentos_Misi)
+        Dim lAgrupamentos As New List(Of Agrupamentos_Misi)
 
-        ltrDah.AddRange((New Agrupamentos_MisiCollection()).Where(Agrupamentos_Misi.Columns.Concelho, Comparison.NotEquals, codConcelho).Load.ToList())
+        lAgrupamentos.AddRange((New Agrupamentos_MisiCollection()).Where(Agrupamentos_Misi.Columns.Concelho, Comparison.NotEquals, codConcelho).Load.ToList())
 
         Dim rt As DataRow
         qAgr = SQL.Q(BdItem.Misi, _
@@ -139,7 +139,7 @@ Public Class CentralCandidaturasService
             ag.Cod_Agrupamento = rt.Try(Escolas_Misi.Columns.Cod_Escola, 0)
             ag.Nome_Agrupamento = rt.Try(Escolas_Misi.Columns.Nome, "")
             ag.Concelho = codConcelho.ToString()
-            ltrDah.Add(ag)
+            lAgrupamentos.Add(ag)
         Next
 
         qAgrPriv = SQL.Q(BdItem.Misi, _
@@ -152,9 +152,9 @@ Public Class CentralCandidaturasService
             ag.Nome_Agrupamento = rt.Try(EscolasPrivado_Misi.Columns.Designacao, "")
             ag.Concelho = codConcelho.ToString()
             ag.Pk_AgrupamentoMISI = -1
-            ltrDah.Add(ag)
+            lAgrupamentos.Add(ag)
         Next
-        Return ltrDah.OrderBy(Function(x) x.Nome_Agrupamento).ToList()
+        Return lAgrupamentos.OrderBy(Function(x) x.Nome_Agrupamento).ToList()
     End Function
 
     ''' <summary>
@@ -162,16 +162,16 @@ Public Class CentralCandidaturasService
     ''' schools become Escolas_Misi records with Agrup_Id equal to their own code.
     ''' </summary>
     Public Shared Function DaEscolas(lCodEscolas As List(Of Integer)) As List(Of Escolas_Misi)
-        Dim ltrDah As New List(Of Escolas_Misi)
+        Dim lEscolas As New List(Of Escolas_Misi)
 
         Dim esc As New Escolas_Misi()
         esc.Cod_Escola = 0
         esc.Agrup_Id = 0
         esc.Nome = "<Escolas do agrupamento>"
-        ltrDah.Add(esc)
+        lEscolas.Add(esc)
 
 
-        ltrDah.AddRange((New Escolas_MisiCollection()).Where(Escolas_Misi.Columns.Cod_Escola, Comparison.In, lCodEscolas).Load.ToList())
+        lEscolas.AddRange((New Escolas_MisiCollection()).Where(Escolas_Misi.Columns.Cod_Escola, Comparison.In, lCodEscolas).Load.ToList())
 
         Dim lClg As List(Of EscolasPrivado_Misi) = (New EscolasPrivado_MisiCollection).Where(EscolasPrivado_Misi.Columns.Codigo, Comparison.In, lCodEscolas).Load.ToList()
         Dim esc1 As Escolas_Misi
@@ -181,10 +181,10 @@ Public Class CentralCandidaturasService
             esc1.Cod_Escola = CInt(pp.Codigo)
             esc1.Agrup_Id = CInt(pp.Codigo)
             esc1.Nome = pp.Designacao
-            ltrDah.Add(esc1)
+            lEscolas.Add(esc1)
         Next
 
-        Return ltrDah.OrderBy(Function(x) x.Nome).ToList()
+        Return lEscolas.OrderBy(Function(x) x.Nome).ToList()
 
     End Function
 
@@ -194,13 +194,13 @@ Public Class CentralCandidaturasService
     ''' unknown-school entry that matches DaAgrupamentosConcelho.
     ''' </summary>
     Public Shared Function DaEscolaAgrupamento(AgrupamentoID As Integer) As List(Of Escolas_Misi)
-        Dim ltrDah As New List(Of Escolas_Misi)
+        Dim lEscolas As New List(Of Escolas_Misi)
 
         Dim esc As New Escolas_Misi()
         esc.Cod_Escola = 0
         esc.Agrup_Id = 0
         esc.Nome = "<Escolas do agrupamento>"
-        ltrDah.Add(esc)
+        lEscolas.Add(esc)
         Dim esc1 As Escolas_Misi
 
         If AgrupamentoID = 999999 Then
@@ -208,11 +208,11 @@ Public Class CentralCandidaturasService
             esc1.Cod_Escola = 999999
             esc1.Agrup_Id = 999999
             esc1.Nome = "Escola anterior desconhecida"
-            ltrDah.Add(esc1)
+            lEscolas.Add(esc1)
         End If
 
-        ltrDah.AddRange((New Escolas_MisiCollection()).Where(Escolas_Misi.Columns.Agrup_Id, AgrupamentoID).Load.ToList())
-        ltrDah.AddRange((New Escolas_MisiCollection()).Where(Escolas_Misi.Columns.Cod_Escola, AgrupamentoID).Load.ToList())
+        lEscolas.AddRange((New Escolas_MisiCollection()).Where(Escolas_Misi.Columns.Agrup_Id, AgrupamentoID).Load.ToList())
+        lEscolas.AddRange((New Escolas_MisiCollection()).Where(Escolas_Misi.Columns.Cod_Escola, AgrupamentoID).Load.ToList())
         Dim lClg As List(Of EscolasPrivado_Misi) = (New EscolasPrivado_MisiCollection).Where(EscolasPrivado_Misi.Columns.Codigo, AgrupamentoID).Load.ToList()
 
 
@@ -221,10 +221,10 @@ Public Class CentralCandidaturasService
             esc1.Cod_Escola = CInt(pp.Codigo)
             esc1.Agrup_Id = CInt(pp.Codigo)
             esc1.Nome = pp.Designacao
-            ltrDah.Add(esc1)
+            lEscolas.Add(esc1)
         Next
 
-        Return ltrDah.OrderBy(Function(x) x.Nome).ToList()
+        Return lEscolas.OrderBy(Function(x) x.Nome).ToList()
 
     End Function
 
@@ -267,7 +267,7 @@ Public Class CentralCandidaturasService
     ''' </summary>
     Private Shared Function TrataAlunos2(qMatAlunos As DataTable, Repetente As Boolean, anoLetivo As Integer, codAgrupamento As Integer, codAno As Integer, escolasAgrupamento As Dictionary(Of Integer, Escolas_Misi)) As List(Of CandidaturaCab)
         Dim lCompletas As New List(Of CandidaturaCab)
-        Dim cpDah As New CodigoPostalService.CachedLoader()
+        Dim carregadorCp As New CodigoPostalService.CachedLoader()
 
         ' Level 2 is treated as level 1 for the age check and for the line built by
         ' CriaEscolaParaAlunoInterno2.
@@ -322,14 +322,14 @@ Public Class CentralCandidaturasService
                 .ExecuteDataSet().Tables(0)
         End If
 
-        For Each mtu As DataRow In qMatAlunos.Rows
-            Dim fkAluno As String = mtu.Try("fk_aluno")
+        For Each rMatricula As DataRow In qMatAlunos.Rows
+            Dim fkAluno As String = rMatricula.Try("fk_aluno")
 
             ' Every Fk_Aluno must match an IdentAluno row, since aluno(0) is read straight away on
             ' the next line.
             Dim aluno As DataRow() = qIdentAlunos.Select("Pk_IdentAluno=" & fkAluno)
             Dim dtNasc As DateTime = aluno(0).Try("Nascimento", DateTime.Now)
-            Dim nivel As Integer = mtu.Try("Fk_Nivel", 0)
+            Dim nivel As Integer = rMatricula.Try("Fk_Nivel", 0)
 
             ' Students in year 5 (1.º Ano) who are under 6 on 15 September of anoLetivo + 1 get no
             ' candidature.
@@ -337,7 +337,7 @@ Public Class CentralCandidaturasService
                 Continue For
             End If
 
-            Dim codEscola As Integer = mtu.Try("PKESCOLA", 0)
+            Dim codEscola As Integer = rMatricula.Try("PKESCOLA", 0)
             ' Every PKESCOLA must be a key of escolasAgrupamento. A school missing from
             ' RetornaEscolasMisiDoAgrupamento raises KeyNotFoundException and stops the whole
             ' batch.
@@ -346,8 +346,8 @@ Public Class CentralCandidaturasService
             Dim canCab As New CandidaturaCab()
             canCab.CodigoAgrupamentoMISIEnvio = codAgrupamento
             canCab.ImportadaDoPortal = False
-            canCab.NeeCei = mtu.Try(Of Boolean)("CEI", False)
-            canCab.NeeReduzTurma = mtu.Try("ReduzTurma", 0) = 1
+            canCab.NeeCei = rMatricula.Try(Of Boolean)("CEI", False)
+            canCab.NeeReduzTurma = rMatricula.Try("ReduzTurma", 0) = 1
             ' The candidature is for the following school year. CriaEscolaParaAlunoInterno2
             ' receives this incremented value as its anoLetivo.
             canCab.AnoLetivo = anoLetivo + 1
@@ -355,7 +355,7 @@ Public Class CentralCandidaturasService
             ' The previous group is the sending group itself, since these are the group's own
             ' students.
             canCab.CodigoAgrupamentoAnoAnterior = codAgrupamento
-            canCab.IdExterno = mtu.Try("fk_aluno", 0)
+            canCab.IdExterno = rMatricula.Try("fk_aluno", 0)
 
             'DADOS DO ALUNO
 
@@ -385,7 +385,7 @@ Public Class CentralCandidaturasService
                 canCab.NomeAluno = aluno(0).Try(Of String)("Nome", "")
                 canCab.MoaradaAluno = aluno(0).Try(Of String)("Residencia", "")
 
-                Dim cp As CodigoPostalService.CodigoPostal = cpDah.GetCodigoPostal(aluno(0).Try("Id_Codigo_Postal", 0))
+                Dim cp As CodigoPostalService.CodigoPostal = carregadorCp.GetCodigoPostal(aluno(0).Try("Id_Codigo_Postal", 0))
                 ' Postal codes are sent as four digits, a dash and three digits.
                 canCab.CodigoPostalAluno = cp.Codigo4Dig + "-" + cp.Codigo3Dig
                 canCab.LocalidadeAluno = cp.Localidade
@@ -398,14 +398,14 @@ Public Class CentralCandidaturasService
 
 
             'DADOS DO ENC EDUC
-            Dim eduR() As DataRow = qEncEdu.Select("Pk_EncarregadoEducacao=" & mtu.Try("Fk_EncarregadoEducacao", 0))
+            Dim eduR() As DataRow = qEncEdu.Select("Pk_EncarregadoEducacao=" & rMatricula.Try("Fk_EncarregadoEducacao", 0))
             If eduR.Count > 0 Then
 
                 ' These values come from the guardian record. The questionnaire data below
                 ' overrides them field by field when it holds values.
                 canCab.NomeEncEduc = eduR(0).Try("nomeEE", "")
                 canCab.MoaradaResidenciaEncEduc = eduR(0).Try("MoradaEER", "")
-                Dim cp As CodigoPostalService.CodigoPostal = cpDah.GetCodigoPostal(eduR(0).Try("CodPostalEER", 0))
+                Dim cp As CodigoPostalService.CodigoPostal = carregadorCp.GetCodigoPostal(eduR(0).Try("CodPostalEER", 0))
                 canCab.CodigoPostalResidenciaEncEduc = cp.Codigo4Dig + "-" + cp.Codigo3Dig
                 canCab.LocalidadeResidenciaEncEduc = cp.Localidade
 
@@ -431,23 +431,23 @@ Public Class CentralCandidaturasService
                 canCab.MoaradaTrabalhoEncEduc = eduQuest.MoradaTrabalho
             End If
 
-            Dim cp1 As String = DaCodigoPostal(eduQuest.CodPostal)
+            Dim cpResidencia As String = DaCodigoPostal(eduQuest.CodPostal)
 
-            If Not String.IsNullOrWhiteSpace(cp1) Then
-                canCab.CodigoPostalResidenciaEncEduc = cp1
+            If Not String.IsNullOrWhiteSpace(cpResidencia) Then
+                canCab.CodigoPostalResidenciaEncEduc = cpResidencia
             End If
 
-            If Not String.IsNullOrWhiteSpace(cp1) Then
-                canCab.LocalidadeResidenciaEncEduc = eduQuest.CodPostal.Replace(cp1, "").Trim()
+            If Not String.IsNullOrWhiteSpace(cpResidencia) Then
+                canCab.LocalidadeResidenciaEncEduc = eduQuest.CodPostal.Replace(cpResidencia, "").Trim()
             End If
 
             If Not String.IsNullOrWhiteSpace(eduQuest.Morada) Then
                 canCab.MoaradaResidenciaEncEduc = eduQuest.Morada
             End If
-            Dim fkMat As Integer = mtu.Try("PK_Matricula", 0)
+            Dim fkMat As Integer = rMatricula.Try("PK_Matricula", 0)
             ' Without an outcome in Averb no candidature is produced, even though the guardian
             ' data has already been read.
-            Dim averbamento As String = mtu.Try("Averb")
+            Dim averbamento As String = rMatricula.Try("Averb")
             If String.IsNullOrEmpty(averbamento) Then
                 Continue For
             End If
@@ -459,7 +459,7 @@ Public Class CentralCandidaturasService
 
             ' Keeps a single first-preference line on the header.
             canCab.LinhasCandidatura.RemoveAll(Function(L) L.OrdemPreferencia = 1)
-            Dim iCodCurso As Integer = mtu.Try("Codigo_Interno", 0)
+            Dim iCodCurso As Integer = rMatricula.Try("Codigo_Interno", 0)
             ' For years 14 and 15, the course in RenovacaoMatricula10ano replaces Codigo_Interno
             ' when present. If that value can't be parsed, TryParse leaves iCodCurso at 0.
             If codAno.IsIn({14, 15}) Then
@@ -584,182 +584,181 @@ Public Class CentralCandidaturasService
     ''' 340 and 639), so CursosPorAno and ConverteCodigoInternoCurso go by code, never by name.
     ''' </summary>
     Public Shared Function Cursos() As List(Of Tuple(Of Integer, String))
-        Dim lItemsDah As New List(Of Tuple(Of Integer, String))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(480, "Ensino Pré-Escolar"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(521, "1.º Ciclo do Ensino Básico"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(276, "2.º Ciclo do Ensino Básico"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(277, "3.º Ciclo do Ensino Básico"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(278, "Ensino Secundário, Ciências e Tecnologias"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(279, "Ensino Secundário, Ciências Socioeconómicas"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(280, "Ensino Secundário, Línguas e Humanidades"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(281, "Ensino Secundário, Artes Visuais"))
+        Dim lCursos As New List(Of Tuple(Of Integer, String))
+        lCursos.Add(Tuple.Create(Of Integer, String)(480, "Ensino Pré-Escolar"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(521, "1.º Ciclo do Ensino Básico"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(276, "2.º Ciclo do Ensino Básico"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(277, "3.º Ciclo do Ensino Básico"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(278, "Ensino Secundário, Ciências e Tecnologias"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(279, "Ensino Secundário, Ciências Socioeconómicas"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(280, "Ensino Secundário, Línguas e Humanidades"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(281, "Ensino Secundário, Artes Visuais"))
         ' 635 to 638 repeat the names of 278 to 281, and CursosPorAno does not pick them for years
         ' 14 to 16.
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(635, "Ensino Secundário, Ciências e Tecnologias"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(636, "Ensino Secundário, Ciências Socioeconómicas"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(637, "Ensino Secundário, Línguas e Humanidades"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(638, "Ensino Secundário, Artes Visuais"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(635, "Ensino Secundário, Ciências e Tecnologias"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(636, "Ensino Secundário, Ciências Socioeconómicas"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(637, "Ensino Secundário, Línguas e Humanidades"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(638, "Ensino Secundário, Artes Visuais"))
 
 
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(340, "Curso de Design de Comunicação"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(341, "Curso de Design de Produto"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(342, "Curso de Produção Artistica"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(343, "Curso de Comunicação Audio-Visual"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(344, "Curso Secundário de Dança"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(345, "Curso Secundário de Música"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(346, "Curso Secundário de Canto"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(347, "Curso Secundário de Canto Gregoriano"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(340, "Curso de Design de Comunicação"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(341, "Curso de Design de Produto"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(342, "Curso de Produção Artistica"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(343, "Curso de Comunicação Audio-Visual"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(344, "Curso Secundário de Dança"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(345, "Curso Secundário de Música"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(346, "Curso Secundário de Canto"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(347, "Curso Secundário de Canto Gregoriano"))
 
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(639, "Curso de Design de Comunicação"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(640, "Curso de Design de Produto"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(641, "Curso de Produção Artistica"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(642, "Curso de Comunicação Audio-Visual"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(643, "Curso Secundário de Dança"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(644, "Curso Secundário de Música"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(645, "Curso Secundário de Canto"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(646, "Curso Secundário de Canto Gregoriano"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(639, "Curso de Design de Comunicação"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(640, "Curso de Design de Produto"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(641, "Curso de Produção Artistica"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(642, "Curso de Comunicação Audio-Visual"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(643, "Curso Secundário de Dança"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(644, "Curso Secundário de Música"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(645, "Curso Secundário de Canto"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(646, "Curso Secundário de Canto Gregoriano"))
 
         ' Codes above 5000 are offered for every secondary year by CursosPorAno, and DaOpcoes
         ' gives them only Inglês and Francês.
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5452, "Acompanhante de Turismo Equestre"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5212, "Animador Sociocultural"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5213, "Assistente de Arqueólogo"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5215, "Assistente de Conservação e Restauro - Azulejo, Pedra, Pintura Mural, Metais e Madeiras"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5214, "Assistente de Conservação e Restauro - Conservação do Património Cultural"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5216, "Assistente de Conservação e Restauro - Conservação e Restauro de Pintura"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5193, "Contramestre (Marinha Mercante)"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5416, "Esteticista"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5359, "Modelista de Vestuário"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5333, "Técnico Auxiliar de Saúde"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5418, "Técnico de Animação de Turismo"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5341, "Técnico de Administração Naval"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5160, "Técnico de Análise Laboratorial"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5221, "Técnico de Animação 2D e 3D"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5334, "Técnico de Apoio à Gestão Desportiva"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5222, "Técnico de Apoio à Infância"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5223, "Técnico de Apoio Psicossocial"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5228, "Técnico de Artes Gráficas"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5229, "Técnico de Audiovisuais"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5233, "Técnico de Auxiliar Protésico - Auditiva"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5232, "Técnico de Auxiliar Protésico - Orbitocraneal"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5234, "Técnico de Auxiliar Protésico - Ortopédica"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5230, "Técnico de Auxiliar Protésico - Prótese Dentária"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5231, "Técnico de Auxiliar Protésico - Prótese Maxilo-Facial"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5343, "Técnico de Banca e Seguros"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5235, "Técnico de Biblioteca, Arquivo e Documentação"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5338, "Técnico de Cantaria Artística"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5237, "Técnico de Cartografia"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5206, "Técnico de Cerâmica Artística"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5337, "Técnico de Comércio"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5238, "Técnico de Comunicação, Marketing, Relações Públicas e Publicidade"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5330, "Técnico de Construção Civil / Desenho de Construção Civil"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5178, "Técnico de Construção Civil / Organização e Preparação de Obra - Construção Civil"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5180, "Técnico de Construção Civil / Organização e Preparação de Obra - Medições e Orçamentos"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5179, "Técnico de Construção Civil / Organização e Preparação de Obra - Topografia"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5176, "Técnico de Construção Civil / Técnico de Obra - Construção Tradicional Ecoambiental"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5175, "Técnico de Construção Civil / Técnico de Obra - Edifícios"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5177, "Técnico de Construção Civil / Técnico de Obra - Infra-estrutura Urbanas"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5194, "Técnico de Construção Naval / Embarcações de Recreio"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5346, "Técnico de Contabilidade"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5239, "Técnico de Coordenação de Produção de Moda"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5275, "Técnico de Desenho Digital 3D"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5356, "Técnico de Desenho de Calçado e Marroquinaria"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5196, "Técnico de Desenho de Construções Mecânicas - Modelação Gráfica de Moldes"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5195, "Técnico de Desenho de Construções Mecânicas - Moldes"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5419, "Técnico de Desenho Gráfico"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5245, "Técnico de Design Gráfico"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5408, "Técnico de Desporto"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5186, "Técnico de Electrónica e Telecomunicações"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5182, "Técnico de Electrónica, Áudio, Vídeo e TV"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5183, "Técnico de Electrónica, Automação e Comando"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5185, "Técnico de Electrónica, Automação e Instrumentação"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5181, "Técnico de Electricidade Naval"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5187, "Técnico de Electrotecnia"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5352, "Técnico de Eletrónica, Automação e Computadores"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5198, "Técnico de Energias Renováveis - Sistemas Eólicos"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5197, "Técnico de Energias Renováveis - Sistemas Solares"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5199, "Técnico de Energias Renováveis - Sistemas de Bioenergia"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5247, "Técnico de Fotografia"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5200, "Técnico de Frio e Climatização"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5201, "Técnico de Gás"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5156, "Técnico de Gestão Cinegética"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5348, "Técnico de Gestão Desportiva"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5340, "Técnico de Gestão Equina"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5191, "Técnico de Gestão de Equipamentos Informáticos"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5208, "Técnico de Gestão de Produção Têxtil e Vestuário"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5204, "Técnico de Gestão do Ambiente"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5192, "Técnico de Gestão e Programação de Sistemas Informáticos"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5332, "Técnico de Gestão"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5205, "Técnico de Higiene e Segurança do Trabalho"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5345, "Técnico de Informática de Gestão"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5188, "Técnico de Instalações Eléctricas"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5151, "Técnico de Jardinagem e Espaços Verdes"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5354, "Técnico de Joalharia/Cravador"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5358, "Técnico de Logística"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5252, "Técnico de Manutenção Industrial - Aeronaves"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5249, "Técnico de Manutenção Industrial - Electromecânica"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5251, "Técnico de Manutenção Industrial - Mecatrónica Automóvel"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5250, "Técnico de Manutenção Industrial - Mecatrónica"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5202, "Técnico de Manutenção Industrial / Electromecânica"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5344, "Técnico de Marketing"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5203, "Técnico de Mecânica Naval"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5158, "Técnico de Mecânica/Manutenção Industrial"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5409, "Técnico de Mecatrónica Automóvel"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5189, "Técnico de Mecatrónica"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5254, "Técnico de Multimédia"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5355, "Técnico de Museografia e Gestão do Património"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5326, "Técnico de Organização de Eventos"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5347, "Técnico de Ótica Ocular"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5257, "Técnico de Pedreiras"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5325, "Técnico de Processamento e Controlo de Qualidade Alimentar"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5152, "Técnico de Produção Agrária - Produção Animal"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5161, "Técnico de Produção Agrária - Produção Vegetal"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5162, "Técnico de Produção Agrária - Transformação"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5259, "Técnico de Produção em Metalomecânica - Controle da Qualidade"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5258, "Técnico de Produção em Metalomecânica - Programação e Maquinação"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5331, "Técnico de Protecção Civil"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5327, "Técnico de Química Industrial"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5261, "Técnico de Qualidade / Calçado e Marroquinaria"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5339, "Técnico de Recepção"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5262, "Técnico de Recuperação do Património Edificado"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5166, "Técnico de Recursos Florestais e Ambientais"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5263, "Técnico de Restauração - Cozinha - Pastelaria"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5264, "Técnico de Restauração - Restaurante - Bar"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5342, "Técnico de Secretariado"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5265, "Técnico de Segurança e Salvamento em Meio Aquático"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5266, "Técnico de Serviços Jurídicos"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5267, "Técnico de Sistemas de Informação Geográfica"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5268, "Técnico de Som"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5210, "Técnico de Termalismo"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5209, "Técnico de Tinturaria, Estamparia e Acabamentos"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5271, "Técnico de Transformação de Plásticos"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5272, "Técnico de Transportes"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5336, "Técnico de Turismo Ambiental e Rural"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5269, "Técnico de Turismo"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5273, "Técnico de Vídeo"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5173, "Técnico de Vendas"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5207, "Técnico de Vidro Artístico"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5167, "Técnico de Viticultura e Enologia"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5174, "Técnico de Vitrinismo"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5274, "Topógrafo-Geómetra"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5454, "Técnico de Refrigeração e Climatização"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5414, "Técnico Administrativo"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5445, "Técnico de Ação Educativa"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5425, "Técnico de Informática - Instalação e Gestão de Redes"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5386, "Técnico de Design de Moda"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5406, "Técnico de Geriatria"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5432, "Técnico de Informática - Sistemas"))
-        lItemsDah.Add(Tuple.Create(Of Integer, String)(5435, "Programador de Informática"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5452, "Acompanhante de Turismo Equestre"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5212, "Animador Sociocultural"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5213, "Assistente de Arqueólogo"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5215, "Assistente de Conservação e Restauro - Azulejo, Pedra, Pintura Mural, Metais e Madeiras"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5214, "Assistente de Conservação e Restauro - Conservação do Património Cultural"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5216, "Assistente de Conservação e Restauro - Conservação e Restauro de Pintura"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5193, "Contramestre (Marinha Mercante)"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5416, "Esteticista"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5359, "Modelista de Vestuário"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5333, "Técnico Auxiliar de Saúde"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5418, "Técnico de Animação de Turismo"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5341, "Técnico de Administração Naval"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5160, "Técnico de Análise Laboratorial"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5221, "Técnico de Animação 2D e 3D"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5334, "Técnico de Apoio à Gestão Desportiva"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5222, "Técnico de Apoio à Infância"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5223, "Técnico de Apoio Psicossocial"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5228, "Técnico de Artes Gráficas"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5229, "Técnico de Audiovisuais"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5233, "Técnico de Auxiliar Protésico - Auditiva"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5232, "Técnico de Auxiliar Protésico - Orbitocraneal"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5234, "Técnico de Auxiliar Protésico - Ortopédica"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5230, "Técnico de Auxiliar Protésico - Prótese Dentária"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5231, "Técnico de Auxiliar Protésico - Prótese Maxilo-Facial"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5343, "Técnico de Banca e Seguros"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5235, "Técnico de Biblioteca, Arquivo e Documentação"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5338, "Técnico de Cantaria Artística"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5237, "Técnico de Cartografia"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5206, "Técnico de Cerâmica Artística"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5337, "Técnico de Comércio"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5238, "Técnico de Comunicação, Marketing, Relações Públicas e Publicidade"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5330, "Técnico de Construção Civil / Desenho de Construção Civil"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5178, "Técnico de Construção Civil / Organização e Preparação de Obra - Construção Civil"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5180, "Técnico de Construção Civil / Organização e Preparação de Obra - Medições e Orçamentos"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5179, "Técnico de Construção Civil / Organização e Preparação de Obra - Topografia"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5176, "Técnico de Construção Civil / Técnico de Obra - Construção Tradicional Ecoambiental"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5175, "Técnico de Construção Civil / Técnico de Obra - Edifícios"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5177, "Técnico de Construção Civil / Técnico de Obra - Infra-estrutura Urbanas"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5194, "Técnico de Construção Naval / Embarcações de Recreio"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5346, "Técnico de Contabilidade"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5239, "Técnico de Coordenação de Produção de Moda"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5275, "Técnico de Desenho Digital 3D"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5356, "Técnico de Desenho de Calçado e Marroquinaria"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5196, "Técnico de Desenho de Construções Mecânicas - Modelação Gráfica de Moldes"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5195, "Técnico de Desenho de Construções Mecânicas - Moldes"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5419, "Técnico de Desenho Gráfico"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5245, "Técnico de Design Gráfico"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5408, "Técnico de Desporto"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5186, "Técnico de Electrónica e Telecomunicações"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5182, "Técnico de Electrónica, Áudio, Vídeo e TV"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5183, "Técnico de Electrónica, Automação e Comando"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5185, "Técnico de Electrónica, Automação e Instrumentação"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5181, "Técnico de Electricidade Naval"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5187, "Técnico de Electrotecnia"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5352, "Técnico de Eletrónica, Automação e Computadores"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5198, "Técnico de Energias Renováveis - Sistemas Eólicos"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5197, "Técnico de Energias Renováveis - Sistemas Solares"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5199, "Técnico de Energias Renováveis - Sistemas de Bioenergia"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5247, "Técnico de Fotografia"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5200, "Técnico de Frio e Climatização"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5201, "Técnico de Gás"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5156, "Técnico de Gestão Cinegética"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5348, "Técnico de Gestão Desportiva"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5340, "Técnico de Gestão Equina"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5191, "Técnico de Gestão de Equipamentos Informáticos"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5208, "Técnico de Gestão de Produção Têxtil e Vestuário"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5204, "Técnico de Gestão do Ambiente"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5192, "Técnico de Gestão e Programação de Sistemas Informáticos"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5332, "Técnico de Gestão"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5205, "Técnico de Higiene e Segurança do Trabalho"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5345, "Técnico de Informática de Gestão"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5188, "Técnico de Instalações Eléctricas"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5151, "Técnico de Jardinagem e Espaços Verdes"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5354, "Técnico de Joalharia/Cravador"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5358, "Técnico de Logística"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5252, "Técnico de Manutenção Industrial - Aeronaves"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5249, "Técnico de Manutenção Industrial - Electromecânica"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5251, "Técnico de Manutenção Industrial - Mecatrónica Automóvel"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5250, "Técnico de Manutenção Industrial - Mecatrónica"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5202, "Técnico de Manutenção Industrial / Electromecânica"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5344, "Técnico de Marketing"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5203, "Técnico de Mecânica Naval"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5158, "Técnico de Mecânica/Manutenção Industrial"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5409, "Técnico de Mecatrónica Automóvel"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5189, "Técnico de Mecatrónica"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5254, "Técnico de Multimédia"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5355, "Técnico de Museografia e Gestão do Património"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5326, "Técnico de Organização de Eventos"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5347, "Técnico de Ótica Ocular"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5257, "Técnico de Pedreiras"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5325, "Técnico de Processamento e Controlo de Qualidade Alimentar"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5152, "Técnico de Produção Agrária - Produção Animal"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5161, "Técnico de Produção Agrária - Produção Vegetal"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5162, "Técnico de Produção Agrária - Transformação"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5259, "Técnico de Produção em Metalomecânica - Controle da Qualidade"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5258, "Técnico de Produção em Metalomecânica - Programação e Maquinação"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5331, "Técnico de Protecção Civil"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5327, "Técnico de Química Industrial"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5261, "Técnico de Qualidade / Calçado e Marroquinaria"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5339, "Técnico de Recepção"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5262, "Técnico de Recuperação do Património Edificado"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5166, "Técnico de Recursos Florestais e Ambientais"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5263, "Técnico de Restauração - Cozinha - Pastelaria"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5264, "Técnico de Restauração - Restaurante - Bar"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5342, "Técnico de Secretariado"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5265, "Técnico de Segurança e Salvamento em Meio Aquático"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5266, "Técnico de Serviços Jurídicos"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5267, "Técnico de Sistemas de Informação Geográfica"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5268, "Técnico de Som"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5210, "Técnico de Termalismo"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5209, "Técnico de Tinturaria, Estamparia e Acabamentos"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5271, "Técnico de Transformação de Plásticos"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5272, "Técnico de Transportes"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5336, "Técnico de Turismo Ambiental e Rural"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5269, "Técnico de Turismo"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5273, "Técnico de Vídeo"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5173, "Técnico de Vendas"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5207, "Técnico de Vidro Artístico"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5167, "Técnico de Viticultura e Enologia"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5174, "Técnico de Vitrinismo"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5274, "Topógrafo-Geómetra"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5454, "Técnico de Refrigeração e Climatização"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5414, "Técnico Administrativo"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5445, "Técnico de Ação Educativa"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5425, "Técnico de Informática - Instalação e Gestão de Redes"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5386, "Técnico de Design de Moda"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5406, "Técnico de Geriatria"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5432, "Técnico de Informática - Sistemas"))
+        lCursos.Add(Tuple.Create(Of Integer, String)(5435, "Programador de Informática"))
 
-        Return lItemsDah
+        Return lCursos
     End Function
 
     ''' <summary>
     ''' A list holding the matching course, or an empty list for an unknown code.
     ''' </summary>
     Public Shared Function CursosPorCodigo(codCurso As Integer) As List(Of Tuple(Of Integer, String))
-        Dim lcPah As List(Of Tuple(Of Integer, String)) = Cursos()
-        Return lcPah.Where(Function(x) x.Item1 = codCurso).ToList()
+        Return Cursos().Where(Function(x) x.Item1 = codCurso).ToList()
     End Function
 
     ''' <summary>
@@ -768,19 +767,19 @@ Public Class CentralCandidaturasService
     ''' callers that index (0) then throw.
     ''' </summary>
     Public Shared Function CursosPorAno(anoCurricular As Integer) As List(Of Tuple(Of Integer, String))
-        Dim lcPah As List(Of Tuple(Of Integer, String)) = Cursos()
+        Dim lCursos As List(Of Tuple(Of Integer, String)) = Cursos()
 
         Select Case anoCurricular
             Case 1, 2
-                Return lcPah.Where(Function(x) x.Item1 = 480).ToList()
+                Return lCursos.Where(Function(x) x.Item1 = 480).ToList()
             Case 5, 6, 7, 8
-                Return lcPah.Where(Function(x) x.Item1 = 521).ToList()
+                Return lCursos.Where(Function(x) x.Item1 = 521).ToList()
             Case 9, 10
-                Return lcPah.Where(Function(x) x.Item1 = 276).ToList()
+                Return lCursos.Where(Function(x) x.Item1 = 276).ToList()
             Case 11, 12, 13
-                Return lcPah.Where(Function(x) x.Item1 = 277).ToList()
+                Return lCursos.Where(Function(x) x.Item1 = 277).ToList()
             Case 14, 15, 16
-                Return lcPah.Where(Function(x) (x.Item1 > 277 AndAlso x.Item1 < 282) OrElse x.Item1 > 5000).ToList()
+                Return lCursos.Where(Function(x) (x.Item1 > 277 AndAlso x.Item1 < 282) OrElse x.Item1 > 5000).ToList()
         End Select
 
         Return New List(Of Tuple(Of Integer, String))
@@ -1151,13 +1150,13 @@ Public Class CentralCandidaturasService
         Dim regex = New Regex("\d{4}(-\d{3})")
         Dim regex2 = New Regex("\d{4}")
         If codPostal Is Nothing Then Return ""
-        Dim srt As MatchCollection = regex.Matches(codPostal)
-        If srt.Count > 0 Then
-            Return srt(0).Value
+        Dim ocorrencias As MatchCollection = regex.Matches(codPostal)
+        If ocorrencias.Count > 0 Then
+            Return ocorrencias(0).Value
         End If
-        srt = regex2.Matches(codPostal)
-        If srt.Count > 0 Then
-            Return srt(0).Value + "-000"
+        ocorrencias = regex2.Matches(codPostal)
+        If ocorrencias.Count > 0 Then
+            Return ocorrencias(0).Value + "-000"
         End If
         Return ""
     End Function
@@ -1172,8 +1171,8 @@ Public Class CentralCandidaturasService
                                                     Repetente As Boolean, _
                                                    escolaMisi As Escolas_Misi,
                                                    codigoAgrupamento As Integer,
-                                                    pkMAtricula As Integer,
-                                                    dataNAscimento As DateTime,
+                                                    pkMatricula As Integer,
+                                                    dataNascimento As DateTime,
                                                     anoLetivo As Integer,
                                                    ByVal codigoInternoCurso As Integer) As CandidaturaLinha
 
@@ -1229,7 +1228,7 @@ Public Class CentralCandidaturasService
                 linha.AnoDescricao = anoSeg.Item2
             End If
 
-        ElseIf nAnoCurr >= 1 And nAnoCurr <= 4 And IdadeEm15DeSetembro(dataNAscimento, anoLetivo - 1) >= 6 Then
+        ElseIf nAnoCurr >= 1 And nAnoCurr <= 4 And IdadeEm15DeSetembro(dataNascimento, anoLetivo - 1) >= 6 Then
             Dim curs As Tuple(Of Integer, String) = CursosPorAno(5)(0)
             Dim anoSeg As Tuple(Of Integer, String) = AnosCurriculares().FirstOrDefault(Function(x) x.Item1 = 5)
 
@@ -1237,7 +1236,7 @@ Public Class CentralCandidaturasService
             linha.AnoDescricao = anoSeg.Item2
             linha.NomeCurso = curs.Item2
             linha.CodigoCurso = curs.Item1
-        ElseIf nAnoCurr = 5 And IdadeEm15DeSetembro(dataNAscimento, anoLetivo - 1) >= 6 Then
+        ElseIf nAnoCurr = 5 And IdadeEm15DeSetembro(dataNascimento, anoLetivo - 1) >= 6 Then
             Dim curs As Tuple(Of Integer, String) = CursosPorAno(5)(0)
             Dim anoSeg As Tuple(Of Integer, String) = AnosCurriculares().FirstOrDefault(Function(x) x.Item1 = 5)
 
@@ -1275,18 +1274,17 @@ Public Class CentralCandidaturasService
 
         ' Educação Moral e Religiosa is carried over when the current enrolment has it, using the
         ' same text that DaOpcoes lists.
-        Dim ertMor As Boolean = (New MatriculaService).VerificarMatriculaTemMoral(pkMAtricula)
+        Dim temMoral As Boolean = (New MatriculaService).VerificarMatriculaTemMoral(pkMatricula)
 
-        If ertMor Then
+        If temMoral Then
             linha.DisciplinasDesejadas.Add("Educação Moral e Religiosa")
         End If
-        Dim rtLEII As Dictionary(Of String, InovarServices.EnsinoBasico.MatriculaService.LinguaEstrangeira) = (New MatriculaService).GetLinguasEstrangeiras(pkMAtricula)
+        Dim linguasEstrangeiras As Dictionary(Of String, InovarServices.EnsinoBasico.MatriculaService.LinguaEstrangeira) = (New MatriculaService).GetLinguasEstrangeiras(pkMatricula)
         ' The second foreign language is taken only when more than one language comes back. It
         ' must then be stored under the key "LEII", otherwise the indexer throws
         ' KeyNotFoundException.
-        If rtLEII.Count > 1 Then
-            Dim lengLEII As InovarServices.EnsinoBasico.MatriculaService.LinguaEstrangeira = rtLEII("LEII")
-            linha.DisciplinasDesejadas.Add(lengLEII.Disciplina)
+        If linguasEstrangeiras.Count > 1 Then
+            linha.DisciplinasDesejadas.Add(linguasEstrangeiras("LEII").Disciplina)
         End If
 
         ' A lone blank discipline is stored as an empty string, and an empty list gets one. So the
@@ -1376,7 +1374,7 @@ Public Class CentralCandidaturasService
         If codInterno = 615 Then Return 280 'Linguas
         If codInterno = 616 Then Return 279 'Socioeco
 
-        If codInterno = 639 Then Return 340 'Vocational
+        If codInterno = 639 Then Return 340 'Artisticos
         If codInterno = 640 Then Return 341
         If codInterno = 641 Then Return 342
         If codInterno = 642 Then Return 343
@@ -1409,32 +1407,30 @@ Public Class CentralCandidaturasService
                 .Where(EscolasPrivado_Misi.Columns.Codigo).IsEqualTo(codigoAgrupamentoMisi).ExecuteAsCollection(Of EscolasPrivado_MisiCollection)().ToList()
 
         If esc.Count > 0 Then
-            Dim codMunEscM As Escolas_Misi = esc(0)
             ' Substring(0, 4) throws when Freguesia is shorter than four characters. A non-numeric
             ' prefix falls through to the private check.
-            Dim stt As String = codMunEscM.Freguesia.Substring(0, 4)
+            Dim prefixo As String = esc(0).Freguesia.Substring(0, 4)
 
 
-            If IsNumeric(stt) Then
-                Dim stt2 As Integer = CInt(stt)
-                If stt2 = codigoMunicipio Then
+            If IsNumeric(prefixo) Then
+                Dim codMunEscola As Integer = CInt(prefixo)
+                If codMunEscola = codigoMunicipio Then
                     Return "Escola pública do concelho"
-                ElseIf stt2 <> codigoMunicipio Then
+                ElseIf codMunEscola <> codigoMunicipio Then
                     Return "Escola pública fora do concelho"
                 End If
             End If
         End If
 
         If escPriv.Count > 0 Then
-            Dim codMunEscP As EscolasPrivado_Misi = escPriv(0)
-            Dim stt As String = codMunEscP.Codigo.Substring(0, 4)
+            Dim prefixo As String = escPriv(0).Codigo.Substring(0, 4)
 
 
-            If IsNumeric(stt) Then
-                Dim stt2 As Integer = CInt(stt)
-                If stt2 = codigoMunicipio Then
+            If IsNumeric(prefixo) Then
+                Dim codMunEscola As Integer = CInt(prefixo)
+                If codMunEscola = codigoMunicipio Then
                     Return "Escola privada do concelho"
-                ElseIf stt2 <> codigoMunicipio Then
+                ElseIf codMunEscola <> codigoMunicipio Then
                     Return "Escola privada fora do concelho"
                 End If
             End If
@@ -1459,18 +1455,14 @@ Public Class CentralCandidaturasService
                 .Where(EscolasPrivado_Misi.Columns.Codigo).IsEqualTo(codigoEscolaMisi).ExecuteAsCollection(Of EscolasPrivado_MisiCollection)().ToList()
 
         If esc.Count > 0 Then
-            Dim codMunEscM As Escolas_Misi = esc(0)
-            Dim stt As String = codMunEscM.Freguesia.Substring(0, 4)
-
-            Return stt.ToString
+            Return esc(0).Freguesia.Substring(0, 4)
         End If
 
         If escPriv.Count > 0 Then
-            Dim codMunEscP As EscolasPrivado_Misi = escPriv(0)
-            Dim stt As String = codMunEscP.Codigo.Substring(0, 4)
+            Dim prefixo As String = escPriv(0).Codigo.Substring(0, 4)
 
-            If IsNumeric(stt) Then
-                Return stt.ToString()
+            If IsNumeric(prefixo) Then
+                Return prefixo
             End If
 
         End If
@@ -1749,10 +1741,10 @@ Public Class CentralCandidaturasService
     ''' situations 1, 4 and 6 are read.
     ''' </summary>
     Private Shared Function DevolveMatriculasBasico(anoLetivo As Integer, codAno As Integer) As DataTable
-        Dim ltrDah As List(Of Integer) = {codAno}.ToList()
+        Dim lNiveis As List(Of Integer) = {codAno}.ToList()
 
         If codAno = 1 Then
-            ltrDah = {1, 2, 3, 4}.ToList()
+            lNiveis = {1, 2, 3, 4}.ToList()
         End If
 
         Dim selecao(9) As String
@@ -1778,7 +1770,7 @@ Public Class CentralCandidaturasService
             .InnerJoin(MatrizCurricular.Pk_MatrizCurricularColumn, OfertaCurricular.Fk_MatrizCurricularColumn) _
             .InnerJoin(Curso.Pk_CursoColumn, MatrizCurricular.Fk_CursoColumn) _
             .InnerJoin(Turma.Pk_TurmaColumn, Matricula.Fk_TurmaColumn) _
-            .Where(Turma.Columns.AnoLectivo).IsEqualTo(anoLetivo).And(Matricula.Columns.Fk_Nivel).In(ltrDah) _
+            .Where(Turma.Columns.AnoLectivo).IsEqualTo(anoLetivo).And(Matricula.Columns.Fk_Nivel).In(lNiveis) _
             .And(Matricula.Columns.Fk_SituacaoDaMatricula).In(1, 4, 6) _
             .ExecuteDataSet.Tables(0)
 
@@ -1819,7 +1811,7 @@ Public Class CentralCandidaturasService
         reques.AddCentralHeaders()
         reques.AddHeader("AnoCurricular", anoCurricular.ToString())
         reques.AddFileBytes("zipper.zip", ficheirosZip, "zipper.zip", "application/x-gzip")
-        Dim retorno As RestSharp.IRestResponse = rest.Execute(reques)
+        rest.Execute(reques)
     End Sub
 #End Region
 
@@ -1854,8 +1846,7 @@ Public Class CentralCandidaturasService
         ' With no content, an empty list comes back. Otherwise the body must deserialise as a list
         ' of MatriculaHash.
         If String.IsNullOrEmpty(retorno.Content) Then Return New List(Of MatriculaHash)
-        Dim lRetorno As List(Of MatriculaHash) = retorno.Content.FromJson(Of List(Of MatriculaHash))()
-        Return lRetorno
+        Return retorno.Content.FromJson(Of List(Of MatriculaHash))()
 
 
     End Function
@@ -1928,7 +1919,7 @@ Public Class CentralCandidaturasService
         Dim reques As New RestSharp.RestRequest("/api/candidaturas/UpdateSchools", RestSharp.Method.POST)
         reques.AddCentralHeaders()
         reques.AddJsonBody(lEscolas)
-        Dim retorno As RestSharp.IRestResponse = rest.Execute(reques)
+        rest.Execute(reques)
     End Sub
 
 
