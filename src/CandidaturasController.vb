@@ -131,8 +131,8 @@ Public Class CandidaturasController
         PreencherNomeAnoCurricular(result)
         PreencherNomeCurso(result)
 
-        Dim Lista1 As List(Of String) = New List(Of String)
-        Dim Lista2 As List(Of String) = New List(Of String)
+        Dim ListaCCeBI As List(Of String) = New List(Of String)
+        Dim ListaOutrosDocumentos As List(Of String) = New List(Of String)
 
         ' Identification numbers have the form "TYPE NUMBER" with a space between, and entries
         ' without a second part are skipped. For "CC 123456789AB1" the key is "12345678". Other
@@ -143,20 +143,20 @@ Public Class CandidaturasController
             If splitted.Length >= 2 Then
                 If item.NumeroDeIdentificacao.StartsWith("CC") OrElse item.NumeroDeIdentificacao.StartsWith("BI") Then
                     Dim valor As String = splitted(1).Substring(0, Math.Min(splitted(1).Length, 8))
-                    Lista1.Add("'" & valor.Replace("'", "''") & "'")
+                    ListaCCeBI.Add("'" & valor.Replace("'", "''") & "'")
                 Else
-                    Lista2.Add("'" & splitted(1).Trim.Replace("'", "''") & "'")
+                    ListaOutrosDocumentos.Add("'" & splitted(1).Trim.Replace("'", "''") & "'")
                 End If
             End If
         Next
 
         ' An empty IN () list is not valid SQL. A placeholder value keeps the query well formed
         ' when no applicant has that kind of document.
-        Lista1.RemoveAll(Function(x) String.IsNullOrEmpty(x))
-        If Not Lista1.Any Then Lista1.Add("'TESTE'")
+        ListaCCeBI.RemoveAll(Function(x) String.IsNullOrEmpty(x))
+        If Not ListaCCeBI.Any Then ListaCCeBI.Add("'TESTE'")
 
-        Lista2.RemoveAll(Function(x) String.IsNullOrEmpty(x))
-        If Not Lista2.Any Then Lista2.Add("'TESTE'")
+        ListaOutrosDocumentos.RemoveAll(Function(x) String.IsNullOrEmpty(x))
+        If Not ListaOutrosDocumentos.Any Then ListaOutrosDocumentos.Add("'TESTE'")
 
         ' Last year's enrollments (central school year minus one) with situation 1, 6 or 8 are
         ' matched to applicants. CC and BI numbers are compared on their first 8 characters only,
@@ -182,8 +182,8 @@ Public Class CandidaturasController
                 " join " & BdItem.MCI.GetBdName & ".dbo." & Tables.EscolasAgrupamento & " on " & Tables.Turma & "." & Turma.Columns.Fk_Escola & " = " &
                 EscolasAgrupamento.Columns.Pk_EscolaAgrupamento &
                 " where ((substring(isnull(" & IdentAluno.Columns.OutroDocIdent &
-                ", ''), 1, 8) in (" & Lista1.ToCsv & ")) or (isnull(" & IdentAluno.Columns.OutroDocIdent &
-                ", '') in (" & Lista2.ToCsv & "))) and " & Turma.Columns.AnoLectivo & " = " & GetAnoLetivoCentral() - 1 & "  and " & Matricula.Columns.Fk_SituacaoDaMatricula &
+                ", ''), 1, 8) in (" & ListaCCeBI.ToCsv & ")) or (isnull(" & IdentAluno.Columns.OutroDocIdent &
+                ", '') in (" & ListaOutrosDocumentos.ToCsv & "))) and " & Turma.Columns.AnoLectivo & " = " & GetAnoLetivoCentral() - 1 & "  and " & Matricula.Columns.Fk_SituacaoDaMatricula &
                 " IN (1, 6, 8) order by " & Matricula.Columns.DataMatricula & " desc")
 
 
@@ -209,8 +209,7 @@ Public Class CandidaturasController
             If Splitted.Length >= 2 Then
 
                 If candidatura.NumeroDeIdentificacao.StartsWith("CC") OrElse candidatura.NumeroDeIdentificacao.StartsWith("BI") Then
-                    Dim valor As String = Splitted(1).Substring(0, Math.Min(Splitted(1).Length, 8))
-                    NifSinis = valor
+                    NifSinis = Splitted(1).Substring(0, Math.Min(Splitted(1).Length, 8))
                     ' CC/BI keys are searched in the 8-character column, and other keys in the
                     ' full-value column aliased OutroDocIdentX.
                     rows = Dtb.Select(IdentAluno.Columns.OutroDocIdent & " = '" & NifSinis.Replace("'", "''") & "'")
@@ -235,19 +234,19 @@ Public Class CandidaturasController
 
             ' The process number from last year's record is copied even when the application is
             ' skipped below, so the returned list always shows the local number.
-            Dim Processo2 As Integer = DataRows.Try(rows.First, IdentAluno.Columns.NumeroProcesso)
+            Dim ProcessoAnoAnterior As Integer = DataRows.Try(rows.First, IdentAluno.Columns.NumeroProcesso)
 
-            candidatura.Processo = Processo2
+            candidatura.Processo = ProcessoAnoAnterior
 
             ' Applications already corrected by this system keep their central data apart from the
             ' local process number.
             If candidatura.CorrigidaPeloInovarAlunos Then Continue For
 
-            Dim EscolaComputador As Integer = DataRows.Try(rows.First, EscolasAgrupamento.Columns.CodigoEscolaMISI)
+            Dim EscolaAnoAnterior As Integer = DataRows.Try(rows.First, EscolasAgrupamento.Columns.CodigoEscolaMISI)
             Dim Nivel As Integer = DataRows.Try(rows.First, Matricula.Columns.Fk_Nivel)
             Dim CEI As Boolean = DataRows.Try(Of Boolean)(rows.First, Matricula.Columns.CEI)
             Dim ReduzTurma As Boolean = DataRows.Try(rows.First, Matricula.Columns.ReduzTurma) = 1
-            Dim EscalaoAbanoFamilia As Integer = DataRows.Try(rows.First, Matricula.Columns.EscalaoAbonoFamilia)
+            Dim EscalaoAbonoFamilia As Integer = DataRows.Try(rows.First, Matricula.Columns.EscalaoAbonoFamilia)
             Dim AvaliacaoMatricula As Integer = DataRows.Try(rows.First, AvaliacaoMatriculaTurma.Columns.Fk_AvaliacaoMatricula, 0)
 
             Dim Repetente As Boolean = False
@@ -265,23 +264,23 @@ Public Class CandidaturasController
             ' class, family allowance and repeating status all agree. The empty branches are
             ' deliberate: any difference falls through to the correction below. A zero bracket on
             ' the applicant with a nonzero one last year also counts as a difference.
-            If candidatura.CodigoEscolaAnoAnterior = EscolaComputador AndAlso processo = Processo2 Then
+            If candidatura.CodigoEscolaAnoAnterior = EscolaAnoAnterior AndAlso processo = ProcessoAnoAnterior Then
                 If candidatura.NeeCei <> CEI Then
-                ElseIf candidatura.EscalaoAbonoFamilia = 0 AndAlso EscalaoAbanoFamilia <> 0 Then
+                ElseIf candidatura.EscalaoAbonoFamilia = 0 AndAlso EscalaoAbonoFamilia <> 0 Then
                 ElseIf candidatura.NeeReduzTurma <> ReduzTurma Then
                 ElseIf Repetente = candidatura.Repetente Then
                     Continue For
                 End If
             End If
 
-            candidatura.Processo = Processo2
-            candidatura.CodigoEscolaAnoAnterior = EscolaComputador
+            candidatura.Processo = ProcessoAnoAnterior
+            candidatura.CodigoEscolaAnoAnterior = EscolaAnoAnterior
             candidatura.CodigoAgrupamentoAnoAnterior = GetCodAgrupamento()
             candidatura.Repetente = Repetente
             candidatura.NeeCei = CEI
             candidatura.NeeReduzTurma = ReduzTurma
             ' A zero bracket from last year never overwrites the applicant's bracket.
-            If EscalaoAbanoFamilia <> 0 Then candidatura.EscalaoAbonoFamilia = EscalaoAbanoFamilia
+            If EscalaoAbonoFamilia <> 0 Then candidatura.EscalaoAbonoFamilia = EscalaoAbonoFamilia
 
             EnviaCorrecaoParaACentral(candidatura)
 
@@ -676,7 +675,7 @@ Public Class CandidaturasController
     End Function
 
     Public Shared Sub UpdateAbono(idPortal As String, abono As Integer)
-        Dim url As String = $"{GetUrlCentral()}" & String.Format("/api/candidaturas/UpdateEscalao/{0}/{1}", idPortal, abono)
+        Dim url As String = GetUrlCentral() & String.Format("/api/candidaturas/UpdateEscalao/{0}/{1}", idPortal, abono)
 
         Dim client As New RestClient(url)
         Dim request = New RestRequest(Method.GET)

@@ -137,7 +137,7 @@ Public CLass MLIM
         Dim ind = textoATratar.LastIndexOf(",")
         Dim rtn As String = textoATratar
         If ind > 0 Then
-            rtn = textoATratar.Substring(0, ind).ToString
+            rtn = textoATratar.Substring(0, ind)
         End If
         Return rtn
     End Function

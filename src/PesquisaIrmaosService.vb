@@ -22,8 +22,7 @@ Public Class PesquisaIrmaosService
         names.RemoveAll(Function(x) stopWords.Contains(x.Trim().ToLower()))
         ' Skip with a negative count skips nothing, so a list shorter than two comes back whole,
         ' or empty when every word was a linking word.
-        Dim apelidos = names.Skip(names.Count - 2).Take(2).ToList()
-        Return apelidos
+        Return names.Skip(names.Count - 2).Take(2).ToList()
     End Function
 
     ''' <summary>
@@ -137,29 +136,29 @@ Public Class PesquisaIrmaosService
             End If
         End If
 
-        Dim listPais As New List(Of Irmao)
+        Dim irmaos As New List(Of Irmao)
         For Each dr As DataRow In dtAluno.Rows
             ' The same student can come back from several queries and from both databases. Only
             ' the first row seen for each PK_IdentAluno is kept.
-            If (listPais.Any(Function(x) x.IdAluno = dr.Try("PK_IdentAluno", 0))) Then
+            If (irmaos.Any(Function(x) x.IdAluno = dr.Try("PK_IdentAluno", 0))) Then
                 Continue For
             Else
-                Dim pai As New Irmao()
-                pai.Processo = dr.Try("numeroprocesso", 0)
-                pai.Nome = dr.Try("Nome")
-                pai.IdMatricula = dr.Try("PK_Matricula", 0)
-                pai.IdAluno = dr.Try("PK_IdentAluno", 0)
-                pai.Turma = dr.Try("Turma")
-                pai.Ano = dr.Try("Ano")
-                pai.AnoAbreviado = dr.Try("NomeAbreviadoParaTurma")
-                pai.Pai = dr.Try("pai")
-                pai.Mae = dr.Try("mae")
-                pai.EE = dr.Try("NomeEE")
-                pai.IdAno = dr.Try("FK_Ano", 0)
-                listPais.Add(pai)
+                Dim aluno As New Irmao()
+                aluno.Processo = dr.Try("numeroprocesso", 0)
+                aluno.Nome = dr.Try("Nome")
+                aluno.IdMatricula = dr.Try("PK_Matricula", 0)
+                aluno.IdAluno = dr.Try("PK_IdentAluno", 0)
+                aluno.Turma = dr.Try("Turma")
+                aluno.Ano = dr.Try("Ano")
+                aluno.AnoAbreviado = dr.Try("NomeAbreviadoParaTurma")
+                aluno.Pai = dr.Try("pai")
+                aluno.Mae = dr.Try("mae")
+                aluno.EE = dr.Try("NomeEE")
+                aluno.IdAno = dr.Try("FK_Ano", 0)
+                irmaos.Add(aluno)
             End If
         Next
-        Return listPais
+        Return irmaos
     End Function
 
     ''' <summary>
@@ -167,16 +166,16 @@ Public Class PesquisaIrmaosService
     ''' codEscola. Returns Nothing when the code matches no school or no enrolment matches.
     ''' </summary>
     Public Shared Function GetStudent(processo As Integer, anoLetivo As Integer, codEscola As Integer) As Irmao
-        Dim listScolasAreaAluno As List(Of Integer) = SQL.Q(BdItem.Agrupamento, "select PK_EscolaAgrupamento from D_EscolasAgrupamento where CodigoEscolaMISI = " & codEscola).Distinct("PK_EscolaAgrupamento")
-        If (Not listScolasAreaAluno.Any) Then
+        Dim listEscolasAreaAluno As List(Of Integer) = SQL.Q(BdItem.Agrupamento, "select PK_EscolaAgrupamento from D_EscolasAgrupamento where CodigoEscolaMISI = " & codEscola).Distinct("PK_EscolaAgrupamento")
+        If (Not listEscolasAreaAluno.Any) Then
             Return Nothing
         End If
         Dim sqlPai = "select numeroprocesso, pai, mae, i.Nome, ee.nome NomeEE, PK_Matricula, PK_IdentAluno, FK_Ano, d.Designacao Ano, d.NomeAbreviadoParaTurma, M_Turma.Designacao Turma from M_Matricula " &
                 "join M_Turma on fk_turma = PK_Turma join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.I_IdentAluno i on FK_Aluno = PK_IdentAluno join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_NomeAnoEscolar d on FK_Ano = PK_NomeAnoEscolar left join " &
-                SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_EncarregadoEducacao ee on FK_EncarregadoEducacao = PK_EncarregadoEducacao where AnoLectivo = " & anoLetivo & " and FK_SituacaoDaMatricula in (1, 8, 6, 4) and M_Turma.FK_Escola in (" & String.Join(", ", listScolasAreaAluno) & ")  and numeroprocesso = " & processo
+                SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_EncarregadoEducacao ee on FK_EncarregadoEducacao = PK_EncarregadoEducacao where AnoLectivo = " & anoLetivo & " and FK_SituacaoDaMatricula in (1, 8, 6, 4) and M_Turma.FK_Escola in (" & String.Join(", ", listEscolasAreaAluno) & ")  and numeroprocesso = " & processo
         Dim dtAluno = SQL.Q(BdItem.AreaAluno, sqlPai)
         If (SubSistema.TemProfissional(False)) Then
-            sqlPai = "select numeroprocesso, pai, mae, i.Nome, ee.nome NomeEE, PK_Matricula, PK_IdentAluno, FK_Ano, d.Designacao Ano, d.NomeAbreviadoParaTurma, M_Turma.Designacao Turma  from m_turma  join M_OfertaCurricular on PK_Turma = FK_Turma  join M_OfertaTurno on PK_OfertaCurricular = FK_OfertaCurricular  join M_LinhaMatricula on PK_OfertaTurno = FK_OfertaTurno  join M_Matricula on FK_Matricula = PK_Matricula join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.I_IdentAluno i on FK_Aluno = PK_IdentAluno join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_NomeAnoEscolar d on FK_Ano = PK_NomeAnoEscolar left join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_EncarregadoEducacao ee on EncarregadoEducacao = PK_EncarregadoEducacao where AnoLectivo = " & anoLetivo & " and FK_SituacaoMatricula in (1, 4) and M_Turma.FK_EscolaAgrupamento in (" & String.Join(", ", listScolasAreaAluno) & ")  and numeroprocesso = " & processo
+            sqlPai = "select numeroprocesso, pai, mae, i.Nome, ee.nome NomeEE, PK_Matricula, PK_IdentAluno, FK_Ano, d.Designacao Ano, d.NomeAbreviadoParaTurma, M_Turma.Designacao Turma  from m_turma  join M_OfertaCurricular on PK_Turma = FK_Turma  join M_OfertaTurno on PK_OfertaCurricular = FK_OfertaCurricular  join M_LinhaMatricula on PK_OfertaTurno = FK_OfertaTurno  join M_Matricula on FK_Matricula = PK_Matricula join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.I_IdentAluno i on FK_Aluno = PK_IdentAluno join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_NomeAnoEscolar d on FK_Ano = PK_NomeAnoEscolar left join " & SQL.GetBdName(BdItem.Agrupamento) & ".dbo.D_EncarregadoEducacao ee on EncarregadoEducacao = PK_EncarregadoEducacao where AnoLectivo = " & anoLetivo & " and FK_SituacaoMatricula in (1, 4) and M_Turma.FK_EscolaAgrupamento in (" & String.Join(", ", listEscolasAreaAluno) & ")  and numeroprocesso = " & processo
             dtAluno.Merge(SQL.Q(BdItem.Profissional, sqlPai))
         End If
 
@@ -185,19 +184,19 @@ Public Class PesquisaIrmaosService
         ' Only the first row is used; any further enrolments with the same process number are
         ' ignored.
         Dim dr As DataRow = dtAluno.Rows(0)
-        Dim pai As New Irmao()
-        pai.Processo = dr.Try("numeroprocesso", 0)
-        pai.Nome = dr.Try("Nome")
-        pai.IdMatricula = dr.Try("PK_Matricula", 0)
-        pai.IdAluno = dr.Try("PK_IdentAluno", 0)
-        pai.Turma = dr.Try("Turma")
-        pai.Ano = dr.Try("Ano")
-        pai.AnoAbreviado = dr.Try("NomeAbreviadoParaTurma")
-        pai.Pai = dr.Try("pai")
-        pai.Mae = dr.Try("mae")
-        pai.EE = dr.Try("NomeEE")
-        pai.IdAno = dr.Try("FK_Ano", 0)
-        Return pai
+        Dim aluno As New Irmao()
+        aluno.Processo = dr.Try("numeroprocesso", 0)
+        aluno.Nome = dr.Try("Nome")
+        aluno.IdMatricula = dr.Try("PK_Matricula", 0)
+        aluno.IdAluno = dr.Try("PK_IdentAluno", 0)
+        aluno.Turma = dr.Try("Turma")
+        aluno.Ano = dr.Try("Ano")
+        aluno.AnoAbreviado = dr.Try("NomeAbreviadoParaTurma")
+        aluno.Pai = dr.Try("pai")
+        aluno.Mae = dr.Try("mae")
+        aluno.EE = dr.Try("NomeEE")
+        aluno.IdAno = dr.Try("FK_Ano", 0)
+        Return aluno
     End Function
 
     ''' <summary>
@@ -219,21 +218,21 @@ Public Class PesquisaIrmaosService
         If dtAluno.Rows.Count = 0 Then Return Nothing
 
         Dim dr As DataRow = dtAluno.Rows(0)
-        Dim pai As New Irmao()
-        pai.Processo = dr.Try("numeroprocesso", 0)
-        pai.Nome = dr.Try("Nome")
-        pai.IdMatricula = dr.Try("PK_Matricula", 0)
-        pai.IdAluno = dr.Try("PK_IdentAluno", 0)
-        pai.Turma = dr.Try("Turma")
-        pai.Ano = dr.Try("Ano")
-        pai.AnoAbreviado = dr.Try("NomeAbreviadoParaTurma")
-        pai.Pai = dr.Try("pai")
-        pai.Mae = dr.Try("mae")
-        pai.EE = dr.Try("NomeEE")
+        Dim aluno As New Irmao()
+        aluno.Processo = dr.Try("numeroprocesso", 0)
+        aluno.Nome = dr.Try("Nome")
+        aluno.IdMatricula = dr.Try("PK_Matricula", 0)
+        aluno.IdAluno = dr.Try("PK_IdentAluno", 0)
+        aluno.Turma = dr.Try("Turma")
+        aluno.Ano = dr.Try("Ano")
+        aluno.AnoAbreviado = dr.Try("NomeAbreviadoParaTurma")
+        aluno.Pai = dr.Try("pai")
+        aluno.Mae = dr.Try("mae")
+        aluno.EE = dr.Try("NomeEE")
         ' FK_Ano is not selected here, but Pk_NomeAnoEscolar carries the same value through the
         ' join on FK_Ano.
-        pai.IdAno = dr.Try("Pk_NomeAnoEscolar", 0)
-        Return pai
+        aluno.IdAno = dr.Try("Pk_NomeAnoEscolar", 0)
+        Return aluno
     End Function
 
     ''' <summary>

@@ -35,7 +35,7 @@ Public Class SharedFunctions
         If JaPreencheuDados Then
             Return String.IsNullOrWhiteSpace(UrlCentral)
         Else
-            TryFieldSharedInfo()
+            TryFillSharedInfo()
             Return String.IsNullOrWhiteSpace(UrlCentral)
         End If
     End Function
@@ -44,7 +44,7 @@ Public Class SharedFunctions
         If JaPreencheuDados Then
             Return UrlCentral
         Else
-            TryFieldSharedInfo()
+            TryFillSharedInfo()
             Return UrlCentral
         End If
     End Function
@@ -53,7 +53,7 @@ Public Class SharedFunctions
         If JaPreencheuDados Then
             Return ApiKeyCentral
         Else
-            TryFieldSharedInfo()
+            TryFillSharedInfo()
             Return ApiKeyCentral
         End If
     End Function
@@ -62,7 +62,7 @@ Public Class SharedFunctions
         If JaPreencheuDados Then
             Return CodMunicipio
         Else
-            TryFieldSharedInfo()
+            TryFillSharedInfo()
             Return CodMunicipio
         End If
     End Function
@@ -71,7 +71,7 @@ Public Class SharedFunctions
         If JaPreencheuDados Then
             Return NomeMunicipio
         Else
-            TryFieldSharedInfo()
+            TryFillSharedInfo()
             Return NomeMunicipio
         End If
     End Function
@@ -80,7 +80,7 @@ Public Class SharedFunctions
         If JaPreencheuDados Then
             Return CodAgrupamento
         Else
-            TryFieldSharedInfo()
+            TryFillSharedInfo()
             Return CodAgrupamento
         End If
     End Function
@@ -89,16 +89,16 @@ Public Class SharedFunctions
         If JaPreencheuDados Then
             Return AnoLetivoCentral
         Else
-            TryFieldSharedInfo()
+            TryFillSharedInfo()
             Return AnoLetivoCentral
         End If
     End Function
 
     Public Shared Sub ForceRefresh()
-        TryFieldSharedInfo()
+        TryFillSharedInfo()
     End Sub
 
-    Private Shared Sub TryFieldSharedInfo()
+    Private Shared Sub TryFillSharedInfo()
         ' The flag is cleared first, so if no endpoint is configured every getter calls this again
         ' on each use until one is set.
         JaPreencheuDados = False

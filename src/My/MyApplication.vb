@@ -1,5 +1,5 @@
 Namespace My
-    ' The start: Form1 is the program's main window (the Visual WebGUI application registration is gone).
+    ' Form1 is the program's main window.
     Partial Friend Class MyApplication
         Public Sub New()
             MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
