@@ -58,7 +58,7 @@ Public Class AlunosQueContinuamController
 
             Dim outroID As String = row.Try(DALIDENT.IdentAluno.Columns.OutroDocIdent)
 
-            Dim NCC As String = row.Try(DALIDENT.IdentAluno.Columns.NFiscal)
+            Dim nif As String = row.Try(DALIDENT.IdentAluno.Columns.NFiscal)
 
             Select Case tipoID
                 Case 1, 5 'CC e BI
@@ -71,7 +71,7 @@ Public Class AlunosQueContinuamController
 
             ' The tax number goes into the same list, so an application identified by tax number
             ' also matches.
-            listIdsNumerosIdentificacao.Add(NCC)
+            listIdsNumerosIdentificacao.Add(nif)
 
         Next
 

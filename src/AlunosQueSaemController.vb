@@ -135,14 +135,14 @@ Public Class AlunosQueSaemController
             .ToDictionary(Of Integer, String)(Function(i) i.Pk_EscolaAgrupamento, Function(f) f.NomeEscola)
 
         For Each dr In lDRsAls
-            Dim rand = dr.Try(DALENSINOBASICO.Matricula.Columns.Fk_Aluno, 0)
+            Dim idAluno = dr.Try(DALENSINOBASICO.Matricula.Columns.Fk_Aluno, 0)
 
             Dim idAnoTurma = dr.Try(DALENSINOBASICO.Turma.Columns.Fk_Ano, 0)
             Dim design = dr.Try(DALENSINOBASICO.Turma.Columns.Designacao)
             Dim fkesc = dr.Try(DALENSINOBASICO.Turma.Columns.Fk_Escola, 0)
 
             ' The rows were filtered to ids taken from lIds, so a match is found.
-            Dim ident = lIds.Find(Function(x) x.Pk_IdentAluno = rand)
+            Dim ident = lIds.Find(Function(x) x.Pk_IdentAluno = idAluno)
             ' There is one item per matching row of dtAll. A student matched only by process number
             ' gets the "CI" application with that process.
             lRetorno.Add(New AlunoQueSai With {.processo = ident.NumeroProcesso,

@@ -62,8 +62,7 @@ Public Class CandidaturasInterMunicipaisController
     End Sub
 
     Private Sub CarregaDicionarioAgrupamento(dt As DataTable, ByRef dic As Dictionary(Of Integer, String))
-        For Each row As DataRow In dt.Rows
-            Dim dr As DataRow = row
+        For Each dr As DataRow In dt.Rows
             Dim codigo As Integer = 0
             ' Codes that fail to parse all go to key 0, and each such row replaces the previous
             ' one.
@@ -79,8 +78,7 @@ Public Class CandidaturasInterMunicipaisController
         Dim dt As DataTable
         dt = DALMISI.DB.Select(DALMISI.Concelhos_Misi.Columns.CodConc, DALMISI.Concelhos_Misi.Columns.Concelho).
             From(DALMISI.Concelhos_Misi.Schema).ExecuteDataSet.Tables(0)
-        For Each row As DataRow In dt.Rows
-            Dim dr As DataRow = row
+        For Each dr As DataRow In dt.Rows
             ' Add throws if the same CodConc appears twice.
             Municipios.Add(dr.Try(DALMISI.Concelhos_Misi.Columns.CodConc), dr.Try(DALMISI.Concelhos_Misi.Columns.Concelho))
         Next
@@ -93,14 +91,13 @@ Public Class CandidaturasInterMunicipaisController
         Me.CandidaturasDeFora = New List(Of CandidaturasInterMunicipais)
 
         For Each candidatura In Me.Candidaturas
-            Dim _candidatura = candidatura
             Dim linhasExtraMunicipios = (From linha In candidatura.LinhasCandidatura Where linha.CodigoMunicipio <> CodigoMunicipio).ToList
 
             If linhasExtraMunicipios Is Nothing OrElse linhasExtraMunicipios.Count = 0 Then
                 Continue For
             End If
 
-            ProcessarLinhas(_candidatura, linhasExtraMunicipios)
+            ProcessarLinhas(candidatura, linhasExtraMunicipios)
 
         Next
 

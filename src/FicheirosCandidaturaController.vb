@@ -34,8 +34,7 @@ Public Class FicheirosCandidaturaController
     Public Function Download(ByVal p As PublicacaoColocados, tipo As InovarMais.Core.Shared.DownloadContentType) As Byte()
         If (SharedFunctions.CentralNaoConfigurada()) Then
             ' Returns an empty array, not Nothing, when the Central is not configured.
-            Dim temp_list As New List(Of Byte)
-            Return temp_list.ToArray()
+            Return New Byte() {}
         End If
 
         Dim _client = New RestClient(SharedFunctions.GetUrlCentral())

@@ -82,8 +82,7 @@ Public Class GeradorCandidaturasController
         Next
         ' For example, 3 replies with 2 containing "Sucesso" and 1 error give "Candidaturas
         ' enviadas com sucesso : 2", then the separator and "key - error".
-        Dim mensagemResultado = "Candidaturas enviadas com sucesso : " & numExportados
-        Dim mensagemResultadoError As String = mensagemResultado
+        Dim mensagemResultadoError As String = "Candidaturas enviadas com sucesso : " & numExportados
         Dim sbMsgErro As New StringBuilder
 
         ' The separator block is added only when at least one reply failed.
@@ -211,8 +210,7 @@ Public Class GeradorCandidaturasController
         Dim nomesDeAlunos = candidaturasComMesmoNome.Select(Function(x) x.NomeAluno).Distinct.ToArray()
         Dim candidaturasPotenciaisContinuacao = candidaturasContinuacao.Where(Function(x) (x.NomeAluno.IsIn(nomesDeAlunos))).ToList()
 
-        For Each candidaturaEnviadaException In candidaturasPotenciaisContinuacao
-            Dim candidaturaEnviada = candidaturaEnviadaException
+        For Each candidaturaEnviada In candidaturasPotenciaisContinuacao
             'Procurar candidatura nas candidaturas do sistema
             Dim candidaturaDoSistema As CandidaturaCab = candidaturasComMesmoNome.Find(Function(c) (c.NomeAluno = candidaturaEnviada.NomeAluno))
             If (candidaturaDoSistema Is Nothing) Then
@@ -223,15 +221,14 @@ Public Class GeradorCandidaturasController
             ' Every system line must have a file line with the same group, school, course and
             ' preference order. Extra lines in the file are not checked here.
             For Each linhaDoSistema In candidaturaDoSistema.LinhasCandidatura
-                Dim linhaDoSistemaException = linhaDoSistema
                 Dim linhaDoFicheiro As CandidaturaLinha = candidaturaEnviada.LinhasCandidatura.Find(
-                                            Function(l) (l.CodigoAgrupamento = linhaDoSistemaException.CodigoAgrupamento AndAlso
-                                                            l.CodigoEscola = linhaDoSistemaException.CodigoEscola AndAlso
-                                                            l.CodigoCurso = linhaDoSistemaException.CodigoCurso))
+                                            Function(l) (l.CodigoAgrupamento = linhaDoSistema.CodigoAgrupamento AndAlso
+                                                            l.CodigoEscola = linhaDoSistema.CodigoEscola AndAlso
+                                                            l.CodigoCurso = linhaDoSistema.CodigoCurso))
                 If (linhaDoFicheiro Is Nothing) Then
                     todasLinhasComMesmaOrdemPreferencia = False
                     Exit For
-                ElseIf (linhaDoFicheiro.OrdemPreferencia <> linhaDoSistemaException.OrdemPreferencia OrElse linhaDoFicheiro.CodigoCurso <> linhaDoSistemaException.CodigoCurso) Then
+                ElseIf (linhaDoFicheiro.OrdemPreferencia <> linhaDoSistema.OrdemPreferencia OrElse linhaDoFicheiro.CodigoCurso <> linhaDoSistema.CodigoCurso) Then
                     todasLinhasComMesmaOrdemPreferencia = False
                     Exit For
                 End If
@@ -253,8 +250,7 @@ Public Class GeradorCandidaturasController
     ''' </summary>
     Private Sub ComparaLinhas(ByRef linhasDoFicheiro As List(Of CandidaturaLinha), linhasDoSistema As List(Of CandidaturaLinha), ByRef candidaturasARemover As List(Of String))
         Dim atualizaCabecalho = True
-        For Each linhaDoSistemaException In linhasDoSistema
-            Dim linhaDoSistema = linhaDoSistemaException
+        For Each linhaDoSistema In linhasDoSistema
             Dim linhaDoFicheiro As CandidaturaLinha = linhasDoFicheiro.Find(Function(l) (l.CodigoAgrupamento = linhaDoSistema.CodigoAgrupamento AndAlso l.CodigoEscola = linhaDoSistema.CodigoEscola AndAlso l.CodigoCurso = linhaDoSistema.CodigoCurso))
             ' A missing line blocks removal, but the loop goes on so later lines can still receive
             ' copied data.

@@ -145,7 +145,7 @@ Public Class ImportadorXLSX
             Dim idMatricula = DataRows.Try(dr, "N Processo")
             If String.IsNullOrEmpty(idMatricula) Then Continue For
 
-            Dim reprovacao = DataRows.Try(dr, "Matricula fora de prazo")
+            Dim matriculaForaDePrazo = DataRows.Try(dr, "Matricula fora de prazo")
 
             Dim estadoAtualDaMatricula As String = DataRows.Try(dr, "Estado Atual da Matricula")
             ' Eliminated or annulled applications are deleted on every import before any hash
@@ -271,11 +271,11 @@ Public Class ImportadorXLSX
 
             ' An option whose code is 0 or missing is dropped entirely. Ordem keeps the portal
             ' position, so the lines can have gaps, for example 1 and 3.
-            If EnsinoBasico.Utils.CInteger(codEscola1) > 0 Then
+            If codEscola1 > 0 Then
                 ' Schools are collected before the hash check, so they are sent even for unchanged
                 ' applications. The same school can appear many times.
                 updatedSchools.Add(New CentralCandidaturasService.School() With {.Codigo = codEscola1, .Nome = escola1})
-                lstEscolas.Add(New Escola With {.Ordem = 1, .CodigoEscolaGEPE = EnsinoBasico.Utils.CInteger(codEscola1), .NomeEscola = escola1, .TemIrmaos = (temIrmaos1 = "Sim"), .InfoIrmao = infoIrmao1, .ModalidadeEnsino = modalidadeEnsino1, .TipoCurso = tipoCurso1, .Curso = curso1, .AnoTipoGrau = anoTipoGrau1, .RegimeEnsino = regime1, .DisciplinasOpcao = disciplinasOpcao1, .NivelEnsino = nivelEnsino1, .AceitaOpcoes = (aceitaDisciplinasOferecidas1 = "Sim")})
+                lstEscolas.Add(New Escola With {.Ordem = 1, .CodigoEscolaGEPE = codEscola1, .NomeEscola = escola1, .TemIrmaos = (temIrmaos1 = "Sim"), .InfoIrmao = infoIrmao1, .ModalidadeEnsino = modalidadeEnsino1, .TipoCurso = tipoCurso1, .Curso = curso1, .AnoTipoGrau = anoTipoGrau1, .RegimeEnsino = regime1, .DisciplinasOpcao = disciplinasOpcao1, .NivelEnsino = nivelEnsino1, .AceitaOpcoes = (aceitaDisciplinasOferecidas1 = "Sim")})
 
                 ' Dessa forma, precisa colocar como opcao para poder completar.
                 If (modalidadeEnsino1 = "Cursos Profissionais") Then
@@ -288,9 +288,9 @@ Public Class ImportadorXLSX
                 End If
             End If
 
-            If EnsinoBasico.Utils.CInteger(codEscola2) > 0 Then
+            If codEscola2 > 0 Then
                 updatedSchools.Add(New CentralCandidaturasService.School() With {.Codigo = codEscola2, .Nome = escola2})
-                lstEscolas.Add(New Escola With {.Ordem = 2, .CodigoEscolaGEPE = EnsinoBasico.Utils.CInteger(codEscola2), .NomeEscola = escola2, .TemIrmaos = (temIrmaos2 = "Sim"), .InfoIrmao = infoIrmao2, .ModalidadeEnsino = modalidadeEnsino2, .TipoCurso = tipoCurso2, .Curso = curso2, .AnoTipoGrau = anoTipoGrau2, .RegimeEnsino = regime2, .DisciplinasOpcao = disciplinasOpcao2, .NivelEnsino = nivelEnsino2, .AceitaOpcoes = (aceitaDisciplinasOferecidas2 = "Sim")})
+                lstEscolas.Add(New Escola With {.Ordem = 2, .CodigoEscolaGEPE = codEscola2, .NomeEscola = escola2, .TemIrmaos = (temIrmaos2 = "Sim"), .InfoIrmao = infoIrmao2, .ModalidadeEnsino = modalidadeEnsino2, .TipoCurso = tipoCurso2, .Curso = curso2, .AnoTipoGrau = anoTipoGrau2, .RegimeEnsino = regime2, .DisciplinasOpcao = disciplinasOpcao2, .NivelEnsino = nivelEnsino2, .AceitaOpcoes = (aceitaDisciplinasOferecidas2 = "Sim")})
                 ' Dessa forma, precisa colocar como opcao para poder completar.
                 If (modalidadeEnsino2 = "Cursos Profissionais") Then
                     If anoTipoGrau2 = "1" Then lstEscolas.LastOrDefault.AnoTipoGrau = "10"
@@ -299,9 +299,9 @@ Public Class ImportadorXLSX
                 End If
             End If
 
-            If EnsinoBasico.Utils.CInteger(codEscola3) > 0 Then
+            If codEscola3 > 0 Then
                 updatedSchools.Add(New CentralCandidaturasService.School() With {.Codigo = codEscola3, .Nome = escola3})
-                lstEscolas.Add(New Escola With {.Ordem = 3, .CodigoEscolaGEPE = EnsinoBasico.Utils.CInteger(codEscola3), .NomeEscola = escola3, .TemIrmaos = (temIrmaos3 = "Sim"), .InfoIrmao = infoIrmao3, .ModalidadeEnsino = modalidadeEnsino3, .TipoCurso = tipoCurso3, .Curso = curso3, .AnoTipoGrau = anoTipoGrau3, .RegimeEnsino = regime3, .DisciplinasOpcao = disciplinasOpcao3, .NivelEnsino = nivelEnsino3, .AceitaOpcoes = (aceitaDisciplinasOferecidas3 = "Sim")})
+                lstEscolas.Add(New Escola With {.Ordem = 3, .CodigoEscolaGEPE = codEscola3, .NomeEscola = escola3, .TemIrmaos = (temIrmaos3 = "Sim"), .InfoIrmao = infoIrmao3, .ModalidadeEnsino = modalidadeEnsino3, .TipoCurso = tipoCurso3, .Curso = curso3, .AnoTipoGrau = anoTipoGrau3, .RegimeEnsino = regime3, .DisciplinasOpcao = disciplinasOpcao3, .NivelEnsino = nivelEnsino3, .AceitaOpcoes = (aceitaDisciplinasOferecidas3 = "Sim")})
                 ' Dessa forma, precisa colocar como opcao para poder completar.
                 If (modalidadeEnsino3 = "Cursos Profissionais") Then
                     If anoTipoGrau3 = "1" Then lstEscolas.LastOrDefault.AnoTipoGrau = "10"
@@ -310,9 +310,9 @@ Public Class ImportadorXLSX
                 End If
             End If
 
-            If EnsinoBasico.Utils.CInteger(codEscola4) > 0 Then
+            If codEscola4 > 0 Then
                 updatedSchools.Add(New CentralCandidaturasService.School() With {.Codigo = codEscola4, .Nome = escola4})
-                lstEscolas.Add(New Escola With {.Ordem = 4, .CodigoEscolaGEPE = EnsinoBasico.Utils.CInteger(codEscola4), .NomeEscola = escola4, .TemIrmaos = (temIrmaos4 = "Sim"), .InfoIrmao = infoIrmao4, .ModalidadeEnsino = modalidadeEnsino4, .TipoCurso = tipoCurso4, .Curso = curso4, .AnoTipoGrau = anoTipoGrau4, .RegimeEnsino = regime4, .DisciplinasOpcao = disciplinasOpcao4, .NivelEnsino = nivelEnsino4, .AceitaOpcoes = (aceitaDisciplinasOferecidas4 = "Sim")})
+                lstEscolas.Add(New Escola With {.Ordem = 4, .CodigoEscolaGEPE = codEscola4, .NomeEscola = escola4, .TemIrmaos = (temIrmaos4 = "Sim"), .InfoIrmao = infoIrmao4, .ModalidadeEnsino = modalidadeEnsino4, .TipoCurso = tipoCurso4, .Curso = curso4, .AnoTipoGrau = anoTipoGrau4, .RegimeEnsino = regime4, .DisciplinasOpcao = disciplinasOpcao4, .NivelEnsino = nivelEnsino4, .AceitaOpcoes = (aceitaDisciplinasOferecidas4 = "Sim")})
                 ' Dessa forma, precisa colocar como opcao para poder completar.
                 If (modalidadeEnsino4 = "Cursos Profissionais") Then
                     If anoTipoGrau4 = "1" Then lstEscolas.LastOrDefault.AnoTipoGrau = "10"
@@ -321,9 +321,9 @@ Public Class ImportadorXLSX
                 End If
             End If
 
-            If EnsinoBasico.Utils.CInteger(codEscola5) > 0 Then
+            If codEscola5 > 0 Then
                 updatedSchools.Add(New CentralCandidaturasService.School() With {.Codigo = codEscola5, .Nome = escola5})
-                lstEscolas.Add(New Escola With {.Ordem = 5, .CodigoEscolaGEPE = EnsinoBasico.Utils.CInteger(codEscola5), .NomeEscola = escola5, .TemIrmaos = (temIrmaos5 = "Sim"), .InfoIrmao = infoIrmao5, .ModalidadeEnsino = modalidadeEnsino5, .TipoCurso = tipoCurso5, .Curso = curso5, .AnoTipoGrau = anoTipoGrau5, .RegimeEnsino = regime5, .DisciplinasOpcao = disciplinasOpcao5, .NivelEnsino = nivelEnsino5, .AceitaOpcoes = (aceitaDisciplinasOferecidas5 = "Sim")})
+                lstEscolas.Add(New Escola With {.Ordem = 5, .CodigoEscolaGEPE = codEscola5, .NomeEscola = escola5, .TemIrmaos = (temIrmaos5 = "Sim"), .InfoIrmao = infoIrmao5, .ModalidadeEnsino = modalidadeEnsino5, .TipoCurso = tipoCurso5, .Curso = curso5, .AnoTipoGrau = anoTipoGrau5, .RegimeEnsino = regime5, .DisciplinasOpcao = disciplinasOpcao5, .NivelEnsino = nivelEnsino5, .AceitaOpcoes = (aceitaDisciplinasOferecidas5 = "Sim")})
                 ' Dessa forma, precisa colocar como opcao para poder completar.
                 If (modalidadeEnsino5 = "Cursos Profissionais") Then
                     If anoTipoGrau5 = "1" Then lstEscolas.LastOrDefault.AnoTipoGrau = "10"
@@ -336,7 +336,7 @@ Public Class ImportadorXLSX
             If lstEscolas.Any = False Then Continue For
 
             ''' Nova Versao
-            Dim lValores As List(Of String) = New String() {idMatricula, reprovacao, relacaoEncEduc,
+            Dim lValores As List(Of String) = New String() {idMatricula, matriculaForaDePrazo, relacaoEncEduc,
                                                             nomeEncarregado, moradaEncarregado, codPostalEncarregado,
                                                             localidadeResidenciaEnEduc, moradaTrabalhoEncarregado,
                                                             codPostalTrabalhoEncarregado, localidadeTrabalhoEncEduc, telemovelEncarregado,
@@ -400,7 +400,7 @@ Public Class ImportadorXLSX
 
                 ' Anything other than exactly "Não", including an empty cell, marks the
                 ' application as late.
-                c.CandidaturaTardia = reprovacao <> "Não"
+                c.CandidaturaTardia = matriculaForaDePrazo <> "Não"
 
                 ' The match uses the raw document number, before the type prefix is added, and
                 ' takes the first match.
@@ -462,12 +462,12 @@ Public Class ImportadorXLSX
                 '' Morada EE e do Aluno
 
                 If Not relacaoEncEduc.IsIn("Pai", "Mãe") Then
-                    Dim moradaEEComp, moradaAlocComp As String
+                    Dim moradaEEComp, moradaAlunoComp As String
                     ' Spaces are removed so spacing differences do not affect the comparison.
                     moradaEEComp = c.MoaradaResidenciaEncEduc.Trim.Replace(" ", "")
-                    moradaAlocComp = c.MoaradaAluno.Trim.Replace(" ", "")
+                    moradaAlunoComp = c.MoaradaAluno.Trim.Replace(" ", "")
 
-                    Dim dist As Double = TextSimilarity.LevenshteinDistance(moradaEEComp, moradaAlocComp)
+                    Dim dist As Double = TextSimilarity.LevenshteinDistance(moradaEEComp, moradaAlunoComp)
                     Dim enaresidente As Boolean = dist < 0.75
 
                     c.EncarregadoDelegadoNaoResidente = enaresidente
@@ -519,23 +519,23 @@ Public Class ImportadorXLSX
                     Dim candLinha As CandidaturaLinha = c.LinhasCandidatura.FirstOrDefault(Function(e) e.OrdemPreferencia = opcaoEscola.Ordem)
                     ' Only newly created lines are added at the end of the loop. Existing lines
                     ' from a duplicate row are updated in place.
-                    Dim anoCorrigido As Boolean = False
+                    Dim linhaNova As Boolean = False
                     If candLinha Is Nothing Then
                         candLinha = New CandidaturaLinha
-                        anoCorrigido = True
+                        linhaNova = True
                     End If
 
-                    Dim tipoCursoDéCandidatura As Integer = 0
+                    Dim anoCurricularDaLinha As Integer = 0
                     ' The portal grade maps to AnoCurricular by adding 4. For example "7" (year 7)
                     ' gives 11, and a professional-course "2", rewritten earlier to "11", gives
                     ' 15. Non-numeric text leaves 0.
-                    If Integer.TryParse(opcaoEscola.AnoTipoGrau, tipoCursoDéCandidatura) Then tipoCursoDéCandidatura += 4
+                    If Integer.TryParse(opcaoEscola.AnoTipoGrau, anoCurricularDaLinha) Then anoCurricularDaLinha += 4
 
                     ' Pre-school overrides any numeric grade.
                     Dim eAnoPréEscolar As Boolean = (opcaoEscola.NivelEnsino = "Pré-Escolar")
-                    If eAnoPréEscolar Then tipoCursoDéCandidatura = 1
+                    If eAnoPréEscolar Then anoCurricularDaLinha = 1
 
-                    candLinha.AnoCurricular = tipoCursoDéCandidatura
+                    candLinha.AnoCurricular = anoCurricularDaLinha
 
                     '' Pre-escolar e 1 Ciclo, e. g., 14 vs 1, 10 vs (5. 6, 7, 8)
                     If idAnoAImportar.IsIn(1, 5) Then
@@ -626,7 +626,7 @@ Public Class ImportadorXLSX
                         candLinha.CursoProfissional = tplCurso.Item3
                     End If
 
-                    If anoCorrigido Then
+                    If linhaNova Then
                         c.LinhasCandidatura.Add(candLinha)
                     End If
 
@@ -666,8 +666,8 @@ Public Class ImportadorXLSX
             Dim nomeAlvo As String = nomeCurso.ToLower()
             Dim nomeAlvoByField As String() = nomeAlvo.Split(New Char() {" "c})
             For Each c In curso
-                Dim nomeEscola As String = c.Item2.Replace("Ensino Secundário, ", "").ToLower()
-                Dim la As String() = nomeEscola.Split(New Char() {" "c})
+                Dim nomeCursoDaLista As String = c.Item2.Replace("Ensino Secundário, ", "").ToLower()
+                Dim la As String() = nomeCursoDaLista.Split(New Char() {" "c})
                 ' For example "Ciências e Tecnologias" matches "Ensino Secundário, Ciências e
                 ' Tecnologias", because both give three words.
                 If la.Length = nomeAlvoByField.Length Then
@@ -818,21 +818,21 @@ Public Class ImportadorXLSX
             ' A nonzero pkAluno counts as True here.
             If dadosMatricula.pkAluno Then
 
-                Dim cands2012 = availableMatriculasDoAnoAnterior.Select(Matricula.Columns.Fk_Aluno & " = " & dadosMatricula.pkAluno.ToString)
+                Dim matriculasDoAluno = availableMatriculasDoAnoAnterior.Select(Matricula.Columns.Fk_Aluno & " = " & dadosMatricula.pkAluno.ToString)
 
-                If cands2012.Length > 0 Then
+                If matriculasDoAluno.Length > 0 Then
 
                     ' When the student has several enrolments in that year, only the first row is
                     ' read.
-                    Dim pkAvMatTurm = DataRows.Try(cands2012.First, AvaliacaoMatriculaTurma.Columns.Fk_AvaliacaoMatricula, 0)
-                    Dim pkNivel = DataRows.Try(cands2012.First, Matricula.Columns.Fk_Nivel, 0)
+                    Dim pkAvMatTurm = DataRows.Try(matriculasDoAluno.First, AvaliacaoMatriculaTurma.Columns.Fk_AvaliacaoMatricula, 0)
+                    Dim pkNivel = DataRows.Try(matriculasDoAluno.First, Matricula.Columns.Fk_Nivel, 0)
 
                     Dim foiReprovado = False
 
                     ' Fk_Nivel 9 to 13 is judged by the transition text, and 14 to 16 by the
                     ' evaluation key. Any other level is never marked as failed.
                     If pkNivel.IsBetween(9, 13) Then
-                        foiReprovado = Not DataRows.Try(cands2012.First, Matricula.Columns.TransitaExtenso).ToUpper.IsIn("TRANSITA", "APROVADO", "PROGRIDE")
+                        foiReprovado = Not DataRows.Try(matriculasDoAluno.First, Matricula.Columns.TransitaExtenso).ToUpper.IsIn("TRANSITA", "APROVADO", "PROGRIDE")
                     End If
 
 
@@ -843,12 +843,12 @@ Public Class ImportadorXLSX
                     dadosMatricula.reprovado = foiReprovado
 
                     dadosMatricula.matriculadoAnoAnterior = True
-                    dadosMatricula.abonoFamilia = DataRows.Try(cands2012.FirstOrDefault, Matricula.Columns.EscalaoAbonoFamilia, 0)
+                    dadosMatricula.abonoFamilia = DataRows.Try(matriculasDoAluno.FirstOrDefault, Matricula.Columns.EscalaoAbonoFamilia, 0)
 
                     ' When the escalão is 0, the ASE letter is used instead, A for 1 and B for 2,
                     ' ignoring case.
                     If dadosMatricula.abonoFamilia = 0 Then
-                        Dim oAse As String = DataRows.Try(cands2012.FirstOrDefault, Matricula.Columns.EscalaoAse)
+                        Dim oAse As String = DataRows.Try(matriculasDoAluno.FirstOrDefault, Matricula.Columns.EscalaoAse)
 
                         If oAse.ToUpper.EndsWith("A") Then dadosMatricula.abonoFamilia = 1
                         If oAse.ToUpper.EndsWith("B") Then dadosMatricula.abonoFamilia = 2
@@ -856,7 +856,7 @@ Public Class ImportadorXLSX
 
                     dadosMatricula.processo = dadosAluno.Processo
 
-                    Dim pkEscola = DataRows.Try(cands2012.FirstOrDefault, Turma.Columns.Fk_Escola, 0)
+                    Dim pkEscola = DataRows.Try(matriculasDoAluno.FirstOrDefault, Turma.Columns.Fk_Escola, 0)
                     Dim escolaAnterior = lEscolasDeAgrupamentos.FirstOrDefault(Function(x) x.Pk_EscolaAgrupamento = pkEscola)
 
                     Dim escolaMisiAnterior = escolasPublicas.Find(Function(x) x.Cod_Escola.ToString = escolaAnterior.CodigoEscolaMISI)
