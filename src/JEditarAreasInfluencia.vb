@@ -66,13 +66,13 @@ Public Class JEditarAreasInfluencia
                 dg.LastRow.ReadOnly = True
                 dg.LastRow.DefaultCellStyle.BackColor = Color.FromArgb(255, 255, 204)
             Else
-                removeLink(dg.LastRow.Cells(colEEE.Index))
-                removeLink(dg.LastRow.Cells(colREE.Index))
-                removeLink(dg.LastRow.Cells(colRA.Index))
+                aplicaEstiloLink(dg.LastRow.Cells(colEEE.Index))
+                aplicaEstiloLink(dg.LastRow.Cells(colREE.Index))
+                aplicaEstiloLink(dg.LastRow.Cells(colRA.Index))
             End If
         Next
     End Sub
-    Private Sub removeLink(cell As DataGridViewCell)
+    Private Sub aplicaEstiloLink(cell As DataGridViewCell)
         ' This conversion holds because all three address columns are DataGridViewTextBoxColumn.
         Dim c2 As DataGridViewTextBoxCell = cell
         c2.Style.Font = New Font("Microsoft Sans Serif", 8.25, FontStyle.Underline, GraphicsUnit.Point, 0)
@@ -123,8 +123,7 @@ Public Class JEditarAreasInfluencia
         Else
             ' A postal code that is not valid in the municipality does not block marking. Marking
             ' only goes ahead if staff confirm.
-            Dim validacp As Boolean = CentralCandidaturasService.CodigoPostalValidoNoMunicipio(oCandidatura.CodigoPostalTrabalhoEncEduc)
-            If validacp Then
+            If CentralCandidaturasService.CodigoPostalValidoNoMunicipio(oCandidatura.CodigoPostalTrabalhoEncEduc) Then
                 TentaMarcarAreaInfluenciaResidenciaTrabalhoEE()
             Else
                 MyMsg.YN("O código postal '" & oCandidatura.CodigoPostalTrabalhoEncEduc & "' não foi detetado como um código postal válido dentro do município." & vbNewLine &
@@ -178,8 +177,7 @@ Public Class JEditarAreasInfluencia
             MyMsg.PrintYN("Deseja remover a reclamação?",
                            Sub() RemoveAreaInfluenciaEReclamacaoResidenciaMoradaEE(), Nothing)
         Else
-            Dim validacp As Boolean = CentralCandidaturasService.CodigoPostalValidoNoMunicipio(oCandidatura.CodigoPostalResidenciaEncEduc)
-            If validacp Then
+            If CentralCandidaturasService.CodigoPostalValidoNoMunicipio(oCandidatura.CodigoPostalResidenciaEncEduc) Then
                 TentaMarcarAreaInfluenciaResidenciaMoradaEE()
             Else
                 MyMsg.YN("O código postal '" & oCandidatura.CodigoPostalResidenciaEncEduc & "' não foi detetado como um código postal válido dentro do município." & vbNewLine &
@@ -228,8 +226,7 @@ Public Class JEditarAreasInfluencia
             MyMsg.PrintYN("Deseja remover a reclamação?",
                            Sub() RemoveAreaInfluenciaEReclamacaoResidenciaMoradaAluno(), Nothing)
         Else
-            Dim validacp As Boolean = CentralCandidaturasService.CodigoPostalValidoNoMunicipio(oCandidatura.CodigoPostalAluno)
-            If validacp Then
+            If CentralCandidaturasService.CodigoPostalValidoNoMunicipio(oCandidatura.CodigoPostalAluno) Then
                 TentaMarcarAreaInfluenciaResidenciaAluno()
             Else
                 MyMsg.YN("O código postal '" & oCandidatura.CodigoPostalAluno & "' não foi detetado como um código postal válido dentro do município." & vbNewLine &

@@ -9,14 +9,14 @@ Partial Public Class JMunicipiosFichaDeCandidatura
     Inherits InovarMais.Core.Web.FormBase
 
     ''' <summary>
-    ''' Shows the conditional button only when the rows fall short of the municipality's expected
+    ''' Shows the conditional button only when the rows differ from the municipality's expected
     ''' count, there is no non-vocational first preference, the session's agrupamento is selected,
     ''' and the age on 15 September is 5 but differs on 1 January, e.g. a child born in November.
     ''' </summary>
     Private Sub GereCondicional()
         Dim idadeReferenciaCondicional = 5
-        Dim idade = (New GLOBAL_.UtilService).CalculaIdade(candidatura.DataNascimento, New Date(CInt(SharedFunctions.GetAnoLetivoCentral), 9, 15)) 'idade em 15 de setembro
-        Dim idadeReferencia = (New GLOBAL_.UtilService).CalculaIdade(candidatura.DataNascimento, New Date(CInt(SharedFunctions.GetAnoLetivoCentral + 1), 1, 1)) 'idade em janeiro
+        Dim idade = (New GLOBAL_.UtilService).CalculaIdade(candidatura.DataNascimento, New Date(SharedFunctions.GetAnoLetivoCentral, 9, 15)) 'idade em 15 de setembro
+        Dim idadeReferencia = (New GLOBAL_.UtilService).CalculaIdade(candidatura.DataNascimento, New Date(SharedFunctions.GetAnoLetivoCentral + 1, 1, 1)) 'idade em janeiro
         ' Municipality 1115 expects six rows, others five; only an exact match hides the button.
         Dim jaTemTodosAnosCurrNoSisoEEAR = candidatura.LinhasCandidatura.Count = If(SharedFunctions.GetCodMunicipio = 1115, 6, 5)
         Dim jaTem1aPref = candidatura.LinhasCandidatura.Any(Function(x) x.OrdemPreferencia = 1 AndAlso Not x.CursoProfissional)
@@ -81,12 +81,12 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         Dim cursoAtual As Integer = btCondicionalSecundario.Tag
         ' The first row of the session's agrupamento is the template; course, disciplines and
         ' order are overwritten below.
-        Dim linha_4 = candidatura.LinhasCandidatura.FirstOrDefault(Function(x) x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento).DeepClone
-        linha_4.CodigoCurso = cursoAtual
-        linha_4.DisciplinasDesejadas = New List(Of String)
+        Dim novaLinha = candidatura.LinhasCandidatura.FirstOrDefault(Function(x) x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento).DeepClone
+        novaLinha.CodigoCurso = cursoAtual
+        novaLinha.DisciplinasDesejadas = New List(Of String)
         ' Lowest priority: highest existing order plus one, e.g. orders 1 to 3 give 4.
-        linha_4.OrdemPreferencia = candidatura.LinhasCandidatura.Max(Function(x) x.OrdemPreferencia) + 1
-        candidatura.LinhasCandidatura.Add(linha_4)
+        novaLinha.OrdemPreferencia = candidatura.LinhasCandidatura.Max(Function(x) x.OrdemPreferencia) + 1
+        candidatura.LinhasCandidatura.Add(novaLinha)
         CentralCandidaturasService.EnviaCandidaturas(SharedFunctions.GetCodMunicipio, SharedFunctions.GetAnoLetivoCentral, SharedFunctions.GetCodAgrupamento, candidatura, "/api/candidaturas/NovaCandidatura", SessionHelper.Username)
         ' Reread from the controller after sending so the form shows the stored application.
         candidatura = New CandidaturasController().getCandidaturaByID(candidatura.Id)

@@ -9,8 +9,8 @@ Partial Class JMunicipiosFichaDeCandidatura
     Inherits InovarMais.Core.Web.FormBase
 
     ''' <summary>
-    ''' EditaCamposExtra starts False and only the first matching branch can raise it. The controls
-    ''' are then enabled from that single flag.
+    ''' EditaCamposExtra starts False and is raised by the first matching branch or, after them, by
+    ''' DestrancaFormParaEscolaAnoAnterior. The controls are then enabled from that single flag.
     ''' </summary>
     Private Sub TrancarFormPorImportacao()
 
@@ -83,11 +83,9 @@ Partial Class JMunicipiosFichaDeCandidatura
                 control.Enabled = False
             Next
 
-            Dim cod As Integer = GetCodAgrupamento()
-
             ' With editing off, only this agrupamento code gets the previous-school combos back
             ' after the group boxes were disabled.
-            If cod = 1105158 Then
+            If GetCodAgrupamento() = 1105158 Then
                 Me.cmbAgrupamento.Enabled = True
                 Me.cmbEscola.Enabled = True
             End If
@@ -121,9 +119,9 @@ Partial Class JMunicipiosFichaDeCandidatura
                 escola.ShowDialog()
             Else
                 If Not ListaAgrupamentos.Contains(linha.CodigoAgrupamento) Then
-                    Dim i = New JSinalizarNaoColocado
-                    i.Populate(AddressOf AtualizaDados, linha)
-                    i.ShowDialog()
+                    Dim frmNaoColocado = New JSinalizarNaoColocado
+                    frmNaoColocado.Populate(AddressOf AtualizaDados, linha)
+                    frmNaoColocado.ShowDialog()
                 End If
 
             End If
@@ -411,7 +409,8 @@ Partial Class JMunicipiosFichaDeCandidatura
     End Sub
 
     Private Sub OpenFileDialog1_FileOk(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles OpenFileDialog1.FileOk
-        ' Only the first posted file is read. It is kept in memory until the next save.
+        ' Only the first posted file is read. It is kept in memory, and sent again with each save,
+        ' until another file is picked.
         Dim f As Gizmox.WebGUI.Common.Resources.HttpPostedFileHandle = OpenFileDialog1.Files.Item(0)
 
         Using fs = New System.IO.FileStream(f.FileName, IO.FileMode.Open)

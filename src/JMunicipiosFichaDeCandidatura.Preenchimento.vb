@@ -28,14 +28,14 @@ Partial Public Class JMunicipiosFichaDeCandidatura
 
         Utilizador = SessionHelper.Username
 
-        Dim anoInicioString = SharedFunctions.GetAnoLetivoCentral()
+        Dim anoLetivoCentral = SharedFunctions.GetAnoLetivoCentral()
         ' The title shows the year before the central year. For example, a value of 2024 gives
         ' "2023/2024" in the labels and "FICHA DE CANDIDATURA PARA 2024/2025" as the form title.
-        Dim anoLectivoNomeAnterior = (anoInicioString - 1).ToString & "/" & anoInicioString.ToString
+        Dim anoLectivoNomeAnterior = (anoLetivoCentral - 1).ToString & "/" & anoLetivoCentral.ToString
         'Actualizar titulos
         Label8.Text = "Agrupamento em " & anoLectivoNomeAnterior
         Label9.Text = "Escola em " & anoLectivoNomeAnterior
-        Me.Text = "FICHA DE CANDIDATURA PARA " & anoInicioString.ToString & "/" & (anoInicioString + 1).ToString
+        Me.Text = "FICHA DE CANDIDATURA PARA " & anoLetivoCentral.ToString & "/" & (anoLetivoCentral + 1).ToString
 
         dirtyWarning.SetControlsToHandlerWhenDirty(GroupBox3)
         ' Toggling the validated box does not mark the form as dirty.
@@ -104,43 +104,43 @@ Partial Public Class JMunicipiosFichaDeCandidatura
 
         Dim AnosCurriculares = CentralCandidaturasService.AnosCurriculares()
 
-        For Each mu As CandidaturaLinha In (From e In candidatura.LinhasCandidatura Order By e.OrdemPreferencia)
+        For Each linha As CandidaturaLinha In (From e In candidatura.LinhasCandidatura Order By e.OrdemPreferencia)
             ' Each line's TipoEnsino is expected to match an entry in AnosCurriculares, whose
             ' Item2 is shown before the course name.
-            Dim AnosCurricularesConverted = AnosCurriculares.FirstOrDefault(Function(ap) mu.TipoEnsino = ap.Item1)
+            Dim AnosCurricularesConverted = AnosCurriculares.FirstOrDefault(Function(ap) linha.TipoEnsino = ap.Item1)
 
 
             ' Values must follow the grid's column order.
-            dgEscolas.Rows.Add(mu.OrdemPreferencia,
-                               UiExtensions.ReduzNomeEscolaMunicipio(mu.NomeEscola, SharedFunctions.GetNomeMunicipio()),
-                                       AnosCurricularesConverted.Item2 & " / " & UiExtensions.ReduzNomeCursoMunicipio(mu.NomeCurso),
-                                       mu.Disciplinas,
-                                        BoolToPT(mu.FrequentouIpssDaArea),
-                                        GetStatusIrmaos(mu),
-                                        BoolToPT(mu.SitInfluenciaMoradaResidenciaEncEduc = 1),
-                                        BoolToPT(mu.SitInfluenciaMoradaTrabalhoEncEduc = 1),
-                                        BoolToPT(mu.SitInfluenciaMoradaAluno = 1),
-                                        BoolToPT(mu.ColocadaPorForcaMaior))
+            dgEscolas.Rows.Add(linha.OrdemPreferencia,
+                               UiExtensions.ReduzNomeEscolaMunicipio(linha.NomeEscola, SharedFunctions.GetNomeMunicipio()),
+                                       AnosCurricularesConverted.Item2 & " / " & UiExtensions.ReduzNomeCursoMunicipio(linha.NomeCurso),
+                                       linha.Disciplinas,
+                                        BoolToPT(linha.FrequentouIpssDaArea),
+                                        GetStatusIrmaos(linha),
+                                        BoolToPT(linha.SitInfluenciaMoradaResidenciaEncEduc = 1),
+                                        BoolToPT(linha.SitInfluenciaMoradaTrabalhoEncEduc = 1),
+                                        BoolToPT(linha.SitInfluenciaMoradaAluno = 1),
+                                        BoolToPT(linha.ColocadaPorForcaMaior))
 
 
             ' Only rows of this agrupamento, or of one outside ListaAgrupamentos, get the help
             ' icon and carry their CandidaturaLinha in Tag. Other rows have no Tag.
-            If mu.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento() OrElse Not SharedFunctions.ListaAgrupamentos.Contains(mu.CodigoAgrupamento) Then
+            If linha.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento() OrElse Not SharedFunctions.ListaAgrupamentos.Contains(linha.CodigoAgrupamento) Then
                 dgEscolas.LastRow().Cells(dgtImagem.Index).Value = MyResources.GetIcon(MyResourcesIcons.help)
-                dgEscolas.LastRow().Tag = mu
+                dgEscolas.LastRow().Tag = linha
             End If
 
-            If (mu.CodigoAgrupamento <> SharedFunctions.GetCodAgrupamento()) Then
+            If (linha.CodigoAgrupamento <> SharedFunctions.GetCodAgrupamento()) Then
                 dgEscolas.LastRow().DefaultCellStyle.BackColor = Color.FromArgb(241, 241, 241)
             End If
 
             ' Runs after the grey shading, so the pink of an invalidated line replaces it.
-            If mu.InvalidadaPorForcaMaior Then
-                dgEscolas.LastRow.ToolTipText(mu.JustificacaoForcaMaior)
+            If linha.InvalidadaPorForcaMaior Then
+                dgEscolas.LastRow.ToolTipText(linha.JustificacaoForcaMaior)
                 dgEscolas.LastRow().DefaultCellStyle.BackColor = Color.LightPink
             End If
 
-            If mu.ColocadaPorForcaMaior Then
+            If linha.ColocadaPorForcaMaior Then
                 dgEscolas.LastRow().Cells(dgtPS.Index).ToolTipText = "Candidato pré-selecionado para esta oferta"
             End If
 
@@ -226,7 +226,7 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         If Not String.IsNullOrEmpty(candidatura.IdMatriculaDoPortal) Then
             lblIDMatricula.Visible = True
             txtIDMatricula.Visible = True
-            txtIDMatricula.Text = candidatura.IdMatriculaDoPortal.ToString
+            txtIDMatricula.Text = candidatura.IdMatriculaDoPortal
         End If
 
         txtDocIndAluno.Text = candidatura.NumeroDeIdentificacao
@@ -253,10 +253,8 @@ Partial Public Class JMunicipiosFichaDeCandidatura
         ' The first line in preference order whose agrupamento is central names who may edit the
         ' data.
         Dim linha As CandidaturaLinha = (From Lin In candidatura.LinhasCandidatura Order By Lin.OrdemPreferencia Where UiExtensions.EscolaCentral(Lin.CodigoAgrupamento)).FirstOrDefault()
-        Dim NomeAgr As String
         If linha IsNot Nothing Then
-            NomeAgr = CentralCandidaturasService.DaNomeAgrupamentoOuEscola(linha.CodigoAgrupamento)
-            GroupBox3.Text = "Dados da candidatura (editável por " + NomeAgr + ")"
+            GroupBox3.Text = "Dados da candidatura (editável por " + CentralCandidaturasService.DaNomeAgrupamentoOuEscola(linha.CodigoAgrupamento) + ")"
         Else
             GroupBox3.Text = "Dados da candidatura"
         End If

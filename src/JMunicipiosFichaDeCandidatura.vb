@@ -61,8 +61,8 @@ Partial Public Class JMunicipiosFichaDeCandidatura
     ''' </summary>
     Public Event AtualizaCandidatura As AtualizaCandidaturaEventHandler
     ''' <summary>
-    ''' Public so the opening screen can switch editing on. It defaults to False, so the form is
-    ''' read-only unless the caller sets it.
+    ''' Public so the opening screen can switch editing on. It defaults to False, and Load
+    ''' recomputes it for an application with lines, so the caller's value counts only without them.
     ''' </summary>
     Public CentralPermiteEdicao As Boolean = False
     ''' <summary>

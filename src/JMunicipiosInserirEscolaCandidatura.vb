@@ -201,12 +201,11 @@ Public Class JMunicipiosInserirEscolaCandidatura
 
             End If
 
-            Dim valor = chk.Tag
-            texto += valor.ToString
+            texto += chk.Tag.ToString
 
         Next
 
-        Dim _candidata As New DadosDaLinhaDaCandidatura With
+        Dim dadosLinha As New DadosDaLinhaDaCandidatura With
             {
                 .Fk_CandidaturasCab = candidatura.Fk_CandidaturaCab,
                 .AnoCurricular = candidatura.AnoCurricular,
@@ -230,7 +229,7 @@ Public Class JMunicipiosInserirEscolaCandidatura
 
         ' The local line is updated before the send, so listeners of AtualizaDados see these
         ' values whatever the service answers.
-        candidatura.TemIrmaosNaEscola = _candidata.TemIrmaoNaEscola
+        candidatura.TemIrmaosNaEscola = dadosLinha.TemIrmaoNaEscola
         candidatura.AnosFreqIrmaos = texto
         candidatura.NomesIrmaos = txtNomeIrmao.Text
         candidatura.FrequentouIpssDaArea = ckbIPSS.Checked
@@ -247,7 +246,7 @@ Public Class JMunicipiosInserirEscolaCandidatura
             CentralCandidaturasService.EnviaCandidaturas(candidatura.CodigoMunicipio,
                                                          candidatura.AnoLetivo,
                                                          GetCodAgrupamento(),
-                                                         _candidata,
+                                                         dadosLinha,
                                                          "/api/candidaturas/AtualizaDadosDaLinhaDaCandidatura",
                                                          "").Mensagem
         FinalizaTarefa()
