@@ -175,7 +175,7 @@ Public Class JAddCandidatura
         Next
     End Sub
 
-    Private Sub JMunicipiosFichaDeCandidatura_FormClosing(sender As Object, e As Gizmox.WebGUI.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub JAddCandidatura_FormClosing(sender As Object, e As Gizmox.WebGUI.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' While there are unsaved edits, the close is cancelled and the user is asked. Only Fecha
         ' completes the close.
         If dirtyWarning.IsInEditMode Then

@@ -11,7 +11,7 @@ Imports EnsinoBasico
 
 Public Class JCandidaturasMudancaCurso
 
-    Private candidatura As CandidaturasMudancaCursoController
+    Private controller As CandidaturasMudancaCursoController
     Private Property nrsID As List(Of String)
 
     Public Sub PopulateForm(_nrsID As List(Of String))
@@ -31,18 +31,18 @@ Public Class JCandidaturasMudancaCurso
         If processo = 0 Then MyMsg.W("Número de processo inválido") : Exit Sub
 
         ' Each search builds a fresh controller, replacing any student loaded before.
-        candidatura = New CandidaturasMudancaCursoController()
-        Dim r = candidatura.LoadProcesso(processo, SessionHelper.AnoLetivo, SharedFunctions.GetCodMunicipio, SessionHelper.Username)
+        controller = New CandidaturasMudancaCursoController()
+        Dim r = controller.LoadProcesso(processo, SessionHelper.AnoLetivo, SharedFunctions.GetCodMunicipio, SessionHelper.Username)
         If Not r.Sucesso Then
             MyMsg.W(r.Mensagem)
             Exit Sub
         End If
 
-        txtNome.Text = candidatura.Candidatura.NomeAluno
-        txtNrID.Text = candidatura.Candidatura.NumeroDeIdentificacao
+        txtNome.Text = controller.Candidatura.NomeAluno
+        txtNrID.Text = controller.Candidatura.NumeroDeIdentificacao
         Dim lCursos = CentralCandidaturasService.CursosPorAno(AnoEnsinoLetivo.Secundario)
         ' The student's current course is removed so it cannot be picked as the new one.
-        lCursos.RemoveAll(Function(x) x.Item1 = candidatura.CodigoInternoCurso)
+        lCursos.RemoveAll(Function(x) x.Item1 = controller.CodigoInternoCurso)
         ' Placeholder with value 0 at index 0; the selection handler ignores index 0.
         lCursos.Insert(0, Tuple.Create(Of Integer, String)(0, "<Escolher o curso>"))
         cmbcurso.DisplayMember = "Item2"
@@ -63,13 +63,13 @@ Public Class JCandidaturasMudancaCurso
     End Sub
 
     Private Sub btnGuardar_Click(sender As Object, e As EventArgs) Handles btnGuardar.Click
-        If candidatura Is Nothing Then
+        If controller Is Nothing Then
             MyMsg.W("Número de processo em falta")
             Exit Sub
         End If
 
         ' The list comes from PopulateForm, which must run before sending.
-        If nrsID.Contains(candidatura.Candidatura.NumeroDeIdentificacao) Then
+        If nrsID.Contains(controller.Candidatura.NumeroDeIdentificacao) Then
             MyMsg.W("Já existe uma candidatura com este número de identificação")
             Exit Sub
         End If
@@ -86,7 +86,7 @@ Public Class JCandidaturasMudancaCurso
         ' The "<Escola>" row and an empty selection both leave 0 here.
         Integer.TryParse(CStr(cmbEscolas.SelectedValue), idEscolaDestino)
 
-        Dim res = candidatura.AtribuirCursoEEnviar(CInt(idCurso), designacaoCurso, disciplinas, idEscolaDestino)
+        Dim res = controller.AtribuirCursoEEnviar(CInt(idCurso), designacaoCurso, disciplinas, idEscolaDestino)
         If res.Sucesso Then
             Using f As New JErrosProgressBar
                 f.SetTitulo("RESULTADO DO ENVIO")
@@ -95,7 +95,7 @@ Public Class JCandidaturasMudancaCurso
                 f.ShowDialog()
             End Using
             ' Clearing the controller forces a new search before another send.
-            candidatura = Nothing
+            controller = Nothing
             txtNome.Text = ""
             txtProcesso.Text = ""
             dg.Rows.Clear()

@@ -53,10 +53,8 @@ Public Class MenuAlunosQueContinuam
     Private Sub GetCandidaturasAndFill()
         lCandidaturas = New List(Of DGRowObject)()
         EnsinoBasico.UiExtensions.SetBtConfigTemplate(dgtEditar)
-        Dim lCandidaturasList As List(Of CandidaturaCab)
-        lCandidaturasList = controller.GetAlunos(_idAno)
 
-        For Each candidatura In lCandidaturasList
+        For Each candidatura In controller.GetAlunos(_idAno)
 
             If candidatura.LinhasCandidatura IsNot Nothing Then
 
@@ -66,17 +64,17 @@ Public Class MenuAlunosQueContinuam
                     Function(l)
                         Return l.OrdemPreferencia = 1 AndAlso l.CodigoEscola > 0
                     End Function) Then
-                    Dim jt = candidatura.LinhasCandidatura.First(
+                    Dim lPrim = candidatura.LinhasCandidatura.First(
                         Function(l)
                             Return l.OrdemPreferencia = 1 AndAlso l.CodigoEscola > 0
                         End Function)
 
-                    If jt.CodigoEscola >= 0 Then
-                        If jt.AnoCurricular > 0 Then
+                    If lPrim.CodigoEscola >= 0 Then
+                        If lPrim.AnoCurricular > 0 Then
                             Dim ano =
                             CentralCandidaturasService.AnosCurriculares().
-                                FirstOrDefault(Function(x) x.Item1 = jt.AnoCurricular)
-                            If ano IsNot Nothing Then jt.AnoDescricao = ano.Item2
+                                FirstOrDefault(Function(x) x.Item1 = lPrim.AnoCurricular)
+                            If ano IsNot Nothing Then lPrim.AnoDescricao = ano.Item2
                         End If
 
                         Dim processo = ""
@@ -84,11 +82,11 @@ Public Class MenuAlunosQueContinuam
                             ' A process number of 0 is shown as empty, and the process number is
                             ' always blank when ProcessoOculto is true.
                             processo = If(candidatura.Processo <> 0,
-                                      CInt(candidatura.Processo).ToString(),
+                                      candidatura.Processo.ToString(),
                                       "")
                         End If
 
-                        Dim dgr As New DGRowObject With {.NomeAluno = candidatura.NomeAluno, .Processo = processo, .NumeroIdentificacao = candidatura.NumeroDeIdentificacao, .NomeEscola = jt.NomeEscola, .NomeCurso = jt.NomeCurso, .AnoDescricao = jt.AnoDescricao, .Disciplinas = jt.Disciplinas(), .ImportadaDoPortal = candidatura.ImportadaDoPortal, .OriginalObject = candidatura}
+                        Dim dgr As New DGRowObject With {.NomeAluno = candidatura.NomeAluno, .Processo = processo, .NumeroIdentificacao = candidatura.NumeroDeIdentificacao, .NomeEscola = lPrim.NomeEscola, .NomeCurso = lPrim.NomeCurso, .AnoDescricao = lPrim.AnoDescricao, .Disciplinas = lPrim.Disciplinas(), .ImportadaDoPortal = candidatura.ImportadaDoPortal, .OriginalObject = candidatura}
                         lCandidaturas.Add(dgr)
                     End If
 
@@ -241,13 +239,13 @@ Public Class MenuAlunosQueContinuam
                     frm.ShowDialog()
                 End Using
             Else
-                Dim temp As New JExclusaoDaSeriacao
-                temp.Populate(rowObj.OriginalObject, centralPermiteEdicao)
-                AddHandler temp.AtualizaInformacao, AddressOf AtualizaExclusao
-                AddHandler temp.AtualizaCandidatura, AddressOf AtualizaCandidatura
-                AddHandler temp.RemoveCandidaturaAluno, AddressOf RemoveCandidatura
+                Dim frmExclusao As New JExclusaoDaSeriacao
+                frmExclusao.Populate(rowObj.OriginalObject, centralPermiteEdicao)
+                AddHandler frmExclusao.AtualizaInformacao, AddressOf AtualizaExclusao
+                AddHandler frmExclusao.AtualizaCandidatura, AddressOf AtualizaCandidatura
+                AddHandler frmExclusao.RemoveCandidaturaAluno, AddressOf RemoveCandidatura
 
-                temp.ShowDialog()
+                frmExclusao.ShowDialog()
             End If
 
         End If
@@ -263,23 +261,23 @@ Public Class MenuAlunosQueContinuam
     Private Sub AtualizaCandidatura(_candidatura As CandidaturaCab)
         ' Entries with the same identification number that share any curricular year with the
         ' updated application are replaced by a single rebuilt entry.
-        Dim targetProc = _candidatura.LinhasCandidatura.Select(Function(x) x.AnoCurricular).ToArray()
+        Dim anosDaCandOriginal = _candidatura.LinhasCandidatura.Select(Function(x) x.AnoCurricular).ToArray()
         lCandidaturas.RemoveAll(
             Function(c)
                 Return (c.OriginalObject.NumeroDeIdentificacao = _candidatura.NumeroDeIdentificacao) AndAlso
                        c.OriginalObject.LinhasCandidatura.Any(
                            Function(x)
-                               Return x.AnoCurricular.IsIn(targetProc)
+                               Return x.AnoCurricular.IsIn(anosDaCandOriginal)
                            End Function)
             End Function)
 
         ' This throws if the updated application has no first-preference line with a school code
         ' above 0.
-        Dim jt = _candidatura.LinhasCandidatura.First(
+        Dim lPrim = _candidatura.LinhasCandidatura.First(
             Function(l)
                 Return l.OrdemPreferencia = 1 AndAlso l.CodigoEscola > 0
             End Function)
-        Dim dgo As New DGRowObject With {.NomeAluno = _candidatura.NomeAluno, .Processo = If(_candidatura.Processo <> 0, CInt(_candidatura.Processo).ToString(), ""), .NumeroIdentificacao = _candidatura.NumeroDeIdentificacao, .NomeEscola = jt.NomeEscola, .NomeCurso = jt.NomeCurso, .AnoDescricao = jt.AnoDescricao, .Disciplinas = jt.Disciplinas(), .ImportadaDoPortal = _candidatura.ImportadaDoPortal, .OriginalObject = _candidatura}
+        Dim dgo As New DGRowObject With {.NomeAluno = _candidatura.NomeAluno, .Processo = If(_candidatura.Processo <> 0, _candidatura.Processo.ToString(), ""), .NumeroIdentificacao = _candidatura.NumeroDeIdentificacao, .NomeEscola = lPrim.NomeEscola, .NomeCurso = lPrim.NomeCurso, .AnoDescricao = lPrim.AnoDescricao, .Disciplinas = lPrim.Disciplinas(), .ImportadaDoPortal = _candidatura.ImportadaDoPortal, .OriginalObject = _candidatura}
         If SharedFunctions.ProcessoOculto(_candidatura.NumeroDeIdentificacao) Then dgo.Processo = ""
         lCandidaturas.Add(dgo)
 
@@ -298,15 +296,15 @@ Public Class MenuAlunosQueContinuam
     End Sub
 
     Private Sub AtualizaExclusao(excluido As Boolean, cei As Boolean, reduz As Boolean, abono As Integer)
-        Dim [or] As DGRowObject = DirectCast(DirectCast(DG.Rows(rowIndexClick), DataGridViewBand).Tag, DGRowObject)
-        [or].OriginalObject.ExcluidaDaSeriacao = excluido
-        [or].OriginalObject.NeeCei = cei
-        [or].OriginalObject.NeeReduzTurma = reduz
-        [or].OriginalObject.EscalaoAbonoFamilia = abono
+        Dim rowObj As DGRowObject = DirectCast(DirectCast(DG.Rows(rowIndexClick), DataGridViewBand).Tag, DGRowObject)
+        rowObj.OriginalObject.ExcluidaDaSeriacao = excluido
+        rowObj.OriginalObject.NeeCei = cei
+        rowObj.OriginalObject.NeeReduzTurma = reduz
+        rowObj.OriginalObject.EscalaoAbonoFamilia = abono
         ' The row's object is a copy of the list's; the list keeps it, so a redrawn grid shows the same.
-        lCandidaturas(lCandidaturas.FindIndex(Function(x) x.OriginalObject.Id = [or].OriginalObject.Id)) = [or]
+        lCandidaturas(lCandidaturas.FindIndex(Function(x) x.OriginalObject.Id = rowObj.OriginalObject.Id)) = rowObj
 
-        Dim anyValida As Boolean = [or].OriginalObject.LinhasCandidatura.Any(Function(x) _
+        Dim anyValida As Boolean = rowObj.OriginalObject.LinhasCandidatura.Any(Function(x) _
             x.CodigoAgrupamento = SharedFunctions.GetCodAgrupamento AndAlso x.Validada)
 
         Dim r As DataGridViewRow = DG.Rows(rowIndexClick)

@@ -35,11 +35,11 @@ Public Class MenuAlunosQueSaem : Inherits InovarMais.Core.Web.UserControlBase
 
     Private Sub PreencheDG(lista As List(Of AlunosQueSaemController.AlunoQueSai))
         DG.Clear()
-        For Each alunos As AlunosQueSaemController.AlunoQueSai In lista.OrderBy(Function(x) x.nome)
-            DG.Rows.Add(alunos.nome, alunos.processo, alunos.nif, alunos.escola.ReduzNomeEscolaMunicipio(SharedFunctions.GetNomeMunicipio), alunos.turma)
+        For Each aluno As AlunosQueSaemController.AlunoQueSai In lista.OrderBy(Function(x) x.nome)
+            DG.Rows.Add(aluno.nome, aluno.processo, aluno.nif, aluno.escola.ReduzNomeEscolaMunicipio(SharedFunctions.GetNomeMunicipio), aluno.turma)
             ' Rows are re-sorted by name, so the record is kept in the Tag for the double-click
             ' handler to read back.
-            DG.LastRow.Tag = alunos
+            DG.LastRow.Tag = aluno
         Next
         lblNRegistos.Text = "N.º de alunos: " & DG.Rows.Count
     End Sub
@@ -75,8 +75,7 @@ Public Class MenuAlunosQueSaem : Inherits InovarMais.Core.Web.UserControlBase
             Exit Sub
         End If
 
-        Dim Filtro = txtFiltro.ToUpper
-        Dim lFiltros As List(Of String) = Filtro.Split(CChar(" ")).ToList
+        Dim lFiltros As List(Of String) = txtFiltro.ToUpper.Split(CChar(" ")).ToList
         ' Splitting on single spaces leaves empty entries for repeated spaces; removing them keeps
         ' an empty word from matching empty tokens.
         lFiltros.RemoveAll(Function(x) x.Trim = "")
@@ -118,11 +117,11 @@ Public Class MenuAlunosQueSaem : Inherits InovarMais.Core.Web.UserControlBase
             EnsinoBasico.MyMsg.W("Ocorreu um erro a comunicar com a central municipal de candidaturas")
             Exit Sub
         End If
-        Using csc = New JMunicipiosFichaDeCandidatura
-            csc.candidatura = cabecalhoAlterado
-            csc.CentralPermiteEdicao = centralPermiteEdicao
-            csc.ShowDialog()
-            csc.SetReadOnly()
+        Using frm = New JMunicipiosFichaDeCandidatura
+            frm.candidatura = cabecalhoAlterado
+            frm.CentralPermiteEdicao = centralPermiteEdicao
+            frm.ShowDialog()
+            frm.SetReadOnly()
         End Using
 
     End Sub

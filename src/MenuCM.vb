@@ -44,8 +44,8 @@ Public Class MenuCM
 
         Me.btnNovasCandidaturas.Visible = Inovar OrElse (GetCodAgrupamento() = "1105158")
 
-        ' preencheOfertas, called back from ctrlCandidatos.Populate below, reads
-        ' SessionHelper.IdEscola, so the session values must be set first.
+        ' preencheOfertas, handed to ctrlCandidatos.Populate below and called back on each year
+        ' change, reads SessionHelper.IdEscola, so the session values must be set first.
         SessionHelper.IdEscola = IdEscola
         SessionHelper.CodigoMunicipio = CodigoMunicipio
         SessionHelper.AnoLetivo = AnoLetivo
@@ -362,7 +362,7 @@ Public Class MenuCM
             ListaIntermunicipais()
         ElseIf cmbOpcoes.SelectedIndex = 6 Then
             ' Comparador de candidaturas
-            CompradorDeCandidaturas()
+            ComparadorDeCandidaturas()
         ElseIf cmbOpcoes.SelectedIndex = 7 Then
             'Mudança de escola em massa
             ChamaMudadorDeEscola()
@@ -575,7 +575,7 @@ Public Class MenuCM
                     btnIM.tipoFicheiro)
     End Sub
 
-    Private Sub CompradorDeCandidaturas()
+    Private Sub ComparadorDeCandidaturas()
         Dim nf As New JSeleccaoDeCandidaturasComparacao()
         nf.Populate(cmbAno.SelectedValue)
         nf.ShowDialog()

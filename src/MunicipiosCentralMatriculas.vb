@@ -349,7 +349,7 @@ Public Class MunicipiosCentralMatriculas
         End If
 
         If Not String.IsNullOrEmpty(filtroEscola) OrElse Not String.IsNullOrEmpty(filtroCurso) Then
-            ' When either value is set, both must match exactly. An empty filterCurso therefore
+            ' When either value is set, both must match exactly. An empty filtroCurso therefore
             ' drops rows whose course is not empty.
             tNewList.RemoveAll(Function(x) x.OriginalObject.LinhasCandidatura.First(Function(l) l.CodigoAgrupamento = GetCodAgrupamento).NomeEscola <> filtroEscola OrElse x.NomeCurso <> filtroCurso)
 
@@ -402,8 +402,8 @@ Public Class MunicipiosCentralMatriculas
 #Region "Filtro e botões"
 
     ''' <summary>
-    ''' Changing year clears every filter before reloading, so old text or offer filters never apply
-    ''' to the new year.
+    ''' Changing year clears the text and offer filters before reloading, so they never apply to the
+    ''' new year; the cmbFiltros choice is kept.
     ''' </summary>
     Public Sub cmbAno_SelectedValueChanged(idAno As Integer, nomeAno As String)
         Me.IdAno = idAno
@@ -440,8 +440,8 @@ Public Class MunicipiosCentralMatriculas
         If cand.AnoDescricao IsNot Nothing Then lRet.AddRange(cand.AnoDescricao.StripAccents.ToUpper.Split(New Char() {" "c}))
         If cand.Disciplinas IsNot Nothing Then lRet.AddRange(cand.Disciplinas.StripAccents.ToUpper.Split(New Char() {" "c}))
 
-        '#4 -- filtrar por id dom portal
-        If Not String.IsNullOrEmpty(cand.OriginalObject.IdMatriculaDoPortal) Then lRet.Add(cand.OriginalObject.IdMatriculaDoPortal.ToString)
+        'filtrar por id do portal
+        If Not String.IsNullOrEmpty(cand.OriginalObject.IdMatriculaDoPortal) Then lRet.Add(cand.OriginalObject.IdMatriculaDoPortal)
 
         Return lRet
 
