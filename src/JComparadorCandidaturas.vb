@@ -4,7 +4,7 @@ Public Class JComparadorCandidaturas
     Public csv As String()
 
     Private Sub JComparadorCandidaturas_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim larguraGrid As Integer
+        Dim larguraColunaCriterios As Integer
         Dim l() As String
         Dim numCandidaturas As Integer
         If csv.Length = 0 Then
@@ -15,7 +15,7 @@ Public Class JComparadorCandidaturas
         numCandidaturas = l.Length
         ' Example: a header of 5 fields gives 981 - 500 = 481. Only from 7 fields (281) does the
         ' criteria column get a fixed 300 width instead of Fill.
-        larguraGrid = 981 - (numCandidaturas * 100)
+        larguraColunaCriterios = 981 - (numCandidaturas * 100)
         ' With a header of one field, the form stays open with only the criteria column and none
         ' of the settings below applied.
         If numCandidaturas = 1 Then
@@ -50,10 +50,10 @@ Public Class JComparadorCandidaturas
             End If
         Next
 
-        If larguraGrid < 300 Then
-            larguraGrid = 300
+        If larguraColunaCriterios < 300 Then
+            larguraColunaCriterios = 300
             dgComparador.Columns.Item(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.NotSet
-            dgComparador.Columns.Item(0).Width = larguraGrid
+            dgComparador.Columns.Item(0).Width = larguraColunaCriterios
         End If
         dgComparador.RowHeadersVisible = False
         dgComparador.EnableHeadersVisualStyles = False

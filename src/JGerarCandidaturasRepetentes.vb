@@ -64,7 +64,6 @@ Public Class JGerarCandidaturasRepetentes
             'em princípio só apresenta alunos da turma de 3º e 4º quando o aluno é repdentente. Com indicação do ano da candidatura.
             Dim iAnoCurricular As Integer = aluno.LinhasCandidatura.FirstOrDefault().AnoCurricular
 
-            'if it is not 1,2, 3, or 4 skip it.
             If iAnoCurricular > 4 AndAlso aluno.Repetente = False Then
                 ' Years 1 to 4 are always listed; from year 5 on, only repeating students are.
                 Continue For
@@ -88,7 +87,7 @@ Public Class JGerarCandidaturasRepetentes
                 filtroValues.RemoveAll(Function(x) x.Trim() = "")
                 Dim campos = New List(Of String)()
 
-                'filtragem tem que ser feita por tres colunas - nome+apelido, processo e NIF E TURMA
+                'filtragem tem que ser feita por quatro colunas - nome+apelido, processo, NIF e ano da candidatura
                 campos.AddRange(Extensions.StringExt.StripAccents(aluno.NomeAluno).ToUpper().Split(" "c))
                 campos.Add(aluno.Processo.ToString())
                 campos.AddRange(aluno.NumeroDeIdentificacao.ToUpper().Split(" "c))
@@ -147,8 +146,7 @@ Public Class JGerarCandidaturasRepetentes
             End If
         Next
 
-        Dim sucesso As String = "Candidaturas enviadas com sucesso : " & sucessoCount
-        Dim returnValue As String = sucesso
+        Dim returnValue As String = "Candidaturas enviadas com sucesso : " & sucessoCount
         Dim sbErr As New StringBuilder
         If Not err = "" Then
             sbErr.AppendLine("")

@@ -74,14 +74,14 @@ Public Class JIrmaosGeral
                 isSelected = currentCandEscola.ProcessosDosIrmaos.Contains(irmao.Processo)
             End If
 
-            Dim ttt As String = "EE: " & irmao.EE & vbCrLf & "Pai: " & irmao.Pai & vbCrLf & "Mãe: " & irmao.Mae
+            Dim tooltip As String = "EE: " & irmao.EE & vbCrLf & "Pai: " & irmao.Pai & vbCrLf & "Mãe: " & irmao.Mae
 
             DG.Rows.Add(isSelected, irmao.Processo, irmao.Nome, irmao.Ano & "º " & irmao.Turma)
 
             ' The Tag keeps the Irmao object. EnviaDados reads it back from each ticked row, so
             ' every row needs it.
             LastRow(DG).Tag = irmao
-            ToolTipText(LastRow(DG), ttt)
+            ToolTipText(LastRow(DG), tooltip)
 
         Next
 
@@ -97,24 +97,24 @@ Public Class JIrmaosGeral
         Else
             ' This lookup uses the same prior year and school as the suggestions, so a manually
             ' added process must fall in that scope.
-            Dim i = PesquisaIrmaosService.GetStudent(CInt(txtProcesso.Text), currentCabCand.AnoLetivo - 1, currentCandEscola.CodigoEscola)
+            Dim irmao = PesquisaIrmaosService.GetStudent(CInt(txtProcesso.Text), currentCabCand.AnoLetivo - 1, currentCandEscola.CodigoEscola)
 
-            If i Is Nothing Then
+            If irmao Is Nothing Then
                 MyMsg.W("Processo inválido.")
             Else
                 ' A student already listed is ticked in that row rather than added a second time.
-                Dim listado = DG.Rows.Cast(Of Gizmox.WebGUI.Forms.DataGridViewRow).FirstOrDefault(Function(r) CType(r.Tag, PesquisaIrmaosService.Irmao).Processo = i.Processo)
+                Dim listado = DG.Rows.Cast(Of Gizmox.WebGUI.Forms.DataGridViewRow).FirstOrDefault(Function(r) CType(r.Tag, PesquisaIrmaosService.Irmao).Processo = irmao.Processo)
                 If listado IsNot Nothing Then
                     listado.Cells(dgtSelect.Index).Value = True
                     Exit Sub
                 End If
 
-                Dim ttt As String = "EE: " & i.EE & vbCrLf & "Pai: " & i.Pai & vbCrLf & "Mãe: " & i.Mae
+                Dim tooltip As String = "EE: " & irmao.EE & vbCrLf & "Pai: " & irmao.Pai & vbCrLf & "Mãe: " & irmao.Mae
 
-                DG.Rows.Add({True, i.Processo, i.Nome, i.Ano & "º " & i.Turma})
+                DG.Rows.Add({True, irmao.Processo, irmao.Nome, irmao.Ano & "º " & irmao.Turma})
 
-                LastRow(DG).Tag = i
-                ToolTipText(LastRow(DG), ttt)
+                LastRow(DG).Tag = irmao
+                ToolTipText(LastRow(DG), tooltip)
 
                 ' The added row starts ticked and moves to the top.
                 MoveRow(DG, LastRow(DG).Index, 0)

@@ -61,8 +61,7 @@ Public Class JMudancaDeEscolaEmMass
 
         For Each linha As DataGridViewRow In DG.Rows
             If Not CBool(linha.Cells.Item(ckbSelecionado.Index).Value) Then Continue For
-            Dim can As MudancaDeEscolaController.CandidaturaCab = CType(linha.Tag, MudancaDeEscolaController.CandidaturaCab)
-            lCandidaturas.Add(can)
+            lCandidaturas.Add(CType(linha.Tag, MudancaDeEscolaController.CandidaturaCab))
         Next
 
         controller.SetEscolaNova(lCandidaturas, CInt(cmbEscolaDestino.SelectedValue))

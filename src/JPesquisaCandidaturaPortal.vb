@@ -79,7 +79,7 @@ Public Class JPesquisaCandidaturaPortal
         newHeader.AnoLetivo = myCandidatura.AnoLetivo
         newHeader.CodigoAgrupamento = myCandidatura.CodigoAgrupamentoAnoAnterior
         ' Sends the highest curricular year among the lines; for lines in years 7 and 8 this is 8.
-        newHeader.AnoCurricular = CInt(myCandidatura.LinhasCandidatura.Select(Function(cm) cm.AnoCurricular).Max)
+        newHeader.AnoCurricular = myCandidatura.LinhasCandidatura.Select(Function(cm) cm.AnoCurricular).Max
         newHeader.CodigoEscola = myCandidatura.CodigoEscolaAnoAnterior
         newHeader.CodigoMunicipio = myCandidatura.CodigoMunicipio
         newHeader.NEECEI = myCandidatura.NeeCei

@@ -52,21 +52,21 @@ Public Class JPesquisaIrmaos
         End If
 
 
-        For Each Junior In PesquisaIrmaosService.SearchForStudent(myCandidatura.AnoLetivo - 1, myCandEscola.CodigoEscola, PesquisaIrmaosService.GetListDoisApelidos(myCandidatura.NomeAluno), PesquisaIrmaosService.GetListDoisApelidos(myCandidatura.NomeEncEduc))
+        For Each irmao In PesquisaIrmaosService.SearchForStudent(myCandidatura.AnoLetivo - 1, myCandEscola.CodigoEscola, PesquisaIrmaosService.GetListDoisApelidos(myCandidatura.NomeAluno), PesquisaIrmaosService.GetListDoisApelidos(myCandidatura.NomeEncEduc))
 
             Dim isChecked As Boolean = False
 
             If myCandEscola.ProcessosDosIrmaos IsNot Nothing Then
                 ' Search hits already listed as recorded siblings are skipped, so the same student
                 ' is not shown twice.
-                If myCandEscola.ProcessosDosIrmaos.Contains(Junior.Processo) Then Continue For
+                If myCandEscola.ProcessosDosIrmaos.Contains(irmao.Processo) Then Continue For
             End If
 
-            Dim tooltip = $"EE: {Junior.EE}" & vbNewLine & $"Pai: {Junior.Pai}" & vbNewLine & $"Mãe: {Junior.Mae}"
+            Dim tooltip = $"EE: {irmao.EE}" & vbNewLine & $"Pai: {irmao.Pai}" & vbNewLine & $"Mãe: {irmao.Mae}"
 
 
-            DG.Rows.Add(isChecked, Junior.Processo, Junior.Nome, $"{Junior.Ano}º {Junior.Turma}")
-            DG.LastRow.Tag = Junior
+            DG.Rows.Add(isChecked, irmao.Processo, irmao.Nome, $"{irmao.Ano}º {irmao.Turma}")
+            DG.LastRow.Tag = irmao
             DG.LastRow.ToolTipText(tooltip)
 
         Next
@@ -81,24 +81,24 @@ Public Class JPesquisaIrmaos
             Return
         End If
 
-        Dim Junior = PesquisaIrmaosService.GetStudent(CInt(txtProcesso.Text), myCandidatura.AnoLetivo - 1, myCandEscola.CodigoEscola)
-        If Junior Is Nothing Then
+        Dim irmao = PesquisaIrmaosService.GetStudent(CInt(txtProcesso.Text), myCandidatura.AnoLetivo - 1, myCandEscola.CodigoEscola)
+        If irmao Is Nothing Then
             EnsinoBasico.MyMsg.W("Processo inválido.")
             Return
         End If
 
         ' A student already listed is ticked in that row rather than added a second time.
-        Dim listado = DG.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) DirectCast(r.Tag, PesquisaIrmaosService.Irmao).Processo = Junior.Processo)
+        Dim listado = DG.Rows.Cast(Of DataGridViewRow).FirstOrDefault(Function(r) DirectCast(r.Tag, PesquisaIrmaosService.Irmao).Processo = irmao.Processo)
         If listado IsNot Nothing Then
             listado.Cells(dgtSelect.Index).Value = True
             Return
         End If
 
 
-        Dim tooltip = $"EE: {Junior.EE}" & vbNewLine & $"Pai: {Junior.Pai}" & vbNewLine & $"Mãe: {Junior.Mae}"
+        Dim tooltip = $"EE: {irmao.EE}" & vbNewLine & $"Pai: {irmao.Pai}" & vbNewLine & $"Mãe: {irmao.Mae}"
 
-        DG.Rows.Add(True, Junior.Processo, Junior.Nome, $"{Junior.Ano}º {Junior.Turma}")
-        DG.LastRow.Tag = Junior
+        DG.Rows.Add(True, irmao.Processo, irmao.Nome, $"{irmao.Ano}º {irmao.Turma}")
+        DG.LastRow.Tag = irmao
         DG.LastRow.ToolTipText(tooltip)
         ' A student added by hand is ticked and moved to the top.
         DG.MoveRow(DG.LastRow.Index, 0)
@@ -106,20 +106,20 @@ Public Class JPesquisaIrmaos
 
     Private Sub btnAreaInfluencia_Click(sender As Object, e As EventArgs) Handles btnAreaInfluencia.Click
 
-        Dim listaProcessos As New List(Of PesquisaIrmaosService.Irmao)
+        Dim listaIrmaos As New List(Of PesquisaIrmaosService.Irmao)
 
         For Each row As DataGridViewRow In DG.Rows
             If Not CBool(row.Cells(dgtSelect.Index).Value) Then Continue For
 
-            ' Apply casts every row's Tag to Irmao, so any code that adds a row must also set its
-            ' Tag.
-            listaProcessos.Add(DirectCast(row.Tag, PesquisaIrmaosService.Irmao))
+            ' Apply reads each ticked row's Tag as an Irmao (and btAdd_Click every row's), so any code
+            ' that adds a row must also set its Tag.
+            listaIrmaos.Add(DirectCast(row.Tag, PesquisaIrmaosService.Irmao))
 
         Next
 
         ' The callback receives only the ticked rows, and an empty list if none are ticked. The
         ' form then closes.
-        myAct.Invoke(listaProcessos)
+        myAct.Invoke(listaIrmaos)
 
         Me.Close()
         Me.Dispose()

@@ -40,17 +40,16 @@ Public Class JReclamacao
     Public Sub PopulateGrid()
 
         dg.Rows.Clear()
-        Dim _reclamacao As Reclamacao, _reclamacaoLinha As Reclamacao, _localReclama As String
+        Dim _reclamacao As Reclamacao, _localReclama As String
         ' reclamacoesCtrl is set only by PopulateForm, so call that rather than this method first.
         For Each _reclamacao In Me.reclamacoesCtrl.Reclamacoes
-            _reclamacaoLinha = _reclamacao
             _localReclama = _reclamacao.NomeAgrupamentoReclama & vbNewLine & _reclamacao.NomeEscolaReclama
             ' Values are placed by position, so their order must match the column order set in the
             ' designer; the eighth, blank column gets no value.
-            dg.Rows.Add(New Object() {Dates.To_ddmmyyyy_ZeroPadded(_reclamacaoLinha.DataReclamacao), _reclamacaoLinha.Nome, _reclamacaoLinha.MoradaReclamada, _localReclama, "Aceitar", "Contestar", "Visualizar"})
+            dg.Rows.Add(New Object() {Dates.To_ddmmyyyy_ZeroPadded(_reclamacao.DataReclamacao), _reclamacao.Nome, _reclamacao.MoradaReclamada, _localReclama, "Aceitar", "Contestar", "Visualizar"})
             ' The Tag carries the claim so the click handler can find it; rows without one are
             ' ignored there.
-            dg.LastRow.Tag = _reclamacaoLinha
+            dg.LastRow.Tag = _reclamacao
         Next
 
     End Sub

@@ -86,17 +86,17 @@ Public Class JSeleccaoDeCandidaturasComparacao
 
         ' CChar keeps only the first character of Environment.NewLine, so the split uses that
         ' single character.
-        Dim responseString = rRes.Split(CChar(Environment.NewLine))
+        Dim linhas = rRes.Split(CChar(Environment.NewLine))
         ' A reply with no line break is taken as an error message from the service and shown
         ' instead of the results window.
-        If responseString.Length = 1 Then
-            EnsinoBasico.MyMsg.W(responseString.First)
+        If linhas.Length = 1 Then
+            EnsinoBasico.MyMsg.W(linhas.First)
             Exit Sub
         End If
 
 
         Using f As New JComparadorCandidaturas()
-            f.csv = responseString
+            f.csv = linhas
             f.ShowDialog()
         End Using
 
@@ -133,15 +133,12 @@ Public Class JSeleccaoDeCandidaturasComparacao
             btnComprar.Enabled = True
             Dim idEscola = cmbEscolas.SelectedValue
             Dim idCurso = cmbCurso.SelectedValue
-            Dim idAno = _idAno
 
-            lCandidaturas = candidaturas.getCandidaturasComparador(idAno, CInt(idEscola), CInt(idCurso))
+            lCandidaturas = candidaturas.getCandidaturasComparador(_idAno, CInt(idEscola), CInt(idCurso))
 
             For Each c In lCandidaturas
-                Dim nif As String = c.NumeroDeIdentificacao
-
                 ' For example, preference 2 shows as "2.ª".
-                dgCandidaturas.Rows.Add(c.NomeAluno, nif, c.OrdemPreferencia & ".ª")
+                dgCandidaturas.Rows.Add(c.NomeAluno, c.NumeroDeIdentificacao, c.OrdemPreferencia & ".ª")
                 ' Each row keeps its CandidaturaLinha in Tag, which the send step reads back for
                 ' ticked rows.
                 dgCandidaturas.LastRow.Tag = c
