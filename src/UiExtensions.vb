@@ -61,7 +61,7 @@ Public Module UiExtensions
     ''' </summary>
     <Extension()> Public Function Clone(Of T)(ByVal list As List(Of T)) As List(Of T)
         ' Shallow copy: the new list holds the same element references.
-        Return New List(Of T)(CType(list.ToArray(), IEnumerable(Of T)))
+        Return New List(Of T)(list.ToArray())
     End Function
 
     <Extension()> Public Function Clone(Of TKey, TValue)(ByVal dic As Dictionary(Of TKey, TValue)) As Dictionary(Of TKey, TValue)
@@ -242,14 +242,14 @@ Public Module UiExtensions
     ''' </summary>
     <Extension()> Public Sub RemoveEventHandlers(ByVal obj As Object, ByVal eventName As String)
         If obj Is Nothing Then Return
-        Dim eventHandlerFieldName As String = String.Format("get_{0}Handler", eventName)
+        Dim eventHandlerGetterName As String = String.Format("get_{0}Handler", eventName)
         Dim flags As BindingFlags = BindingFlags.IgnoreCase Or _
                                     BindingFlags.Public Or _
                                     BindingFlags.NonPublic Or _
                                     BindingFlags.Instance Or _
                                     BindingFlags.[Static]
         Dim type As Type = obj.GetType()
-        Dim eventHandlerMethodInfo As MethodInfo = type.GetMethod(eventHandlerFieldName, flags)
+        Dim eventHandlerMethodInfo As MethodInfo = type.GetMethod(eventHandlerGetterName, flags)
         If eventHandlerMethodInfo Is Nothing Then Return
         ' The getter takes no arguments, so an empty argument array is passed. A combined delegate
         ' of any type other than EventHandler makes TryCast return Nothing, and the method then
@@ -518,8 +518,7 @@ Public Module UiExtensions
         ' One tag is added per selected cell. A row with three selected cells contributes its tag
         ' three times.
         For Each cell As DataGridViewCell In cells
-            Dim row As DataGridViewRow = cell.OwningRow
-            tags.Add(CType(row.Tag, T))
+            tags.Add(CType(cell.OwningRow.Tag, T))
         Next
 
         Return tags
@@ -1341,9 +1340,7 @@ Public Module UiExtensions
 
         If lvpi Is Nothing Then Return Nothing
 
-        Dim ctrl As T = TryCast(lvpi.Panel, T)
-
-        Return ctrl
+        Return TryCast(lvpi.Panel, T)
 
     End Function
 
@@ -1929,8 +1926,7 @@ Public Module UiExtensions
         ' Matches on the postback target and then hands the argument to work.
         If GetPostBackEventTarget(page) <> postBackSource Then Exit Sub
         If work Is Nothing Then Exit Sub
-        Dim arg As String = GetPostBackEventArgument(page)
-        work.Invoke(arg)
+        work.Invoke(GetPostBackEventArgument(page))
 
     End Sub
 
