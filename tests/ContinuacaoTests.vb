@@ -35,7 +35,7 @@ Public Class ContinuacaoTests
 
     ''' <summary>Gonçalo's continuation application as the central has it now (by the id of his row in the tab).</summary>
     Private Shared Function Central(tab As MenuAlunosQueContinuam) As CandidaturaCab
-        Dim linha = CType(tab.DG.Rows(UiJob9.Fila(tab.DG, Nome)).Tag, MenuAlunosQueContinuam.DGRowObject)
+        Dim linha = CType(tab.DG.Rows(Auxiliares.Fila(tab.DG, Nome)).Tag, MenuAlunosQueContinuam.DGRowObject)
         Return New CandidaturasController().getCandidaturaByID(linha.OriginalObject.Id)
     End Function
 
@@ -50,12 +50,12 @@ Public Class ContinuacaoTests
 
     ''' <summary>The edit cell of Gonçalo's row.</summary>
     Private Shared Function Abre(tab As MenuAlunosQueContinuam) As JExclusaoDaSeriacao
-        Ambiente.Clica(tab.DG, tab.dgtEditar.Index, UiJob9.Fila(tab.DG, Nome))
+        Ambiente.Clica(tab.DG, tab.dgtEditar.Index, Auxiliares.Fila(tab.DG, Nome))
         Return Ambiente.Aberto(Of JExclusaoDaSeriacao)()
     End Function
 
     Private Shared Function Cor(tab As MenuAlunosQueContinuam) As Color
-        Return tab.DG.Rows(UiJob9.Fila(tab.DG, Nome)).DefaultCellStyle.BackColor
+        Return tab.DG.Rows(Auxiliares.Fila(tab.DG, Nome)).DefaultCellStyle.BackColor
     End Function
 
     Private Shared Sub Limpa(ParamArray portal As String())
@@ -101,7 +101,7 @@ Public Class ContinuacaoTests
         ' and it stays out when the grid is drawn again (the menu's "clear filter")
         menu.btnLimpar.PerformClick()
         Assert.Equal(n - 1, tab.DG.Rows.Count)
-        Assert.DoesNotContain(Nome, UiJob9.Linhas(tab.DG, 0))
+        Assert.DoesNotContain(Nome, Auxiliares.Linhas(tab.DG, 0))
         Assert.Contains("Candidatura removida", EnsinoBasico.MyMsg.Mostradas)
         Assert.Equal(0, New CandidaturasController().getCandidaturaByID(c.Id).Id)
         Ambiente.FechaTudo()
@@ -135,7 +135,7 @@ Public Class ContinuacaoTests
         Assert.True(Central(tab).LinhasCandidatura.All(Function(l) l.Validada))
         Assert.Equal(Color.MediumAquamarine, Cor(tab))
         menu.btnLimpar.PerformClick()
-        Assert.Equal("", tab.DG.Rows(UiJob9.Fila(tab.DG, Nome)).Cells(1).Value)
+        Assert.Equal("", tab.DG.Rows(Auxiliares.Fila(tab.DG, Nome)).Cells(1).Value)
 
         ' meanwhile the application left the central: the unmarking is refused and the box goes back
         CentralCandidaturasService.ApagaCandidaturaDeContinuacao(Ident, 2021, 172376, 1110, 5, "")
@@ -200,7 +200,7 @@ Public Class ContinuacaoTests
         menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 14)
         Dim tab = menu.tabAlunosContinuacao.Controls.OfType(Of MenuAlunosQueContinuam)().Single()
-        Ambiente.Clica(tab.DG, tab.dgtEditar.Index, UiJob9.Fila(tab.DG, "Catarina Luís Vieira"))
+        Ambiente.Clica(tab.DG, tab.dgtEditar.Index, Auxiliares.Fila(tab.DG, "Catarina Luís Vieira"))
         Ambiente.Aberto(Of JExclusaoDaSeriacao)().btFundir.PerformClick()
         Dim p = Ambiente.Aberto(Of JPesquisaCandidaturaPortal)()
         ' João's portal number.

@@ -4,7 +4,7 @@ Imports InovarSisoDal.CentralCandidaturas
 Imports MiniExcelLibs
 
 ''' <summary>
-''' Job 1 of the options combo: importing the portal's applications from its .xlsx export
+''' Option 1 of MenuCM's options combo: importing the portal's applications from its .xlsx export
 ''' (tests/PortalEscolas.xlsx) for the 7.º ano (id 11), a year with no seeded applications.
 ''' </summary>
 Public Class ImportacaoTests

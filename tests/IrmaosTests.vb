@@ -17,7 +17,7 @@ Public Class IrmaosTests
         Dim tab = menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
         tab.cmbFiltros.SelectedValue = 3
         Application.DoEvents()
-        Ambiente.Clica(tab.dgMatriculas, tab.dgtEditar.Index, UiJob9.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
+        Ambiente.Clica(tab.dgMatriculas, tab.dgtEditar.Index, Auxiliares.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
         Return Ambiente.Aberto(Of JIrmaosGeral)()
     End Function
 
@@ -39,18 +39,18 @@ Public Class IrmaosTests
         Assert.StartsWith("1/2 - Escola Básica e Secundária Teste", f.lblCandAtual.Text)
         Assert.Equal("João Conceição Gonçalves", Ambiente.Ctl(Of SWF.TextBox)(f, "txtAluno").Text)
         ' found by the two surnames, in the vocational database; João himself is not offered
-        Assert.Equal({"1014|" & Miguel & "|11º TGEI2"}, UiJob9.Linhas(dg, 1, 2, 3))
+        Assert.Equal({"1014|" & Miguel & "|11º TGEI2"}, Auxiliares.Linhas(dg, 1, 2, 3))
 
         Ambiente.Ctl(Of SWF.TextBox)(f, "txtProcesso").Text = "1006"
         Ambiente.Ctl(Of SWF.Button)(f, "btAdd").PerformClick()
-        Assert.Equal({"1006|" & Marta, "1014|" & Miguel}, UiJob9.Linhas(dg, 1, 2))
+        Assert.Equal({"1006|" & Marta, "1014|" & Miguel}, Auxiliares.Linhas(dg, 1, 2))
         Assert.True(CBool(dg.Rows(0).Cells(0).Value))
         Marca(dg, 1006, 1014)
         Ambiente.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
         Application.DoEvents()
 
         Assert.StartsWith("2/2 - Escola Secundária do Vale", f.lblCandAtual.Text)
-        Dim l = UiJob9.Linha(7, 110)
+        Dim l = Auxiliares.Linha(7, 110)
         Assert.Equal(Marta & "; " & Miguel, l.NomesIrmaos)
         Assert.Equal({1006, 1014}, l.ProcessosDosIrmaos)
         Assert.True(l.TemIrmaosNaEscola)
@@ -59,14 +59,14 @@ Public Class IrmaosTests
         ' unticked once applied so
         f.btAntes.PerformClick()
         Assert.StartsWith("1/2", f.lblCandAtual.Text)
-        Assert.Equal({"True|1014", "True|1006"}, UiJob9.Linhas(dg, 0, 1))
+        Assert.Equal({"True|1014", "True|1006"}, Auxiliares.Linhas(dg, 0, 1))
         Marca(dg)
         Ambiente.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
         f.btAntes.PerformClick()
-        Assert.Equal({"False|1014"}, UiJob9.Linhas(dg, 0, 1))
+        Assert.Equal({"False|1014"}, Auxiliares.Linhas(dg, 0, 1))
         Marca(dg, 1014)
         Ambiente.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
-        Assert.Equal({1014}, UiJob9.Linha(7, 110).ProcessosDosIrmaos)
+        Assert.Equal({1014}, Auxiliares.Linha(7, 110).ProcessosDosIrmaos)
     End Sub
 
     <Fact>
@@ -78,7 +78,7 @@ Public Class IrmaosTests
         Marca(dg, 1006, 1014)
         Ambiente.Ctl(Of SWF.Button)(f, "btnAreaInfluencia").PerformClick()
         Application.DoEvents()
-        Assert.Equal("5,11,", UiJob9.Linha(7, 110).AnosFreqIrmaos)
+        Assert.Equal("5,11,", Auxiliares.Linha(7, 110).AnosFreqIrmaos)
 
         f.Close()
         Dim menu = Application.OpenForms.OfType(Of Form1)().Single().Controls.OfType(Of MenuCM)().Single()
@@ -93,7 +93,7 @@ Public Class IrmaosTests
         If menu Is Nothing Then menu = Ambiente.AbreMenu()
         Ambiente.EscolheAno(menu, 14)
         Dim tab = menu.TabCandidatos.Controls.OfType(Of MunicipiosCentralMatriculas)().Single()
-        Ambiente.Clica(tab.dgMatriculas, tab.dgtEditar.Index, UiJob9.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
+        Ambiente.Clica(tab.dgMatriculas, tab.dgtEditar.Index, Auxiliares.Fila(tab.dgMatriculas, "João Conceição Gonçalves"))
         Dim ficha = Ambiente.Aberto(Of JMunicipiosFichaDeCandidatura)()
         Dim linha = ficha.dgEscolas.Rows.Cast(Of SWF.DataGridViewRow)().First(Function(r) CType(r.Tag, CandidaturaLinha).Id = 110)
         Ambiente.Clica(ficha.dgEscolas, ficha.dgtImagem.Index, linha.Index)
@@ -116,7 +116,7 @@ Public Class IrmaosTests
             Dim legenda = legendas.Controls.Cast(Of SWF.Control)().Single(Function(c) c.Text = par(0))
             Assert.InRange(Ambiente.Ctl(Of SWF.TextBox)(p, par(1)).Top - legendas.Top, legenda.Top, legenda.Bottom)
         Next
-        Assert.Contains("1014|" & Miguel & "|11º TGEI2", UiJob9.Linhas(dg, 1, 2, 3))
+        Assert.Contains("1014|" & Miguel & "|11º TGEI2", Auxiliares.Linhas(dg, 1, 2, 3))
         Marca(dg, 1014)
         Ambiente.Ctl(Of SWF.Button)(p, "btnAreaInfluencia").PerformClick()
         Application.DoEvents()
@@ -127,7 +127,7 @@ Public Class IrmaosTests
         ' saved with the line
         Ambiente.Ctl(Of SWF.Button)(editor, "btnEnviar").PerformClick()
         Application.DoEvents()
-        Dim l = UiJob9.Linha(7, 110)
+        Dim l = Auxiliares.Linha(7, 110)
         Assert.Equal(Miguel, l.NomesIrmaos)
         Assert.Equal("11,", l.AnosFreqIrmaos)
         Assert.Equal({1014}, l.ProcessosDosIrmaos)
@@ -174,7 +174,7 @@ Public Class IrmaosTests
 End Class
 
 ''' <summary>Small UI steps the sibling and continuation tests share.</summary>
-Friend Module UiJob9
+Friend Module Auxiliares
     ''' <summary>Index of the first row with a cell holding this text.</summary>
     Function Fila(dg As SWF.DataGridView, texto As String) As Integer
         Return dg.Rows.Cast(Of SWF.DataGridViewRow)().First(Function(r) r.Cells.Cast(Of SWF.DataGridViewCell)().Any(Function(c) Equals(c.Value, texto))).Index

@@ -3,7 +3,7 @@ Imports InovarSisoDal.CentralCandidaturas
 Imports RestSharp
 
 ''' <summary>
-''' Jobs 2, 6, 7 and 8 of MenuCM's options combo: complaints, the comparator, the mass school change and the
+''' Options 2, 6, 7 and 8 of MenuCM's options combo: complaints, the comparator, the mass school change and the
 ''' continuation applications. Tests that need applications send their own, in a curricular year the seed leaves empty.
 ''' </summary>
 Public Class OpcoesTests

@@ -1,6 +1,6 @@
 Imports InovarSisoDal.CentralCandidaturas
 
-''' <summary>Rules the jobs rest on, through the project's own classes.</summary>
+''' <summary>Rules the program's screens and lists rest on, through the project's own classes.</summary>
 Public Class RegrasTests
 
     Private Shared Function Linha(ordem As Integer, municipio As Integer, agrupamento As Integer) As CandidaturaLinha

@@ -84,7 +84,7 @@ Public Class Armazem
     End Function
 
     ' Fills the line fields the program reads but never sends: the parent, the pupil, the aliases of the order,
-    ' the year and the school, the names (school, course), the originating line and whether a line can be pre-selected.
+    ' the year and the school, the names (school, course), the originating line and whether a line can be selected in the normal ranking.
     Public Sub Normaliza(c As CandidaturaCab)
         If c.LinhasCandidatura Is Nothing Then c.LinhasCandidatura = New List(Of CandidaturaLinha)
         If c.DataNascimento.Kind = DateTimeKind.Utc Then c.DataNascimento = c.DataNascimento.ToLocalTime()

@@ -1,6 +1,7 @@
 ' Stand-in for the maker's EnsinoBasico candidate-list report buttons (the common part of MLR and MLC).
-' Same shape as the project's own MLIM: Print(send) asks for the format (PrePrint), builds the pages in the
-' background (ASyncTask), publishes them (ButtonTelerik) and raises PodesImprimir with the document in PDF.
+' Same shape as the project's own MLIM: Print(send) builds the pages (warning when there are none), asks for the
+' format (PrePrint), then adds and publishes them in the background (ASyncTask, ButtonTelerik) and raises
+' PodesImprimir with the document in PDF.
 Imports InovarMais.Core
 Imports InovarMais.Core.Shared
 Imports InovarSisoDal.CentralCandidaturas
